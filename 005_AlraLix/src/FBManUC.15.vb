@@ -8,7 +8,6 @@ Partial Public Class FBManUC
 
 #Region "Variables"
 
-    Private Delegate Sub AppendTextBoxDelegate(ByVal LB As Label, ByVal txt As String)
 
 #End Region
 #Region " CheckBox handilng code "

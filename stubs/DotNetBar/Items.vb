@@ -1,0 +1,314 @@
+' Stand-in for DevComponents DotNetBar (Windows Forms): the shared enums, the item classes (BaseItem,
+' ButtonItem, LabelItem), the style objects the designers set, and the plain controls and forms
+' (ButtonX, PanelEx, BalloonTip, Office2007Form, RibbonForm), each on the nearest WinForms control.
+Imports System.ComponentModel
+Imports System.Drawing
+Imports System.Windows.Forms
+
+Namespace DevComponents.DotNetBar
+
+    Public Enum eCornerType
+        [Default]
+        Square
+        Rounded
+        Diagonal
+    End Enum
+
+    Public Enum eDotNetBarStyle
+        OfficeXP
+        Office2003
+        VS2005
+        Office2007
+        Office2010
+        Windows7
+        StyleManagerControlled
+        Metro
+    End Enum
+
+    Public Enum eButtonColor
+        [Default]
+        BlueOrb
+        Flat
+        Office2007WithBackground
+        OrangeWithBackground
+    End Enum
+
+    Public Enum eColorSchemePart
+        None
+        PanelBackground
+        PanelBackground2
+        PanelBorder
+        PanelText
+    End Enum
+
+    Public Enum eBorderType
+        None
+        SingleLine
+        DoubleLine
+        Etched
+        Raised
+        Sunken
+        Bump
+    End Enum
+
+    Public Enum eStyleBorderType
+        None
+        Solid
+        Dash
+        Dot
+        [Double]
+        Etched
+    End Enum
+
+    Public Enum eStyleTextAlignment
+        Near
+        Center
+        Far
+    End Enum
+
+    Public Enum eShortcut
+        None
+        F2
+    End Enum
+
+    Public Enum eSuperTabStyle
+        Office2007
+        Office2010BackstageBlue
+        OneNote2007
+        VisualStudio2008Dock
+        WinMediaPlayer12
+        Office2013
+    End Enum
+
+    Public Enum eTabStripAlignment
+        Top
+        Bottom
+        Left
+        Right
+    End Enum
+
+    Public Enum eBallonStyle
+        Balloon
+        Alert
+    End Enum
+
+    ''' <summary>A tool item (button, label, tab) that a bar or strip shows.</summary>
+    <DesignTimeVisible(False), ToolboxItem(False)>
+    Partial Public Class BaseItem
+        Inherits Component
+        Private _text As String = ""
+        Public Property Name As String = ""
+        Public Property Tag As Object
+        Public Property GlobalItem As Boolean = True
+        Public Property Tooltip As String = ""
+        Public Property Image As Image
+        Public Property ImageIndex As Integer = -1
+        Public ReadOnly Property SubItems As New SubItemsCollection(Me)
+        ''' <summary>The control or item that shows this item.</summary>
+        Public Property ContainerControl As Object
+        Public Property Parent As BaseItem
+        Public Event Click As EventHandler
+        Public Event TextChanged As EventHandler
+        Private _visible As Boolean = True
+
+        Public Property Text As String
+            Get
+                Return _text
+            End Get
+            Set(value As String)
+                If _text = value Then Return
+                _text = value
+                RaiseEvent TextChanged(Me, EventArgs.Empty)
+                Refresh()
+            End Set
+        End Property
+
+        Public Property Visible As Boolean
+            Get
+                Return _visible
+            End Get
+            Set(value As Boolean)
+                If _visible = value Then Return
+                _visible = value
+                Refresh()
+            End Set
+        End Property
+
+        ''' <summary>Raises Click, as a click on the item does.</summary>
+        Public Sub RaiseClick()
+            RaiseEvent Click(Me, EventArgs.Empty)
+        End Sub
+
+        ''' <summary>Redraws the control that shows the item.</summary>
+        Public Sub Refresh()
+            Dim c = TryCast(ContainerControl, Control)
+            If c IsNot Nothing Then c.Invalidate(True)
+        End Sub
+    End Class
+
+    ''' <summary>The items of a bar, a strip or an item.</summary>
+    Partial Public Class SubItemsCollection
+        Inherits System.Collections.ObjectModel.Collection(Of BaseItem)
+        Private ReadOnly owner As Object
+        Public Event Changed As EventHandler
+
+        Public Sub New(owner As Object)
+            Me.owner = owner
+        End Sub
+
+        Public Sub AddRange(items As BaseItem())
+            For Each i In items
+                Add(i)
+            Next
+        End Sub
+
+        Protected Overrides Sub InsertItem(index As Integer, item As BaseItem)
+            If TypeOf owner Is BaseItem Then item.Parent = DirectCast(owner, BaseItem)
+            MyBase.InsertItem(index, item)
+            RaiseEvent Changed(Me, EventArgs.Empty)
+        End Sub
+
+        Protected Overrides Sub RemoveItem(index As Integer)
+            MyBase.RemoveItem(index)
+            RaiseEvent Changed(Me, EventArgs.Empty)
+        End Sub
+
+        Protected Overrides Sub ClearItems()
+            MyBase.ClearItems()
+            RaiseEvent Changed(Me, EventArgs.Empty)
+        End Sub
+
+        Protected Overrides Sub SetItem(index As Integer, item As BaseItem)
+            MyBase.SetItem(index, item)
+            RaiseEvent Changed(Me, EventArgs.Empty)
+        End Sub
+    End Class
+
+    Partial Public Class ButtonItem
+        Inherits BaseItem
+        Public Property CustomColorName As String = ""
+    End Class
+
+    Partial Public Class LabelItem
+        Inherits BaseItem
+    End Class
+
+    ''' <summary>A colour taken from the colour scheme or set directly.</summary>
+    Partial Public Class ColorEx
+        Public Property Color As Color = Color.Empty
+        Public Property ColorSchemePart As eColorSchemePart = eColorSchemePart.None
+        Public Property Alpha As Integer = 255
+    End Class
+
+    ''' <summary>The look of a PanelEx.</summary>
+    Partial Public Class ItemStyle
+        Public Property Alignment As StringAlignment = StringAlignment.Near
+        Public Property LineAlignment As StringAlignment = StringAlignment.Center
+        Public ReadOnly Property BackColor1 As New ColorEx()
+        Public ReadOnly Property BackColor2 As New ColorEx()
+        Public ReadOnly Property BorderColor As New ColorEx()
+        Public ReadOnly Property ForeColor As New ColorEx()
+        Public Property Border As eBorderType = eBorderType.None
+        Public Property GradientAngle As Integer
+    End Class
+
+    ''' <summary>A push button.</summary>
+    Partial Public Class ButtonX
+        Inherits Button
+        Public Property ColorTable As eButtonColor = eButtonColor.Default
+        Public Property Style As eDotNetBarStyle = eDotNetBarStyle.StyleManagerControlled
+    End Class
+
+    ''' <summary>A panel that paints its text and style.</summary>
+    Partial Public Class PanelEx
+        Inherits Panel
+        Public Property CanvasColor As Color = SystemColors.Control
+        Public Property ColorSchemeStyle As eDotNetBarStyle = eDotNetBarStyle.StyleManagerControlled
+        Public Property DisabledBackColor As Color = Color.Empty
+        Public ReadOnly Property Style As New ItemStyle()
+
+        <Browsable(True), EditorBrowsable(EditorBrowsableState.Always)>
+        Public Overrides Property Text As String
+            Get
+                Return MyBase.Text
+            End Get
+            Set(value As String)
+                MyBase.Text = value
+                Invalidate()
+            End Set
+        End Property
+
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            MyBase.OnPaint(e)
+            If Style.Border <> eBorderType.None Then ControlPaint.DrawBorder(e.Graphics, ClientRectangle, SystemColors.ControlDark, ButtonBorderStyle.Solid)
+        End Sub
+    End Class
+
+    ''' <summary>A tooltip shown as a balloon.</summary>
+    Partial Public Class BalloonTip
+        Inherits ToolTip
+        Public Sub New()
+            IsBalloon = True
+        End Sub
+        Public Sub New(container As IContainer)
+            MyBase.New(container)
+            IsBalloon = True
+        End Sub
+        Public Property Style As eBallonStyle = eBallonStyle.Balloon
+    End Class
+
+    ''' <summary>A form in the Office 2007 look: a plain form here.</summary>
+    Partial Public Class Office2007Form
+        Inherits Form
+    End Class
+
+    ''' <summary>A form that hosts a ribbon: a plain form here.</summary>
+    Partial Public Class RibbonForm
+        Inherits Office2007Form
+    End Class
+
+End Namespace
+
+Namespace DevComponents.DotNetBar.Rendering
+
+    ''' <summary>The renderer the controls paint with.</summary>
+    Partial Public Class GlobalManager
+        Public Shared Property Renderer As BaseRenderer = New Office2007Renderer()
+    End Class
+
+    Partial Public Class BaseRenderer
+    End Class
+
+    Partial Public Class Office2007Renderer
+        Inherits BaseRenderer
+        Public ReadOnly Property ColorTable As New Office2007ColorTable()
+    End Class
+
+    Partial Public Class Office2007ColorTable
+        Public ReadOnly Property ButtonItemColors As New List(Of Office2007ButtonItemColorTable)
+    End Class
+
+    Partial Public Class Office2007ButtonItemColorTable
+        Public Property Name As String = ""
+        Public Property [Default] As Office2007ButtonItemStateColorTable
+        Public Property MouseOver As Office2007ButtonItemStateColorTable
+        Public Property Pressed As Office2007ButtonItemStateColorTable
+        Public Property Checked As Office2007ButtonItemStateColorTable
+    End Class
+
+    Partial Public Class Office2007ButtonItemStateColorTable
+        Public Property OuterBorder As New LinearGradientColorTable()
+        Public Property InnerBorder As New LinearGradientColorTable()
+        Public Property TopBackground As New LinearGradientColorTable()
+        Public Property BottomBackground As New LinearGradientColorTable()
+        Public Property Background As New LinearGradientColorTable()
+        Public Property Text As Color = Color.Empty
+    End Class
+
+    Partial Public Class LinearGradientColorTable
+        Public Property Start As Color = Color.Empty
+        Public Property [End] As Color = Color.Empty
+        Public Property GradientAngle As Integer = 90
+    End Class
+
+End Namespace

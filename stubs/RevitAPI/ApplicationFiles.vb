@@ -1,0 +1,37 @@
+' Stand-in for Autodesk.Revit.ApplicationServices.Application (see Attributes.vb): opening files and
+' reading a family file's part atom.
+Imports System.IO
+Imports System.Xml.Linq
+
+Namespace Autodesk.Revit.ApplicationServices
+
+    Partial Public Class Application
+        ''' <summary>The application last started (the running program's).</summary>
+        Public Shared Property Running As Application
+
+        Public Sub New()
+            Running = Me
+        End Sub
+
+        ''' <summary>Opens a project or family file as a document of this application (its model is not read here).</summary>
+        Public Function OpenDocumentFile(fileName As String) As DB.Document
+            If Not File.Exists(fileName) Then Throw New FileNotFoundException("The file does not exist.", fileName)
+            Return New DB.Document With {.PathName = fileName, .Title = Path.GetFileNameWithoutExtension(fileName),
+                .IsFamilyDocument = fileName.EndsWith(".rfa", StringComparison.OrdinalIgnoreCase), .Application = Me}
+        End Function
+
+        ''' <summary>Writes the Atom XML describing a family file: its title (the family name), file and date.</summary>
+        Public Sub ExtractPartAtomFromFamilyFile(familyFilePath As String, xmlFilePath As String)
+            If Not File.Exists(familyFilePath) Then Throw New FileNotFoundException("The family file does not exist.", familyFilePath)
+            Dim atom As XNamespace = "http://www.w3.org/2005/Atom"
+            Dim doc As New XDocument(New XElement(atom + "entry",
+                New XElement(atom + "title", Path.GetFileNameWithoutExtension(familyFilePath)),
+                New XElement(atom + "id", Path.GetFileName(familyFilePath)),
+                New XElement(atom + "updated", File.GetLastWriteTimeUtc(familyFilePath).ToString("yyyy-MM-ddTHH:mm:ssZ"))))
+            Dim dir = Path.GetDirectoryName(xmlFilePath)
+            If dir <> "" Then Directory.CreateDirectory(dir)
+            doc.Save(xmlFilePath)
+        End Sub
+    End Class
+
+End Namespace
