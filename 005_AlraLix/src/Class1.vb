@@ -19,13 +19,10 @@ Public Class extCmd
         Dim uiapp As UIApplication = commandData.Application
         Dim assemblypathname As String = System.Reflection.Assembly.GetExecutingAssembly.Location
         Dim assemblydirectoryname As String = System.IO.Path.GetDirectoryName(assemblypathname)
-        Dim formapp As New FBManUC
-        ' Set before ShowDialog so the running UIApplication is already available when the dialog
-        ' code runs.
-        formapp.formapp = uiapp
-        ' ShowDialog blocks until the dialog closes, so Succeeded is returned only afterwards,
-        ' whatever happened inside it.
-        formapp.ShowDialog()
+        ' run sets the add-in folder and the version, opens the database and shows the manager; it
+        ' blocks until the dialog closes, so Succeeded is returned only afterwards, whatever happened
+        ' inside it.
+        Call New runFromRevit().run(uiapp, FBLicInfo, False, uiapp.Application.VersionNumber)
         Return Result.Succeeded
     End Function
 End Class

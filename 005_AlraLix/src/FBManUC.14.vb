@@ -542,25 +542,6 @@ Partial Public Class FBManUC
         Return ""
     End Function
 
-    ''' <summary>
-    ''' var must be a column of Settings. The result is "" when the table has no rows.
-    ''' </summary>
-    Function getDefaultGlobalValue(ByVal var As String) As String
-        Dim SQLQry As String = "SELECT " & var & " FROM Settings"
-        Dim SQLCmd As New SQLiteCommand
-        SQLCmd.CommandText = SQLQry
-        SQLCmd.CommandType = CommandType.Text
-        SQLCmd.Connection = sqlConnection1
-
-        Dim drtemp As SQLiteDataReader
-        drtemp = SQLCmd.ExecuteReader
-
-        If drtemp.HasRows Then
-            Return drtemp.GetValue(0).ToString
-        End If
-        Return ""
-    End Function
-
     Private Sub ComboBoxEx1_SelectedIndexChanged(sender As Object, e As EventArgs)
         Dim cb As ComboBoxEx = DirectCast(sender, ComboBoxEx)
 
