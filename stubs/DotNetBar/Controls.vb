@@ -90,6 +90,12 @@ Namespace DevComponents.DotNetBar.Controls
         Public ReadOnly Property Style As New ElementStyle()
         Public ReadOnly Property StyleMouseDown As New ElementStyle()
         Public ReadOnly Property StyleMouseOver As New ElementStyle()
+
+        ''' <summary>Children are placed below the caption, as the panel's client area starts there.</summary>
+        Protected Overrides Sub OnControlAdded(e As ControlEventArgs)
+            MyBase.OnControlAdded(e)
+            e.Control.Top += 14
+        End Sub
     End Class
 
     ''' <summary>A progress bar.</summary>
