@@ -11,7 +11,7 @@ Friend NotInheritable Class Program
         Application.EnableVisualStyles()
         ' Must run before any window is created, or it throws.
         Application.SetCompatibleTextRenderingDefault(False)
-        Application.Run(New frm_SyvoTro())
+        Application.Run(New Form3())
     End Sub
 End Class
 End Namespace
