@@ -18,7 +18,7 @@ Namespace DevComponents.DotNetBar
 
         Public Property Name As String = ""
         Public ReadOnly Property SubItems As SubItemsCollection
-        Public Property Parent As BaseItem
+        Friend Property Parent As BaseItem
         ' The control that shows the item, for a top-level item.
         Friend Property OwnerControl As Control
 

@@ -38,9 +38,6 @@ Namespace DevComponents.DotNetBar
 
         Public Shared Property MetroColorGeneratorParameters As New Metro.ColorTables.MetroColorGeneratorParameters(Color.White, Color.FromArgb(0, 114, 198))
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(container As IContainer)
             container.Add(Me)
         End Sub
