@@ -1,6 +1,6 @@
-' Stand-in for DevComponents DotNetBar (Windows Forms): the members AlraLix uses of the Metro form,
-' LabelX, StyleManager, ElementStyle and the Metro colour parameters (the Metro tile parts live in
-' their own files), and the Metro shell, status bar and app form of AlraLix's dialogs.
+' Stand-in for DevComponents DotNetBar (Windows Forms): the members the library manager uses of the Metro
+' form, LabelX and ElementStyle (their other parts are in Metro.vb and Style.vb), and the Metro shell, status
+' bar and app form of its dialogs.
 Imports System.ComponentModel
 Imports System.Drawing
 Imports System.Windows.Forms
@@ -18,9 +18,7 @@ Namespace DevComponents.DotNetBar
     ''' <summary>How text, background and border of an element are drawn.</summary>
     Partial Public Class ElementStyle
         Inherits Component
-        Public Property [Class] As String = ""
         Public Property Name As String = ""
-        Public Property CornerType As eCornerType = eCornerType.Default
         Public Property CornerDiameter As Integer
         Public Property TextColor As Color = Color.Empty
         Public Property BackColor As Color = Color.Empty
@@ -44,23 +42,8 @@ Namespace DevComponents.DotNetBar
         Public Property TextLineAlignment As eStyleTextAlignment
     End Class
 
-    ''' <summary>A label.</summary>
     Partial Public Class LabelX
-        Inherits Label
-        Public ReadOnly Property BackgroundStyle As New ElementStyle()
         Public Property TextLineAlignment As StringAlignment = StringAlignment.Center
-    End Class
-
-    ''' <summary>Holds the application's colour style; the forms keep their own colours here.</summary>
-    Partial Public Class StyleManager
-        Inherits Component
-        Public Sub New()
-        End Sub
-        Public Sub New(container As IContainer)
-            container?.Add(Me)
-        End Sub
-        Public Property ManagerStyle As eStyle = eStyle.Office2007Blue
-        Public Property MetroColorParameters As Metro.ColorTables.MetroColorGeneratorParameters
     End Class
 
 End Namespace
@@ -69,7 +52,6 @@ Namespace DevComponents.DotNetBar.Metro
 
     ''' <summary>A form in the Metro look: a plain form here.</summary>
     Partial Public Class MetroForm
-        Inherits Form
         ''' <summary>Raised by the help button of the title bar.</summary>
         Public Event HelpButtonClick As EventHandler
 
@@ -153,7 +135,7 @@ Namespace DevComponents.DotNetBar.Metro
         Public Sub New()
             AddHandler Items2.Changed, Sub(s, e) ShowItems()
         End Sub
-        Private ReadOnly Items2 As New SubItemsCollection(Me)
+        Private ReadOnly Items2 As New SubItemsCollection(Nothing, Me)
         Public ReadOnly Property BackgroundStyle As New ElementStyle()
         Public Property ContainerControlProcessDialogKey As Boolean
         Public Property DragDropSupport As Boolean
@@ -170,26 +152,11 @@ Namespace DevComponents.DotNetBar.Metro
             MyBase.Items.Clear()
             For Each i In Items2
                 Dim lbl As New ToolStripStatusLabel(i.Text)
-                i.ContainerControl = Me
                 Dim item = i
                 AddHandler i.TextChanged, Sub(s, e) lbl.Text = item.Text
                 MyBase.Items.Add(lbl)
             Next
         End Sub
-    End Class
-
-End Namespace
-
-Namespace DevComponents.DotNetBar.Metro.ColorTables
-
-    ''' <summary>The two colours a Metro colour table is made from.</summary>
-    Partial Public Class MetroColorGeneratorParameters
-        Public Sub New(canvasColor As Color, baseColor As Color)
-            Me.CanvasColor = canvasColor
-            Me.BaseColor = baseColor
-        End Sub
-        Public Property CanvasColor As Color
-        Public Property BaseColor As Color
     End Class
 
 End Namespace

@@ -1,6 +1,7 @@
-' Stand-in for DevComponents DotNetBar (Windows Forms): the shared enums, the item classes (BaseItem,
-' ButtonItem, LabelItem), the style objects the designers set, and the plain controls and forms
-' (ButtonX, PanelEx, BalloonTip, Office2007Form, RibbonForm), each on the nearest WinForms control.
+' Stand-in for DevComponents DotNetBar for Windows Forms: the items (BaseItem, its collection of sub-items,
+' ItemContainer, ButtonItem, LabelItem) that tile panels, tab strips and bars hold; the shared enums; the
+' style objects the designers set; and the plain controls and forms (ButtonX, PanelEx, BalloonTip,
+' Office2007Form, RibbonForm), each on the nearest WinForms control.
 Imports System.ComponentModel
 Imports System.Drawing
 Imports System.Windows.Forms
@@ -92,24 +93,32 @@ Namespace DevComponents.DotNetBar
         Alert
     End Enum
 
-    ''' <summary>A tool item (button, label, tab) that a bar or strip shows.</summary>
+    ' An item shown by a control (a tile panel, a tab strip, a bar): it has a name and a text, holds sub-items
+    ' and raises Click.
     <DesignTimeVisible(False), ToolboxItem(False)>
     Partial Public Class BaseItem
         Inherits Component
+
         Private _text As String = ""
+        Private _visible As Boolean = True
+
+        Public Sub New()
+            SubItems = New SubItemsCollection(Me, Nothing)
+        End Sub
+
+        Public Event Click As EventHandler
+        Public Event TextChanged As EventHandler
+
         Public Property Name As String = ""
         Public Property Tag As Object
         Public Property GlobalItem As Boolean = True
         Public Property Tooltip As String = ""
         Public Property Image As Image
         Public Property ImageIndex As Integer = -1
-        Public ReadOnly Property SubItems As New SubItemsCollection(Me)
-        ''' <summary>The control or item that shows this item.</summary>
-        Public Property ContainerControl As Object
-        Public Property Parent As BaseItem
-        Public Event Click As EventHandler
-        Public Event TextChanged As EventHandler
-        Private _visible As Boolean = True
+        Public ReadOnly Property SubItems As SubItemsCollection
+        Friend Property Parent As BaseItem
+        ' The control that shows the item, for a top-level item.
+        Friend Property OwnerControl As Control
 
         Public Property Text As String
             Get
@@ -134,26 +143,48 @@ Namespace DevComponents.DotNetBar
             End Set
         End Property
 
-        ''' <summary>Raises Click, as a click on the item does.</summary>
-        Public Sub RaiseClick()
-            RaiseEvent Click(Me, EventArgs.Empty)
+        ' Clicks the item, as a click on it in its control does.
+        Public Sub PerformClick()
+            OnClick(EventArgs.Empty)
         End Sub
 
-        ''' <summary>Redraws the control that shows the item.</summary>
-        Public Sub Refresh()
-            Dim c = TryCast(ContainerControl, Control)
-            If c IsNot Nothing Then c.Invalidate(True)
+        Protected Overridable Sub OnClick(e As EventArgs)
+            RaiseEvent Click(Me, e)
+        End Sub
+
+        ' The control that shows the item or its parent.
+        Friend ReadOnly Property ContainerControl As Control
+            Get
+                If OwnerControl IsNot Nothing Then Return OwnerControl
+                If Parent IsNot Nothing Then Return Parent.ContainerControl
+                Return Nothing
+            End Get
+        End Property
+
+        ' Repaints the item's control; an item may be changed from any thread.
+        Friend Sub Refresh()
+            Dim c = ContainerControl
+            If c Is Nothing OrElse Not c.IsHandleCreated OrElse c.IsDisposed Then Return
+            If c.InvokeRequired Then
+                c.BeginInvoke(New MethodInvoker(AddressOf c.Invalidate))
+            Else
+                c.Invalidate()
+            End If
         End Sub
     End Class
 
-    ''' <summary>The items of a bar, a strip or an item.</summary>
+    ' The sub-items of an item, or the items of a control; Changed is raised after each change.
     Partial Public Class SubItemsCollection
-        Inherits System.Collections.ObjectModel.Collection(Of BaseItem)
-        Private ReadOnly owner As Object
+        Inherits ObjectModel.Collection(Of BaseItem)
+
+        Private ReadOnly _parent As BaseItem
+        Private ReadOnly _control As Control
+
         Public Event Changed As EventHandler
 
-        Public Sub New(owner As Object)
-            Me.owner = owner
+        Friend Sub New(parent As BaseItem, control As Control)
+            _parent = parent
+            _control = control
         End Sub
 
         Public Sub AddRange(items As BaseItem())
@@ -162,9 +193,11 @@ Namespace DevComponents.DotNetBar
             Next
         End Sub
 
-        Protected Overrides Sub InsertItem(index As Integer, item As BaseItem)
-            If TypeOf owner Is BaseItem Then item.Parent = DirectCast(owner, BaseItem)
-            MyBase.InsertItem(index, item)
+        Protected Overrides Sub InsertItem(index As Integer, newItem As BaseItem)
+            newItem.Parent = _parent
+            newItem.OwnerControl = _control
+            MyBase.InsertItem(index, newItem)
+            newItem.Refresh()
             RaiseEvent Changed(Me, EventArgs.Empty)
         End Sub
 
@@ -182,6 +215,18 @@ Namespace DevComponents.DotNetBar
             MyBase.SetItem(index, item)
             RaiseEvent Changed(Me, EventArgs.Empty)
         End Sub
+    End Class
+
+    ' A group of items under a title; with MultiLine its items wrap onto further rows.
+    Partial Public Class ItemContainer
+        Inherits BaseItem
+
+        Public ReadOnly Property BackgroundStyle As New ElementStyle()
+        Public ReadOnly Property TitleStyle As New ElementStyle()
+        Public Property TitleText As String = ""
+        Public Property ItemSpacing As Integer = 1
+        Public Property MultiLine As Boolean
+        Public Property KeyboardNavigationEnabled As Boolean = True
     End Class
 
     Partial Public Class ButtonItem

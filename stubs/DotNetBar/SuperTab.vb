@@ -95,9 +95,9 @@ Namespace DevComponents.DotNetBar
         Private _alignment As eTabStripAlignment = eTabStripAlignment.Top
 
         Public Sub New()
-            Tabs = New SubItemsCollection(Me)
+            Tabs = New SubItemsCollection(Nothing, strip)
             AddHandler Tabs.Changed, AddressOf TabsChanged
-            ControlBox.ContainerControl = strip
+            ControlBox.OwnerControl = strip
             AddHandler ControlBox.SubItems.Changed, Sub(s, e) strip.Invalidate()
             Controls.Add(strip)
         End Sub
@@ -187,7 +187,7 @@ Namespace DevComponents.DotNetBar
         ''' <summary>Selects a tab as a click does: Changing (cancellable), Changed, then the tab's Click.</summary>
         Public Function SelectTab(item As SuperTabItem, byUser As Boolean) As Boolean
             If item Is _selected Then
-                If byUser AndAlso item IsNot Nothing Then item.RaiseClick()
+                If byUser AndAlso item IsNot Nothing Then item.PerformClick()
                 Return True
             End If
             If Not initializing Then
@@ -196,7 +196,7 @@ Namespace DevComponents.DotNetBar
                 If args.Cancel Then Return False
             End If
             SetSelected(item, Not initializing)
-            If byUser AndAlso item IsNot Nothing Then item.RaiseClick()
+            If byUser AndAlso item IsNot Nothing Then item.PerformClick()
             Return True
         End Function
 
@@ -226,9 +226,6 @@ Namespace DevComponents.DotNetBar
         End Sub
 
         Private Sub TabsChanged(sender As Object, e As EventArgs)
-            For Each t In Tabs
-                t.ContainerControl = strip
-            Next
             If initializing Then
                 ShowSelectedPanel()
                 Return
@@ -408,7 +405,7 @@ Namespace DevComponents.DotNetBar
                 If hit.Key Is Nothing Then Return
                 Dim tab = TryCast(hit.Key, SuperTabItem)
                 If tab Is Nothing Then
-                    hit.Key.RaiseClick()
+                    hit.Key.PerformClick()
                     Return
                 End If
                 If owner.CloseButtonOnTabsVisible AndAlso CloseRect(hit.Value).Contains(e.Location) Then
