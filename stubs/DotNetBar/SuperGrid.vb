@@ -431,7 +431,7 @@ Namespace DevComponents.DotNetBar.SuperGrid
             Dim want = PrimaryGrid.Columns.Count + FirstData
             If Columns.Count <> want Then
                 Columns.Clear()
-                Columns.Add(New DataGridViewTextBoxColumn() With {.HeaderText = "", .Width = 24, .ReadOnly = True, .Visible = PrimaryGrid.ShowTreeButtons OrElse HasChildren(PrimaryGrid)})
+                Columns.Add(New DataGridViewTextBoxColumn() With {.HeaderText = "", .Width = 24, .ReadOnly = True, .Visible = PrimaryGrid.ShowTreeButtons OrElse HasChildRows(PrimaryGrid)})
                 If CheckColumn Then Columns.Add(New DataGridViewCheckBoxColumn() With {.HeaderText = "", .Width = 24})
                 For Each c In PrimaryGrid.Columns
                     Dim col As DataGridViewColumn
@@ -453,7 +453,7 @@ Namespace DevComponents.DotNetBar.SuperGrid
             AddRows(PrimaryGrid, 0)
         End Sub
 
-        Private Shared Function HasChildren(c As GridContainer) As Boolean
+        Private Shared Function HasChildRows(c As GridContainer) As Boolean
             Return c.Rows.OfType(Of GridRow).Any(Function(r) r.Rows.Count > 0)
         End Function
 

@@ -332,7 +332,7 @@ Namespace DevComponents.DotNetBar
             End Function
 
             ''' <summary>The places of the visible tabs, then of the control-box items.</summary>
-            Private Function Layout() As List(Of KeyValuePair(Of BaseItem, Rectangle))
+            Private Function TabPlaces() As List(Of KeyValuePair(Of BaseItem, Rectangle))
                 Dim result As New List(Of KeyValuePair(Of BaseItem, Rectangle))
                 Dim pos = 2
                 Using g = CreateGraphics()
@@ -369,7 +369,7 @@ Namespace DevComponents.DotNetBar
 
             Protected Overrides Sub OnPaint(e As PaintEventArgs)
                 MyBase.OnPaint(e)
-                For Each kv In Layout()
+                For Each kv In TabPlaces()
                     Dim r = kv.Value
                     Dim tab = TryCast(kv.Key, SuperTabItem)
                     If tab IsNot Nothing Then
@@ -395,7 +395,7 @@ Namespace DevComponents.DotNetBar
             End Sub
 
             Private Function HitTest(p As Point) As KeyValuePair(Of BaseItem, Rectangle)
-                Return Layout().FirstOrDefault(Function(kv) kv.Value.Contains(p))
+                Return TabPlaces().FirstOrDefault(Function(kv) kv.Value.Contains(p))
             End Function
 
             Protected Overrides Sub OnMouseDown(e As MouseEventArgs)

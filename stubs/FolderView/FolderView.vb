@@ -88,7 +88,18 @@ Namespace LogicNP.FolderViewControl
         Public ReadOnly Property Path As String
         Public Property DisplayName As String
         Public Property UserData As Object
-        Public Property ShowCheckBox As Boolean = True
+        Private _showCheckBox As Boolean = True
+
+        ''' <summary>Whether this node has a check box (shown even when the tree's ShowCheckBoxes is off).</summary>
+        Public Property ShowCheckBox As Boolean
+            Get
+                Return _showCheckBox
+            End Get
+            Set(value As Boolean)
+                _showCheckBox = value
+                If value Then TryCast(TreeView, FolderView)?.ShowNodeCheckBox()
+            End Set
+        End Property
         Public Property OverlayIconIndex As OverlayIcons
         Private ReadOnly IsFolderNode As Boolean
         Private ReadOnly IsCustomNode As Boolean
@@ -188,14 +199,23 @@ Namespace LogicNP.FolderViewControl
         Public Event CompareNodes As EventHandler(Of CompareNodesEventArgs)
         Public Event Initialize As EventHandler(Of InitializeEventArgs)
 
+        Private _showCheckBoxes As Boolean
+
+        ''' <summary>Check boxes on every node; off, only the nodes whose ShowCheckBox is on can be ticked.</summary>
         Public Property ShowCheckBoxes As Boolean
             Get
-                Return CheckBoxes
+                Return _showCheckBoxes
             End Get
             Set(value As Boolean)
-                CheckBoxes = value
+                _showCheckBoxes = value
+                CheckBoxes = value OrElse Nodes.Any(Function(n) n.ShowCheckBox)
             End Set
         End Property
+
+        ''' <summary>A node asks for its check box: the tree shows check boxes (nodes without one refuse the tick).</summary>
+        Friend Sub ShowNodeCheckBox()
+            If Not CheckBoxes Then CheckBoxes = True
+        End Sub
 
         ''' <summary>Every node of the tree, depth first.</summary>
         Public Shadows ReadOnly Property Nodes As List(Of FOVTreeNode)
