@@ -76,14 +76,23 @@ Namespace DevComponents.DotNetBar.Metro
         Inherits MetroForm
     End Class
 
-    ''' <summary>The Metro title strip of an application form: shows its text as a caption bar.</summary>
+    ''' <summary>The Metro title strip of an application form: a tool strip showing the form's caption
+    ''' (else the shell's text), the shell's items (an application button opens its sub-items as a menu,
+    ''' a tab shows its panel) and the help button; the shell's other controls fill the rest.</summary>
     Partial Public Class MetroShell
         Inherits Panel
-        Private ReadOnly caption As New Label With {.Dock = DockStyle.Fill, .TextAlign = ContentAlignment.MiddleLeft}
+        Private ReadOnly strip As New ToolStrip With {.Dock = DockStyle.Top, .GripStyle = ToolStripGripStyle.Hidden, .CanOverflow = False}
+        Private ReadOnly caption As New ToolStripLabel()
+        Private ReadOnly help As New ToolStripButton("?") With {.Alignment = ToolStripItemAlignment.Right, .ToolTipText = "Help"}
         Public Sub New()
-            Controls.Add(caption)
+            Items = New SubItemsCollection(Nothing, Me)
+            AddHandler Items.Changed, Sub(s, e) ShowItems()
+            strip.Items.AddRange(New ToolStripItem() {caption, help})
+            Controls.Add(strip)
             AddHandler caption.Click, Sub(s, e) OnClick(e)
+            AddHandler help.Click, Sub(s, e) PerformHelpButtonClick()
         End Sub
+        Public ReadOnly Property Items As SubItemsCollection
         Public ReadOnly Property BackgroundStyle As New ElementStyle()
         Public Property CaptionVisible As Boolean
         Public Property HelpButtonText As String
@@ -100,9 +109,70 @@ Namespace DevComponents.DotNetBar.Metro
             End Get
             Set(value As String)
                 MyBase.Text = value
-                caption.Text = value
+                ShowCaption()
             End Set
         End Property
+
+        Private Sub ShowCaption()
+            Dim f = FindForm()
+            caption.Text = If(CaptionVisible AndAlso f IsNot Nothing, f.Text, Text)
+        End Sub
+
+        Protected Overrides Sub OnParentChanged(e As EventArgs)
+            MyBase.OnParentChanged(e)
+            Dim f = FindForm()
+            If f IsNot Nothing Then AddHandler f.TextChanged, Sub(s, a) ShowCaption()
+            ShowCaption()
+        End Sub
+
+        Protected Overrides Sub OnCreateControl()
+            MyBase.OnCreateControl()
+            ShowItems()
+        End Sub
+
+        ''' <summary>The strip stays on top of the controls that fill the shell.</summary>
+        Protected Overrides Sub OnControlAdded(e As ControlEventArgs)
+            MyBase.OnControlAdded(e)
+            If e.Control IsNot strip Then strip.SendToBack()
+        End Sub
+
+        Private Sub ShowItems()
+            While strip.Items.Count > 2
+                strip.Items.RemoveAt(1)
+            End While
+            Dim at = 1
+            For Each i In Items
+                Dim item = i
+                Dim shown As ToolStripItem
+                If TypeOf item Is MetroAppButton Then
+                    Dim menu As New ToolStripDropDownButton(item.Text) With {.ShowDropDownArrow = False}
+                    ' The menu is made when it opens: the designer adds the sub-items after the button.
+                    AddHandler menu.DropDownOpening, Sub(s, e)
+                                                         menu.DropDownItems.Clear()
+                                                         For Each si In item.SubItems
+                                                             Dim subItem = si
+                                                             menu.DropDownItems.Add(subItem.Text, Nothing, Sub(s2, e2) subItem.PerformClick())
+                                                         Next
+                                                     End Sub
+                    shown = menu
+                ElseIf TypeOf item Is MetroTabItem Then
+                    Dim tab = DirectCast(item, MetroTabItem)
+                    shown = New ToolStripButton(item.Text) With {.Checked = tab.Checked}
+                    AddHandler shown.Click, Sub(s, e)
+                                                For Each other In Items.OfType(Of MetroTabItem)()
+                                                    other.Checked = other Is tab
+                                                Next
+                                                ShowItems()
+                                            End Sub
+                Else
+                    shown = New ToolStripButton(item.Text)
+                End If
+                AddHandler shown.Click, Sub(s, e) item.PerformClick()
+                AddHandler item.TextChanged, Sub(s, e) shown.Text = item.Text
+                strip.Items.Insert(at, shown)
+                at += 1
+            Next
+        End Sub
 
         ''' <summary>Raises HelpButtonClick, as the help button of the strip does.</summary>
         Public Sub PerformHelpButtonClick()

@@ -162,7 +162,7 @@ Namespace DevComponents.DotNetBar
         End Property
 
         ' Repaints the item's control; an item may be changed from any thread.
-        Friend Sub Refresh()
+        Public Sub Refresh()
             Dim c = ContainerControl
             If c Is Nothing OrElse Not c.IsHandleCreated OrElse c.IsDisposed Then Return
             If c.InvokeRequired Then

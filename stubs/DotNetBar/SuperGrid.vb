@@ -1,9 +1,12 @@
 ' Stand-in for DevComponents DotNetBar SuperGrid (Windows Forms): SuperGridControl on the WinForms
 ' DataGridView. The grid keeps a tree of panels and rows (PrimaryGrid); the view shows the rows of
-' the primary panel, with the rows and sub-panels of an expanded row below it. A click on the
-' expand cell raises BeforeExpand (which may cancel) and opens the row; editing a cell raises
-' CellValueChanged; the Delete key raises RowDeleting (which may cancel) and removes the selected
-' rows; typing into the insert row adds a row.
+' the primary panel, with the rows and sub-panels of an expanded row below it (a sub-panel shows its
+' caption, its own column names and its rows, each cell edited as its column says: a combo editor
+' offers the items of its EditorParams). A click on the expand cell raises BeforeExpand (which may
+' cancel) and opens the row; editing a cell raises CellValueChanged; the Delete key raises
+' RowDeleting (which may cancel) and removes the selected rows; typing into the insert row adds a
+' row. Selected rows stay selected when the view is filled again; the model may change from any
+' thread (the view is filled on the control's own).
 Imports System.ComponentModel
 Imports System.Drawing
 Imports System.Windows.Forms
@@ -82,6 +85,7 @@ Namespace DevComponents.DotNetBar.SuperGrid
         None
         MoveAdjacentElements
         MaintainTotalWidth
+        AutoSize
     End Enum
 
     Public Enum ImageVisibility
@@ -118,10 +122,10 @@ Namespace DevComponents.DotNetBar.SuperGrid
             End Set
         End Property
 
-        ''' <summary>The panel the element is in.</summary>
+        ''' <summary>The panel the element is in (a panel's is itself).</summary>
         Public ReadOnly Property GridPanel As GridPanel
             Get
-                Dim c = ParentContainer
+                Dim c = If(TypeOf Me Is GridPanel, DirectCast(Me, GridContainer), ParentContainer)
                 While c IsNot Nothing AndAlso Not TypeOf c Is GridPanel
                     c = c.ParentContainer
                 End While
@@ -269,6 +273,7 @@ Namespace DevComponents.DotNetBar.SuperGrid
             Me.owner = owner
         End Sub
         Protected Overrides Sub InsertItem(index As Integer, item As GridColumn)
+            item.Panel = owner
             MyBase.InsertItem(index, item)
             owner.Changed()
         End Sub
@@ -363,6 +368,9 @@ Namespace DevComponents.DotNetBar.SuperGrid
 
         Private updating As Integer
         Private filling As Boolean
+        Private raising As Boolean
+        Private columnKinds As String
+        Private refillAfterEvent As Boolean
         Private ReadOnly shown As New List(Of GridElement)
 
         Public Sub New()
@@ -371,6 +379,7 @@ Namespace DevComponents.DotNetBar.SuperGrid
             AllowUserToAddRows = False
             RowHeadersVisible = False
             SelectionMode = DataGridViewSelectionMode.FullRowSelect
+            EditMode = DataGridViewEditMode.EditOnEnter
             BackgroundColor = SystemColors.Window
         End Sub
 
@@ -406,6 +415,15 @@ Namespace DevComponents.DotNetBar.SuperGrid
 
         ''' <summary>Shows the model again after a change.</summary>
         Friend Sub ModelChanged()
+            Dim host As Control = If(IsHandleCreated, Me, TopLevelControl)
+            If host IsNot Nothing AndAlso host.IsHandleCreated AndAlso host.InvokeRequired Then
+                host.Invoke(New MethodInvoker(AddressOf ModelChanged))
+                Return
+            End If
+            If raising Then
+                refillAfterEvent = True
+                Return
+            End If
             If updating > 0 OrElse filling Then Return
             filling = True
             Try
@@ -428,8 +446,12 @@ Namespace DevComponents.DotNetBar.SuperGrid
         End Property
 
         Private Sub Fill()
-            Dim want = PrimaryGrid.Columns.Count + FirstData
-            If Columns.Count <> want Then
+            Dim want = Math.Max(PrimaryGrid.Columns.Count, WidestPanel(PrimaryGrid)) + FirstData
+            Dim kinds = want & String.Concat(PrimaryGrid.Columns.Select(Function(c) "|" & c.Name & ":" & c.EditorType?.FullName & ":" & If(c.EditorParams Is Nothing, 0, c.EditorParams.GetHashCode())))
+            If columnKinds <> kinds Then
+                columnKinds = kinds
+                CurrentCell = Nothing
+                Rows.Clear()
                 Columns.Clear()
                 Columns.Add(New DataGridViewTextBoxColumn() With {.HeaderText = "", .Width = 24, .ReadOnly = True, .Visible = PrimaryGrid.ShowTreeButtons OrElse HasChildRows(PrimaryGrid)})
                 If CheckColumn Then Columns.Add(New DataGridViewCheckBoxColumn() With {.HeaderText = "", .Width = 24})
@@ -437,20 +459,29 @@ Namespace DevComponents.DotNetBar.SuperGrid
                     Dim col As DataGridViewColumn
                     If c.EditorType Is GetType(GridImageEditControl) Then
                         col = New DataGridViewImageColumn() With {.ImageLayout = DataGridViewImageCellLayout.Zoom}
+                    ElseIf ComboItems(c) IsNot Nothing Then
+                        col = New DataGridViewComboBoxColumn() With {.DataSource = ComboItems(c)}
                     Else
                         col = New DataGridViewTextBoxColumn()
                     End If
                     col.HeaderText = If(c.HeaderText, c.Name)
-                    col.ReadOnly = Not c.AllowEdit
                     If c.AutoSizeMode = ColumnAutoSizeMode.Fill Then col.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
                     If c.AutoSizeMode = ColumnAutoSizeMode.AllCells Then col.AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
                     Columns.Add(col)
                 Next
+                For i = PrimaryGrid.Columns.Count To want - FirstData - 1
+                    Columns.Add(New DataGridViewTextBoxColumn() With {.HeaderText = ""})
+                Next
             End If
             AllowUserToAddRows = PrimaryGrid.ShowInsertRow AndAlso PrimaryGrid.AllowRowInsert
+            Dim selected = GetSelectedRows()
             Rows.Clear()
             shown.Clear()
             AddRows(PrimaryGrid, 0)
+            ClearSelection()
+            For i = 0 To shown.Count - 1
+                If selected.Contains(shown(i)) Then Rows(i).Selected = True
+            Next
         End Sub
 
         Private Shared Function HasChildRows(c As GridContainer) As Boolean
@@ -467,15 +498,32 @@ Namespace DevComponents.DotNetBar.SuperGrid
                 If TypeOf el Is GridPanel Then
                     Dim p = DirectCast(el, GridPanel)
                     view.Cells(0).Value = indent & "▸"
-                    If Columns.Count > FirstData Then view.Cells(FirstData).Value = If(p.Caption Is Nothing, "", p.Caption.Text) & ": " &
-                        String.Join(", ", p.Columns.Select(Function(c) If(c.HeaderText, c.Name)))
+                    ' The caption, then the panel's own column names on a row of their own: text cells.
+                    Dim header = Rows(Rows.Add())
+                    shown.Add(p)
+                    For c = FirstData To Columns.Count - 1
+                        view.Cells(c) = New DataGridViewTextBoxCell()
+                        header.Cells(c) = New DataGridViewTextBoxCell()
+                    Next
+                    If Columns.Count > FirstData Then view.Cells(FirstData).Value = If(p.Caption Is Nothing, "", p.Caption.Text)
                     view.ReadOnly = True
                     view.DefaultCellStyle.BackColor = SystemColors.Control
+                    For c = 0 To p.Columns.Count - 1
+                        header.Cells(c + FirstData).Value = If(p.Columns(c).HeaderText, p.Columns(c).Name)
+                    Next
+                    header.ReadOnly = True
+                    header.DefaultCellStyle.BackColor = SystemColors.ControlLight
                     AddRows(p, depth + 1)
                 ElseIf TypeOf el Is GridRow Then
                     Dim r = DirectCast(el, GridRow)
                     view.Cells(0).Value = indent & If(r.Rows.Count > 0, If(r.Expanded, "−", "+"), "")
                     If CheckColumn Then view.Cells(1).Value = r.Checked
+                    ' Each cell is edited as its panel's column says (a sub-panel's cells are made so).
+                    Dim panel = If(r.GridPanel, PrimaryGrid)
+                    For c = FirstData To Columns.Count - 1
+                        If panel IsNot PrimaryGrid Then view.Cells(c) = If(c - FirstData < panel.Columns.Count, NewCell(panel.Columns(c - FirstData)), New DataGridViewTextBoxCell())
+                        view.Cells(c).ReadOnly = c - FirstData >= panel.Columns.Count OrElse Not panel.Columns(c - FirstData).AllowEdit
+                    Next
                     For c = 0 To Math.Min(r.Cells.Count, Columns.Count - FirstData) - 1
                         Dim v = r.Cells(c).Value
                         Dim target = view.Cells(c + FirstData)
@@ -510,7 +558,7 @@ Namespace DevComponents.DotNetBar.SuperGrid
 
         Protected Overrides Sub OnCurrentCellDirtyStateChanged(e As EventArgs)
             MyBase.OnCurrentCellDirtyStateChanged(e)
-            If IsCurrentCellDirty AndAlso TypeOf CurrentCell Is DataGridViewCheckBoxCell Then CommitEdit(DataGridViewDataErrorContexts.Commit)
+            If IsCurrentCellDirty AndAlso (TypeOf CurrentCell Is DataGridViewCheckBoxCell OrElse TypeOf CurrentCell Is DataGridViewComboBoxCell) Then CommitEdit(DataGridViewDataErrorContexts.Commit)
         End Sub
 
         Protected Overrides Sub OnCellValueChanged(e As DataGridViewCellEventArgs)
@@ -542,7 +590,17 @@ Namespace DevComponents.DotNetBar.SuperGrid
             filling = True
             r.Cells(c).Value = view.Cells(e.ColumnIndex).Value
             filling = False
-            RaiseEvent CellValueChanged(Me, New GridCellValueChangedEventArgs(r.GridPanel, r.Cells(c), old, r.Cells(c).Value))
+            ' The handler may change the model; the view is filled again once the edit is done.
+            raising = True
+            Try
+                RaiseEvent CellValueChanged(Me, New GridCellValueChangedEventArgs(r.GridPanel, r.Cells(c), old, r.Cells(c).Value))
+            Finally
+                raising = False
+            End Try
+            If refillAfterEvent Then
+                refillAfterEvent = False
+                BeginInvoke(New MethodInvoker(AddressOf ModelChanged))
+            End If
         End Sub
 
         Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
