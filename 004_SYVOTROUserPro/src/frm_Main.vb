@@ -570,10 +570,10 @@ Public Class frm_Main
     Private Function getEnvironmentName() As List(Of String)
         Dim dom = Environment.UserDomainName.ToString
         ' For example, a domain written as A'B becomes A\'B inside the query.
-        Dim query As New SelectQuery("Win32_UserAccount", "Domain='" & dom.Replace("\", "\\").Replace("'", "\'") & "'")
         Dim lst As New List(Of String)
 
         Try
+            Dim query As New SelectQuery("Win32_UserAccount", "Domain='" & dom.Replace("\", "\\").Replace("'", "\'") & "'")
             Dim searcher As New ManagementObjectSearcher(query)
             For Each user As ManagementBaseObject In searcher.Get
                 If Not doesUserExistInDB(user("Name"), "") Then
