@@ -334,9 +334,9 @@ Partial Public Class FBManUC
     ''' </summary>
     Private Function getEnvironmentName() As List(Of String)
         Dim recipientList As String = System.Environment.UserDomainName.ToString
-        Dim query As New SelectQuery("Win32_UserAccount", "Domain='" & recipientList & "'")
         Dim sList As New List(Of String)
         Try
+            Dim query As New SelectQuery("Win32_UserAccount", "Domain='" & recipientList & "'")
 
 
             Dim search As New ManagementObjectSearcher(query)

@@ -1,0 +1,190 @@
+Imports System.Data.SQLite
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+
+' The manager's User Manager, Search Manager and About/Settings jobs, each on its own template
+' database made from db/FBDB.sql in a temporary folder, driven through the forms as the manager
+' opens them.
+<Collection("Manager")>
+Public Class SettingsJobsTests
+    Implements IDisposable
+
+    Private ReadOnly tmp As String = Path.Combine(Path.GetTempPath(), "alralix-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly oldDir As String = Environment.CurrentDirectory
+    Private ReadOnly dbDir As String = Path.Combine(tmp, "config", "TORBEFEN R2", "2017")
+    Private ReadOnly timers As New List(Of Timer)
+
+    Public Sub New()
+        Directory.CreateDirectory(Path.Combine(dbDir, "cache"))
+        Directory.CreateDirectory(Path.Combine(dbDir, "xml"))
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(tmp, "config"))
+        Environment.CurrentDirectory = tmp
+        Directory.CreateDirectory("C:\ProgramData\PriraVia\Family Browser R2")
+        Sql(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FBDB.sql")))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        timers.ForEach(Sub(t) t.Dispose())
+        Environment.CurrentDirectory = oldDir
+        Try
+            Directory.Delete(tmp, True)
+        Catch
+        End Try
+    End Sub
+
+    Private Shared ReadOnly Me_ As String = Environment.UserName
+
+    Private Function Sql(text As String, ParamArray values As Object()) As Object
+        Using c As New SQLiteConnection("Data Source=" & Path.Combine(dbDir, "FBDB2017.db"))
+            c.Open()
+            Using cmd As New SQLiteCommand(text, c)
+                For i = 0 To values.Length - 1
+                    cmd.Parameters.AddWithValue("@" & i, values(i))
+                Next
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>Once a form of type T shows, runs act on it (once).</summary>
+    Private Sub WhenShown(Of T As Form)(act As Action(Of T))
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                   If f Is Nothing Then Return
+                                   timer.Stop()
+                                   act(f)
+                               End Sub
+        timers.Add(timer)
+        timer.Start()
+    End Sub
+
+    ''' <summary>Answers the next message box (a form showing the text) with the button named.</summary>
+    Private Sub Answer(text As String, button As String, Optional seen As List(Of String) = Nothing)
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   For Each f In Application.OpenForms.Cast(Of Form)().ToList()
+                                       If Not f.Visible OrElse Not All(f).Any(Function(c) c.Text.Contains(text)) Then Continue For
+                                       Dim b = All(f).OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = button)
+                                       If b Is Nothing Then Continue For
+                                       timer.Stop()
+                                       seen?.Add(text)
+                                       b.PerformClick()
+                                       Return
+                                   Next
+                               End Sub
+        timers.Add(timer)
+        timer.Start()
+    End Sub
+
+    Private Shared Function All(c As Control) As IEnumerable(Of Control)
+        Return {c}.Concat(c.Controls.Cast(Of Control)().SelectMany(Function(x) All(x)))
+    End Function
+
+    Private Shared Function Find(Of T As Control)(f As Control, name As String) As T
+        Return DirectCast(f.Controls.Find(name, True).Single(), T)
+    End Function
+
+    ''' <summary>Lets the window run until cond holds.</summary>
+    Private Shared Sub WaitFor(cond As Func(Of Boolean), Optional seconds As Integer = 20)
+        Dim until = DateTime.Now.AddSeconds(seconds)
+        While Not cond() AndAlso DateTime.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Assert.True(cond(), "timed out")
+    End Sub
+
+    Private Shared Function Licence(Optional role As String = "Admin", Optional floating As String = "False") As List(Of String)
+        Return New List(Of String) From {"Trial", "12", "False", "2.0.1", "2.0.3", "", "", role, floating, "CPU0-user", "False"}
+    End Function
+
+    ''' <summary>Opens the manager as Revit does and runs job on it; job's errors fail the test.</summary>
+    Private Sub OnManager(job As Action(Of AlraLix.FBManUC), Optional lic As List(Of String) = Nothing)
+        Dim failure As Exception = Nothing
+        WhenShown(Of AlraLix.FBManUC)(Sub(f)
+                                          Try
+                                              job(f)
+                                          Catch ex As Exception
+                                              failure = ex
+                                          Finally
+                                              f.Close()
+                                          End Try
+                                      End Sub)
+        Call New AlraLix.runFromRevit().run(RevitHost.Host.UiApp, If(lic, Licence()), False, "2017")
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    Private Shared Sub SelectTab(f As Form, text As String)
+        Dim tabs = Find(Of DevComponents.DotNetBar.SuperTabControl)(f, "SuperTabControl1")
+        tabs.SelectedTab = tabs.Tabs.OfType(Of DevComponents.DotNetBar.SuperTabItem)().First(Function(t) t.Text = text)
+    End Sub
+
+    ''' <summary>Edits a cell of the grid as a user does: into edit mode, a new value, out again.</summary>
+    Private Shared Sub EditCell(grid As DataGridView, row As Integer, col As Integer, value As Object)
+        grid.CurrentCell = grid.Rows(row).Cells(col)
+        grid.BeginEdit(False)
+        If TypeOf grid.EditingControl Is ComboBox Then
+            DirectCast(grid.EditingControl, ComboBox).SelectedItem = value
+        Else
+            DirectCast(grid.CurrentCell, IDataGridViewEditingCell).EditingCellFormattedValue = value
+        End If
+        grid.NotifyCurrentCellDirty(True)
+        grid.EndEdit()
+    End Sub
+
+    Private Shared Sub HeaderClick(grid As DataGridView, col As Integer)
+        Dim raise = GetType(DataGridView).GetMethod("OnColumnHeaderMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance)
+        raise.Invoke(grid, {New DataGridViewCellMouseEventArgs(col, -1, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))})
+    End Sub
+
+    Private Function Count(table As String, where As String, ParamArray values As Object()) As Long
+        Return CLng(Sql("SELECT COUNT(*) FROM " & table & " WHERE " & where, values))
+    End Function
+
+    <Fact>
+    Public Sub UserManagerEditsTypesMembershipsAndUsers()
+        Sql("INSERT INTO UserGroups (UserGroupID, UserGroupName, UserGroupOrder) VALUES ('g1', 'Metric', '0'), ('g2', 'Imperial', '1')")
+        Sql("INSERT INTO Users (UserID, UserName, UserType) VALUES ('u1', 'alice', 'User'), ('u2', 'bob', 'User')")
+        Sql("INSERT INTO UserGroupItems (UserGroupItemsID, UserID, UserGroupID) VALUES ('i1', 'u1', 'g1'), ('i2', 'u2', 'g1')")
+        Sql("INSERT INTO Favourites (FamilyID, UserName) VALUES ('f', 'bob')")
+        Sql("INSERT INTO userSettings (userID, tabOrentation) VALUES ('u2', 'Left')")
+        Dim shown As New List(Of String)
+        OnManager(Sub(f)
+                      SelectTab(f, "User Manager")
+                      Dim grid = Find(Of DataGridView)(f, "DataGridView1")
+                      shown.AddRange(grid.Columns.Cast(Of DataGridViewColumn).Select(Function(c) CStr(c.HeaderCell.Value)))
+                      shown.AddRange(grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.HeaderCell.Value) & ":" & String.Join(",", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value))))
+                      Dim alice = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) r.HeaderCell.Value = "alice").Index
+                      EditCell(grid, alice, 0, "Admin")
+                      EditCell(grid, alice, 1, False)
+                      HeaderClick(grid, 2)
+                      SelectTab(f, "Content Manager")
+                      SelectTab(f, "User Manager")
+                      grid.Rows.Cast(Of DataGridViewRow).First(Function(r) r.HeaderCell.Value = "bob").Selected = True
+                      Find(Of Button)(f, "Btn_RemoveSel").PerformClick()
+                      WhenShown(Of AlraLix.frm_EnvironUsers)(Sub(d)
+                                                                 Dim g = Find(Of DevComponents.DotNetBar.SuperGrid.SuperGridControl)(d, "SuperGridControl1")
+                                                                 shown.Add("accounts:" & g.PrimaryGrid.Rows.Count)
+                                                                 ' The environment lists one account (WMI lists none under Mono).
+                                                                 g.PrimaryGrid.Rows.Add(New DevComponents.DotNetBar.SuperGrid.GridRow("carol") With {.Tag = "carol", .Checked = True})
+                                                                 Find(Of Button)(d, "ButtonX2").PerformClick()
+                                                                 d.Close()
+                                                             End Sub)
+                      Find(Of Button)(f, "Btn_AddSel").PerformClick()
+                      shown.AddRange(grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) "after:" & CStr(r.HeaderCell.Value)))
+                  End Sub)
+        Assert.Equal({"User Type", "Metric", "Imperial", "alice:User,True,", "bob:User,True,", Me_ & ":Admin,True,True"}, shown.Take(6))
+        Assert.Equal("Admin", Sql("SELECT UserType FROM Users WHERE UserID = 'u1'"))
+        Assert.Equal(0L, Count("UserGroupItems", "UserID = 'u1' AND UserGroupID = 'g1'"))
+        ' The header click ticked Imperial for everyone (row 0 was unticked).
+        Assert.Equal(2L, Count("UserGroupItems", "UserGroupID = 'g2' AND UserID IN ('u1', (SELECT UserID FROM Users WHERE UserName = @0))", Me_))
+        Assert.Equal(0L, Count("Users", "UserID = 'u2'") + Count("UserGroupItems", "UserID = 'u2'") + Count("Favourites", "UserName = 'bob'") + Count("userSettings", "userID = 'u2'"))
+        Assert.Contains("accounts:0", shown)
+        Assert.Equal("Admin", Sql("SELECT UserType FROM Users WHERE UserName = 'carol'"))
+        Assert.Equal(2L, Count("UserGroupItems", "UserID = (SELECT UserID FROM Users WHERE UserName = 'carol')"))
+        Assert.Contains("after:carol", shown)
+    End Sub
+End Class
