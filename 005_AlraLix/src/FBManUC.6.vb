@@ -426,7 +426,9 @@ Partial Public Class FBManUC
 
                 Using sqlComd As New SQLiteCommand
                     With sqlComd
-                        .Connection = sqlConnection1
+                        ' The manager's own connection: the callers' readers hold the database
+                        ' open on it, so a second connection finds it locked.
+                        .Connection = Mod_Shared.sqlConnection1
                         .CommandType = CommandType.Text
                         .CommandText = "Update Family SET Status = 'OutSync' WHERE FamilyID = @FamGUID"
                         .Parameters.AddWithValue("@FamGUID", FamGUID)

@@ -187,4 +187,43 @@ Public Class SettingsJobsTests
         Assert.Equal(2L, Count("UserGroupItems", "UserID = (SELECT UserID FROM Users WHERE UserName = 'carol')"))
         Assert.Contains("after:carol", shown)
     End Sub
+    ''' <summary>A family file on disk and its Family row (with a thumbnail) in the given state.</summary>
+    Private Function Family(name As String, status As Object, famDate As Object) As String
+        Dim file = Path.Combine(tmp, "lib", name & ".rfa")
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
+        IO.File.WriteAllText(file, name)
+        Dim jpeg As New MemoryStream()
+        Using bmp As New Drawing.Bitmap(40, 40)
+            bmp.Save(jpeg, Drawing.Imaging.ImageFormat.Jpeg)
+        End Using
+        Dim d = If(famDate, New FileInfo(file).LastWriteTime.ToString())
+        Sql("INSERT INTO Family (FamilyID, FamilyName, FamilyPath, Status, FamilyDate, Image) VALUES (@0, @0, @1, @2, @3, @4)", name, file, status, d, jpeg.ToArray())
+        Return file
+    End Function
+
+    <Fact>
+    Public Sub SearchManagerListsFamiliesByStateAndReindexesTheTicked()
+        Family("Door", "Indexed", Nothing)
+        Family("Window", "Indexed", "01/01/2001 00:00:00")
+        Family("Chair", Nothing, "")
+        Dim shown As New List(Of String)
+        OnManager(Sub(f)
+                      Dim lists = Find(Of DevComponents.DotNetBar.SuperTabControl)(f, "SuperTabControl2")
+                      Dim caption = Function() lists.SelectedTab.Text
+                      SelectTab(f, "Search Manager")
+                      For Each i In {0, 1, 2}
+                          If i > 0 Then lists.SelectedTabIndex = i
+                          WaitFor(Function() caption().EndsWith(")"))
+                          Dim tree = lists.SelectedPanel.Controls.OfType(Of DevComponents.AdvTree.AdvTree)().Single()
+                          shown.Add(caption() & ": " & String.Join(",", tree.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) Path.GetFileName(n.Text))))
+                          ' Check all on the Un Synchronized and Not Indexed lists.
+                          If i > 0 Then Find(Of Button)(f, If(i = 1, "Button4", "Button7")).PerformClick()
+                      Next
+                      shown.Add(Find(Of Button)(f, "Button3").Text)
+                      Find(Of Button)(f, "Button3").PerformClick()
+                      WaitFor(Function() Count("Family", "Status = 'Indexed'") = 3)
+                  End Sub)
+        Assert.Equal({"Synchronized Families (1): Door.rfa", "Un Synchronized Families (1): Window.rfa", "Families Not Indexed (1): Chair.rfa", "Index Selected Families (2)"}, shown)
+        Assert.Equal(New FileInfo(Path.Combine(tmp, "lib", "Window.rfa")).LastWriteTime.ToString(), Sql("SELECT TRIM(FamilyDate) FROM Family WHERE FamilyID = 'Window'"))
+    End Sub
 End Class
