@@ -61,16 +61,16 @@ Public Class SettingsJobsTests
         timer.Start()
     End Sub
 
-    ''' <summary>Answers the next message box (a form showing the text) with the button named.</summary>
-    Private Sub Answer(text As String, button As String, Optional seen As List(Of String) = Nothing)
+    ''' <summary>Answers the next message box with this caption with the button named.</summary>
+    Private Sub Answer(caption As String, button As String, Optional seen As List(Of String) = Nothing)
         Dim timer As New Timer With {.Interval = 200}
         AddHandler timer.Tick, Sub()
                                    For Each f In Application.OpenForms.Cast(Of Form)().ToList()
-                                       If Not f.Visible OrElse Not All(f).Any(Function(c) c.Text.Contains(text)) Then Continue For
+                                       If Not f.Visible OrElse f.Text <> caption Then Continue For
                                        Dim b = All(f).OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = button)
                                        If b Is Nothing Then Continue For
                                        timer.Stop()
-                                       seen?.Add(text)
+                                       seen?.Add(caption)
                                        b.PerformClick()
                                        Return
                                    Next
@@ -225,5 +225,51 @@ Public Class SettingsJobsTests
                   End Sub)
         Assert.Equal({"Synchronized Families (1): Door.rfa", "Un Synchronized Families (1): Window.rfa", "Families Not Indexed (1): Chair.rfa", "Index Selected Families (2)"}, shown)
         Assert.Equal(New FileInfo(Path.Combine(tmp, "lib", "Window.rfa")).LastWriteTime.ToString(), Sql("SELECT TRIM(FamilyDate) FROM Family WHERE FamilyID = 'Window'"))
+    End Sub
+    Private Sub WriteLocalSettings(byPassDBCopy As String)
+        IO.File.WriteAllText(Path.Combine(dbDir, "cache", "settings.xml"), "<settings><byPassDBCopy>" & byPassDBCopy & "</byPassDBCopy><byPassFileCheck>False</byPassFileCheck><showAnalyticsButton>False</showAnalyticsButton></settings>")
+    End Sub
+
+    Private Function LocalSetting(name As String) As String
+        Return XElement.Load(Path.Combine(dbDir, "cache", "settings.xml")).Element(name).Value
+    End Function
+
+    <Fact>
+    Public Sub AboutSettingsTabChangesGlobalLocalAndPersonalSettings()
+        Sql("INSERT INTO Users (UserID, UserName, UserType) VALUES ('me', @0, 'Admin')", Me_)
+        Sql("INSERT INTO userSettings (userID, tabOrentation, iconSize, ShowFavTab) VALUES ('me', 'Left', '40', 'False')")
+        WriteLocalSettings("False")
+        Answer("Database Modified?", "No")
+        Dim shown As New List(Of String)
+        OnManager(Sub(f)
+                      WhenShown(Of AlraLix.Frm_About)(Sub(a)
+                                                          shown.AddRange({"LicInfo_LType", "LicInfo_DaysLeft", "TextBox_IconSize", "TextBoxX1"}.Select(Function(n) Find(Of Control)(a, n).Text))
+                                                          For Each sw In {"FamiliesCount", "ShowRevitVerIcon", "ShowLiveIcon", "ShowRefreshIcon", "ShowStartTab", "ReadLocalImage", "BypassDBCopy", "ShowAnalyticsButton", "FavouritesTab", "TabHanded"}
+                                                              Dim b = Find(Of DevComponents.DotNetBar.Controls.SwitchButton)(a, "SwitchButton_" & sw)
+                                                              b.Value = Not b.Value
+                                                          Next
+                                                          Find(Of ComboBox)(a, "ComboBoxEx1").SelectedIndex = 1
+                                                          Find(Of TextBox)(a, "TextBoxX1").Text = "250"
+                                                          Find(Of TextBox)(a, "TextBox_IconSize").Text = "64"
+                                                          Find(Of Button)(a, "ButtonX2").PerformClick()
+                                                      End Sub)
+                      SelectTab(f, "About/Settings")
+                      shown.Add(Find(Of DevComponents.DotNetBar.SuperTabControl)(f, "SuperTabControl1").SelectedTab.Text)
+                  End Sub)
+        Assert.Equal({"Trial", "12", "40", "100", "Content Manager"}, shown)
+        Assert.Equal("False|False|False|False|True|True|User|250", Sql("SELECT ShowFamCount || '|' || ShowRevitVerIcon || '|' || ShowLiveIcon || '|' || ShowRefreshIcon || '|' || Col4 || '|' || Col9 || '|' || DefaultNewUserType || '|' || LimitSearchResults FROM Settings"))
+        Assert.Equal({"True", "False", "True"}, {LocalSetting("byPassDBCopy"), LocalSetting("byPassFileCheck"), LocalSetting("showAnalyticsButton")})
+        Assert.Equal("True|Right|64", Sql("SELECT ShowFavTab || '|' || tabOrentation || '|' || iconSize FROM userSettings WHERE userID = 'me'"))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheManagerDatestampsTheDatabaseWhenAnsweredYes()
+        WriteLocalSettings("True")
+        Dim asked As New List(Of String)
+        Answer("Database Modified?", "Yes", asked)
+        OnManager(Sub(f)
+                  End Sub)
+        Assert.Equal({"Database Modified?"}, asked)
+        Assert.Equal(DateTime.Now.ToShortDateString & " ", Left(Sql("SELECT Col7 FROM Settings"), DateTime.Now.ToShortDateString.Length + 1))
     End Sub
 End Class
