@@ -517,11 +517,16 @@ Namespace DevComponents.DotNetBar.SuperGrid
             MyBase.OnCellValueChanged(e)
             If filling OrElse e.RowIndex < 0 Then Return
             Dim view = Rows(e.RowIndex)
+            Dim v = view.Cells(e.ColumnIndex).Value
             Dim r As GridRow
             If e.RowIndex < shown.Count Then
                 r = TryCast(shown(e.RowIndex), GridRow)
             Else
-                ' A value typed into the insert row makes a new row of the primary panel.
+                ' A value typed into the insert row makes a new row of the primary panel. Mono's
+                ' grid commits that row without the value, which validation kept.
+                If IsNothing(v) OrElse CStr(v) = "" Then v = typedNew
+                typedNew = Nothing
+                If IsNothing(v) OrElse CStr(v) = "" Then Return
                 r = New GridRow(New Object(PrimaryGrid.Columns.Count - 1) {})
                 filling = True
                 PrimaryGrid.Rows.Add(r)
@@ -540,9 +545,16 @@ Namespace DevComponents.DotNetBar.SuperGrid
             End While
             Dim old = r.Cells(c).Value
             filling = True
-            r.Cells(c).Value = view.Cells(e.ColumnIndex).Value
+            r.Cells(c).Value = v
             filling = False
             RaiseEvent CellValueChanged(Me, New GridCellValueChangedEventArgs(r.GridPanel, r.Cells(c), old, r.Cells(c).Value))
+        End Sub
+
+        Private typedNew As Object
+
+        Protected Overrides Sub OnCellValidating(e As DataGridViewCellValidatingEventArgs)
+            MyBase.OnCellValidating(e)
+            If e.RowIndex >= shown.Count Then typedNew = e.FormattedValue
         End Sub
 
         Protected Overrides Sub OnKeyDown(e As KeyEventArgs)

@@ -66,11 +66,15 @@ Public Class SettingsJobsTests
         Dim timer As New Timer With {.Interval = 200}
         AddHandler timer.Tick, Sub()
                                    For Each f In Application.OpenForms.Cast(Of Form)().ToList()
-                                       If Not f.Visible OrElse f.Text <> caption Then Continue For
+                                       If Not f.Visible OrElse Not (f.Text = caption OrElse (caption Is Nothing AndAlso f.GetType().Name = "MessageBoxForm")) Then Continue For
                                        Dim b = All(f).OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = button)
                                        If b Is Nothing Then Continue For
                                        timer.Stop()
-                                       seen?.Add(caption)
+                                       ' In a folder picker, the folder it opens on is chosen.
+                                       For Each t In All(f).OfType(Of TreeView)()
+                                           t.SelectedNode = t.Nodes(0)
+                                       Next
+                                       seen?.Add(If(caption, "message"))
                                        b.PerformClick()
                                        Return
                                    Next
@@ -128,10 +132,12 @@ Public Class SettingsJobsTests
         grid.BeginEdit(False)
         If TypeOf grid.EditingControl Is ComboBox Then
             DirectCast(grid.EditingControl, ComboBox).SelectedItem = value
+        ElseIf grid.EditingControl IsNot Nothing Then
+            grid.EditingControl.Text = value
         Else
             DirectCast(grid.CurrentCell, IDataGridViewEditingCell).EditingCellFormattedValue = value
+            grid.NotifyCurrentCellDirty(True)
         End If
-        grid.NotifyCurrentCellDirty(True)
         grid.EndEdit()
     End Sub
 
@@ -271,5 +277,91 @@ Public Class SettingsJobsTests
                   End Sub)
         Assert.Equal({"Database Modified?"}, asked)
         Assert.Equal(DateTime.Now.ToShortDateString & " ", Left(Sql("SELECT Col7 FROM Settings"), DateTime.Now.ToShortDateString.Length + 1))
+    End Sub
+    ''' <summary>Opens Frm_About as run(..., showAbout True, ...) does and runs job on it.</summary>
+    Private Sub OnAbout(job As Action(Of AlraLix.Frm_About), Optional lic As List(Of String) = Nothing)
+        Dim failure As Exception = Nothing
+        WhenShown(Of AlraLix.Frm_About)(Sub(f)
+                                            Try
+                                                job(f)
+                                            Catch ex As Exception
+                                                failure = ex
+                                            Finally
+                                                f.Close()
+                                            End Try
+                                        End Sub)
+        Call New AlraLix.runFromRevit().run(RevitHost.Host.UiApp, If(lic, Licence()), True, "2017")
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    <Fact>
+    Public Sub AboutButtonsOpenTheLicenceAndLibraryDialogs()
+        Dim net = Path.Combine(tmp, "net")
+        Directory.CreateDirectory(net)
+        IO.File.WriteAllText(Path.Combine(net, "qlmFloating.xml"), "<licenses><seat user=""ann""/></licenses>")
+        ' The folder picker opens on the desktop folder, which is the licence share here.
+        IO.File.WriteAllText(Path.Combine(tmp, "config", "user-dirs.dirs"), "XDG_DESKTOP_DIR=""" & net & """" & vbLf)
+        Sql("INSERT INTO SearchData (UserName, SearchString, Date) VALUES (@0, 'door', '2026-12-01'), ('ann', 'chair', '2026-12-02')", Me_)
+        Family("Door", "Indexed", Nothing)
+        Sql("INSERT INTO AltPaths (AltPathID, AltPathStr) VALUES ('a1', '/mnt/old')")
+        Dim shown As New List(Of String)
+        OnAbout(Sub(a)
+                    WhenShown(Of AlraLix.frm_LicenseForm)(Sub(l)
+                                                             For Each b In {"btn_SingleLic", "Btn_NetworkLic"}
+                                                                 Try
+                                                                     Find(Of Button)(l, b).PerformClick()
+                                                                 Catch ex As Exception
+                                                                     shown.Add(b & ":" & ex.GetType().Name)
+                                                                 End Try
+                                                             Next
+                                                             Answer("Browse For Folder", "OK", shown)
+                                                             Answer(Nothing, "OK", shown)
+                                                             Find(Of Button)(l, "Button1").PerformClick()
+                                                             l.Close()
+                                                         End Sub)
+                    Find(Of Button)(a, "Btn_Activate").PerformClick()
+                    WhenShown(Of AlraLix.frm_userSearches)(Sub(u)
+                                                              shown.AddRange(Find(Of DataGridView)(u, "grid").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)))
+                                                              u.Close()
+                                                          End Sub)
+                    Find(Of Button)(a, "ButtonX1").PerformClick()
+                    WhenShown(Of AlraLix.frm_LicViewerLte)(Sub(v)
+                                                              shown.Add(Find(Of TreeView)(v, "tree").Nodes(0).Nodes(0).Nodes(0).Text)
+                                                              v.Close()
+                                                          End Sub)
+                    Find(Of Button)(a, "ButtonX3").PerformClick()
+                    WhenShown(Of AlraLix.frm_altPaths2)(Sub(p)
+                                                           Dim g = Find(Of DevComponents.DotNetBar.SuperGrid.SuperGridControl)(p, "SuperGridControl1")
+                                                           shown.AddRange(g.PrimaryGrid.Rows.Cast(Of DevComponents.DotNetBar.SuperGrid.GridRow).Select(Function(r) CStr(r.Cells(0).Value)))
+                                                           EditCell(g, 1, 1, "/mnt/new")
+                                                           EditCell(g, 2, 1, "/mnt/added")
+                                                           g.ClearSelection()
+                                                           g.Rows(1).Selected = True
+                                                           g.DeleteSelectedRows()
+                                                           g.ClearSelection()
+                                                           g.Rows(0).Selected = True
+                                                           Answer("Error", "OK", shown)
+                                                           g.DeleteSelectedRows()
+                                                           shown.Add(g.PrimaryGrid.Rows.Count & " rows")
+                                                           p.Close()
+                                                       End Sub)
+                    Find(Of Button)(a, "ButtonX4").PerformClick()
+                    WhenShown(Of AlraLix.frm_FLReleaseOptions)(Sub(o)
+                                                                  Dim inactive = Find(Of NumericUpDown)(o, "IntegerInput1")
+                                                                  Dim threshold = Find(Of NumericUpDown)(o, "IntegerInput2")
+                                                                  shown.Add(inactive.Value & "/" & threshold.Value)
+                                                                  inactive.Value = 45
+                                                                  threshold.Value = 85
+                                                                  Find(Of Button)(o, "ButtonX1").PerformClick()
+                                                              End Sub)
+                    Find(Of Button)(a, "ButtonX5").PerformClick()
+                    shown.Add(a.Visible.ToString())
+                    Find(Of Button)(a, "ButtonX2").PerformClick()
+                    shown.Add(a.Visible.ToString())
+                End Sub, Licence(floating:="True"))
+        Assert.Equal({"btn_SingleLic:NotImplementedException", "Btn_NetworkLic:NotImplementedException", "Browse For Folder", "message", "door", "user = ann", Path.Combine(tmp, "lib"), "/mnt/old", "Error", "2 rows", "30/80", "True", "False"}, shown)
+        Assert.Equal("|" & Path.Combine(net, "qlmFloating.xml").Replace("/", "\"), Sql("SELECT TRIM(ActivationKey) || '|' || REPLACE(TRIM(FloatingXMLLocation), '/', '\') FROM Settings"))
+        Assert.Equal({"/mnt/added"}, {CStr(Sql("SELECT group_concat(TRIM(AltPathStr)) FROM AltPaths"))})
+        Assert.Equal("45|85", Sql("SELECT Col5 || '|' || Col6 FROM Settings"))
     End Sub
 End Class
