@@ -260,7 +260,7 @@ Module SharedCode
 
         End If
     End Sub
-    Public Sub Logger(ByVal str As String, ByVal newline As Boolean, ByVal dateShown As Boolean)
+    Public Sub Logger(ByVal str As String, ByVal newline As Boolean, Optional ByVal dateShown As Boolean = True)
 
         Try
 
@@ -566,7 +566,7 @@ Module SharedCode
         Return ""
     End Function
 
-    Public Function getDefaultGlobalValue(var As String, runAtStartup As Boolean) As String
+    Public Function getDefaultGlobalValue(var As String, Optional runAtStartup As Boolean = False) As String
 
         Try
             Dim mSQL As String = "SELECT " & var & " FROM Settings"

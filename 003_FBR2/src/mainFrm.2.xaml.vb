@@ -1,3 +1,5 @@
+Imports Drawing = System.Drawing
+Imports Diagnostics = System.Diagnostics
 Imports System.Data.SQLite
 Imports System.IO
 Imports System.Windows.Media.Animation

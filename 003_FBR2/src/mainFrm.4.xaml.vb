@@ -10,7 +10,7 @@ Partial Public Class mainFrm
     Inherits System.Windows.Controls.Page
 
 
-    Private Sub tabClick(tab As DevComponents.WpfEditors.SuperTabItem, searchLst As List(Of String), ByRef treewidth As Double)
+    Private Sub tabClick(tab As DevComponents.WpfEditors.SuperTabItem, searchLst As List(Of String), Optional ByRef treewidth As Double = 0)
         SharedCode.Logger("In tab Click on Tab => " + tab.Header, True, True)
         Try
             ' Tag(1) holds the tab's display name. When Tag is missing or too short, the header is

@@ -575,6 +575,13 @@ Partial Public Class mainFrm
                               End Sub
         bw.RunWorkerAsync()
     End Sub
+
+    ''' <summary>
+    ''' Records a placement as the other activity writers do, with the family last dropped.
+    ''' </summary>
+    Private Sub registerActivityInDB(ByVal actID As String, ByVal docName As String, ByVal type As String)
+        worker_DoWork(If(tmpFamCl, New cl_Family), type, actID, docName)
+    End Sub
 #End Region
 
     Private Sub Tmr_FamdroppedWorkaround_Tick(sender As Object, e As System.EventArgs)

@@ -1,3 +1,4 @@
+Imports Forms = System.Windows.Forms
 Imports System.Drawing
 Imports DevComponents.AdvTree
 Imports DevComponents.DotNetBar

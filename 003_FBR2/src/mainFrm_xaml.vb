@@ -571,6 +571,13 @@ Partial Public Class mainFrm
 
     End Sub
 
+    ''' <summary>
+    ''' The Analytics button's background step: records this user's log-in from Revit.
+    ''' </summary>
+    Sub am()
+        writeLogInFromRevit()
+    End Sub
+
     Sub writeLogInFromRevit()
 
         Dim loginOutput As String = ""

@@ -12,11 +12,12 @@ Public Module Host
 
     ''' <summary>The running program's application and the document open in it.</summary>
     Public ReadOnly App As New Autodesk.Revit.ApplicationServices.Application()
-    Public ReadOnly UiApp As New UIApplication(App) With {.ActiveUIDocument = New UIDocument(New Document())}
+    Public ReadOnly UiApp As New UIApplication(App) With {.ActiveUIDocument = New UIDocument(New Document() With {.Application = App})}
     Public ReadOnly ControlledApp As New UIControlledApplication(New Autodesk.Revit.ApplicationServices.ControlledApplication(App))
 
     <STAThread>
     Public Function Main(args As String()) As Integer
+        UIApplication.Running = UiApp
         Dim folder = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location)
         Dim manifests = ReadManifests(folder)
         For Each m In manifests.Where(Function(a) a.Type = "Application")
