@@ -8,6 +8,7 @@ Namespace DevComponents.WPF.Controls
 
     Partial Public Class AdvTreeNode
         Inherits System.Windows.Controls.TreeViewItem
+        Public Property ImageSource As System.Windows.Media.ImageSource
     End Class
 
     Partial Public Class AdvToolBar

@@ -108,12 +108,6 @@ Namespace QlmLicenseLib
             response = ErrorXml(NoServer)
         End Sub
 
-        ''' <summary>No server answers: the latest version is "" and the first text carries the error message.</summary>
-        Public Function GetLatestVersion(webServiceUrl As String, productID As Integer, majorVersion As Integer, minorVersion As Integer, ByRef message As String, ByRef text2 As String, ByRef text3 As String) As String
-            message = NoServer
-            Return ""
-        End Function
-
         ''' <summary>No key validates.</summary>
         Public Function ValidateLicenseEx(activationKey As String, computerID As String) As String
             Return "The licence key is not valid."
