@@ -52,7 +52,6 @@ Namespace DevComponents.DotNetBar.Metro
         Private _lastTurn As Integer
 
         Public ReadOnly Property Frames As New Collection(Of MetroTileFrame)()
-        Public Property Image As Image
         Public Property ImageIndent As Point
         Public Property ImageTextAlignment As ContentAlignment = ContentAlignment.MiddleCenter
         Public Property ItemAlignment As eItemAlignment

@@ -5,14 +5,6 @@ Imports System.Drawing
 Imports System.Windows.Forms
 
 Namespace DevComponents.DotNetBar
-    Public Enum eStyle
-        Metro
-    End Enum
-
-    Public Enum eCornerType
-        Square
-    End Enum
-
     Public Enum eItemAlignment
         Near
         Center

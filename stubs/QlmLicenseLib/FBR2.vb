@@ -108,10 +108,6 @@ Namespace QlmLicenseLib
             response = ErrorXml(NoServer)
         End Sub
 
-        ''' <summary>No key validates.</summary>
-        Public Function ValidateLicenseEx(activationKey As String, computerID As String) As String
-            Return "The licence key is not valid."
-        End Function
     End Class
 
     Partial Public Class QlmAnalytics

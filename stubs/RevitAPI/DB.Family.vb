@@ -2,10 +2,6 @@
 ' family file puts a Family named after the file, with one FamilySymbol of that name, into the document.
 Namespace Autodesk.Revit.DB
 
-    Partial Public Class ElementType
-        Inherits Element
-    End Class
-
     Partial Public Class Family
         Inherits Element
         Public Property FamilyPath As String = ""
@@ -16,7 +12,6 @@ Namespace Autodesk.Revit.DB
     End Class
 
     Partial Public Class FamilySymbol
-        Inherits ElementType
         Public Property Family As Family
         Public Property IsActive As Boolean
         Public Sub Activate()
@@ -35,11 +30,6 @@ Namespace Autodesk.Revit.DB
     End Interface
 
     Partial Public Class Document
-        Public Function GetElement(id As ElementId) As Element
-            If id Is Nothing Then Return Nothing
-            Return Elements.FirstOrDefault(Function(e) e.Id = id)
-        End Function
-
         Public Function Delete(id As ElementId) As ICollection(Of ElementId)
             Dim el = GetElement(id)
             Dim gone As New List(Of ElementId)
@@ -245,4 +235,38 @@ Namespace Autodesk.Revit.Exceptions
             MyBase.New(message)
         End Sub
     End Class
+End Namespace
+
+Namespace Autodesk.Revit.DB
+
+    Partial Public Class Element
+        ''' <summary>The view that owns the element (view-specific elements), else Nothing.</summary>
+        Public Property OwnerViewId As ElementId
+    End Class
+
+    ''' <summary>Passes the symbols (types) of one family.</summary>
+    Partial Public Class FamilySymbolFilter
+        Inherits ElementFilter
+        Private ReadOnly familyId As ElementId
+        Public Sub New(familyId As ElementId)
+            Me.familyId = familyId
+        End Sub
+        Public Overrides Function PassesFilter(el As Element) As Boolean
+            Dim fs = TryCast(el, FamilySymbol)
+            Return fs IsNot Nothing AndAlso fs.Family IsNot Nothing AndAlso fs.Family.Id = familyId
+        End Function
+    End Class
+
+    Partial Public Class FilteredElementCollector
+        ''' <summary>The elements owned by one view of the document.</summary>
+        Public Sub New(doc As Document, viewId As ElementId)
+            Me.doc = doc
+            filters.Add(Function(e) e.OwnerViewId IsNot Nothing AndAlso e.OwnerViewId = viewId)
+        End Sub
+
+        Public Function ToElementIds() As ICollection(Of ElementId)
+            Return Me.Select(Function(e) e.Id).ToList()
+        End Function
+    End Class
+
 End Namespace

@@ -31,8 +31,6 @@ Namespace Autodesk.Revit.DB
     End Enum
 
     Partial Public Class View
-        Inherits Element
-        Public Property ViewType As ViewType
         Public Property IsTemplate As Boolean
     End Class
 
@@ -191,19 +189,6 @@ Namespace Autodesk.Revit.DB.ExtensibleStorage
             If Not IsValid Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The entity is not valid.")
             Return DirectCast(values(field.FieldName), T)
         End Function
-    End Class
-
-End Namespace
-
-Namespace Autodesk.Revit.DB
-
-    Partial Public Class Element
-        Public Property Category As Category
-    End Class
-
-    Partial Public Class Category
-        Public Property Name As String = ""
-        Public Property Id As ElementId
     End Class
 
 End Namespace

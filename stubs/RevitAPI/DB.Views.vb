@@ -32,29 +32,6 @@ Namespace Autodesk.Revit.DB
         Public Property Symbol As FamilySymbol
     End Class
 
-    Public Enum BuiltInParameter
-        INVALID = -1
-        VIEW_DEPENDENCY
-    End Enum
-
-    Partial Public Class Parameter
-        Public Property Value As String = ""
-        Public Function AsString() As String
-            Return Value
-        End Function
-    End Class
-
-    Partial Public Class Element
-        Private ReadOnly builtIns As New Dictionary(Of BuiltInParameter, Parameter)
-        ''' <summary>The element's built-in parameter, created empty on first use.</summary>
-        Public ReadOnly Property Parameter(p As BuiltInParameter) As Parameter
-            Get
-                If Not builtIns.ContainsKey(p) Then builtIns(p) = New Parameter()
-                Return builtIns(p)
-            End Get
-        End Property
-    End Class
-
     Partial Public Class FolderItemInfo
         Public Property Name As String = ""
         Public Property ElementId As ElementId
