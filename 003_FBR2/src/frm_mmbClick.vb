@@ -263,6 +263,8 @@ Public Class frm_mmbClick
             ' This shared-database write is outside the Try, so a failure here propagates to the
             ' caller. Only the cache write below has its errors ignored.
             SqlCommand.ExecuteNonQuery()
+            ' Further changes, and the save on Close, update the row just inserted.
+            hasFamBeenRatedByThisUser = True
 
             'Enter information into cache database for users that are not working in Network. This can be done better
             Try

@@ -128,6 +128,9 @@ Public Class frm_mmbClickNonRFA
         'load tags
         addPreUsedTags()
 
+        'Add event Handler for tokeneditor
+        AddHandler TokenEditor1.SelectedTokensChanged, AddressOf TokenEditor1_SelectedTokensChanged
+
         'Preview File
         Try
             ' EndsWith here is case-sensitive, so only a lowercase ".mp4" extension gets a video

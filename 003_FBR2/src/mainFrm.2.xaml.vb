@@ -472,8 +472,7 @@ Partial Public Class mainFrm
             Dim clFam As cl_Family = node.Tag
 
             If clFam.FamilyPath.EndsWith(".rfa") = True Or clFam.FamilyPath.ToLower.EndsWith(".rvt") = True Then
-                Dim currentFile As FileInfo = New FileInfo(clFam.FamilyPath)
-                Dim famGUID As String = doesfamilyExitinDB(currentFile, Nothing, Nothing)
+                Dim famGUID As String = clFam.FamilyGUID
 
                 Dim mmbForm As New frm_mmbClick
                 mmbForm.fi = New FileInfo(clFam.FamilyPath)
@@ -485,9 +484,7 @@ Partial Public Class mainFrm
                 mmbForm.ShowDialog()
 
             Else
-                Dim currentFile As FileInfo = New FileInfo(clFam.FamilyPath)
-
-                Dim famGUID As String = doesfamilyExitinDB(currentFile, Nothing, Nothing)
+                Dim famGUID As String = clFam.FamilyGUID
 
                 Dim mmbForm As New frm_mmbClickNonRFA
                 mmbForm.fi = New FileInfo(clFam.FamilyPath)

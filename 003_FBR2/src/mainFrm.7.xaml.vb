@@ -397,31 +397,31 @@ Partial Public Class mainFrm
     Private Sub myFavClear(sender As Object, e As EventArgs)
         With favTab
             Try
-                ' The tab tag and tree are emptied before the file is touched, so the panel is
-                ' cleared even if the XML step fails.
+                ' The tab tag and tree are emptied before the stored favourites are touched, so the
+                ' panel is cleared even if that step fails.
                 .Tag = ""
-                Dim ui As DevComponents.WPF.Controls.AdvTree = .Content
-                ui.Items.Clear()
-                'now also delete the xml entry for this project.
-                If File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\ZenmeRix2015\My Favorites\PBFav.xml") Then
+                Dim WinFormsHost As System.Windows.Forms.Integration.WindowsFormsHost = .Content
+                Dim ui As DevComponents.AdvTree.AdvTree = DirectCast(WinFormsHost.Child, DevComponents.AdvTree.AdvTree)
+                ui.Nodes.Clear()
+                'now also delete this user's favourites from the store the favourites tab reads.
+                If File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & revitVer & "\cache\favourites.xml") Then
 
                     'load favXML
                     Dim favDoc As New XmlDocument
-                    favDoc.Load(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\ZenmeRix2015\My Favorites\PBFav.xml")
-                    Dim xList1 As XmlNodeList
-                    xList1 = favDoc.SelectNodes("root/ProjectName")
-                    For Each n As XmlNode In xList1
-                        ' Every ProjectName entry whose name equals the current document path is
-                        ' removed. An entry without a name attribute throws, and the Catch below
-                        ' reports it.
-                        If n.Attributes("name").Value = uiApp.ActiveUIDocument.Document.PathName Then
-                            n.RemoveAll()
-                            n.ParentNode.RemoveChild(n)
+                    favDoc.Load(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & revitVer & "\cache\favourites.xml")
+                    Dim favResult As XElement = Nothing
+                    Dim favResultString As String = ""
+                    ' Each child of the last top-level node holds one family ID, removed through the
+                    ' service as cms_removeFamtoFav does; the returned list replaces the cache file.
+                    For Each n As XmlNode In favDoc.LastChild.ChildNodes
+                        If getNewService.deleteFavourites(FBLicInfo.ActivationKey.Replace("-", ""), revitVer, Environment.UserName.ToLower, n.InnerText, favResult, favResultString) Then
+                            favResult.Save(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & revitVer & "\cache\favourites.xml")
                         End If
                     Next
-
-                    favDoc.Save(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\ZenmeRix2015\My Favorites\PBFav.xml")
-
+                Else
+                    Dim oCmd As New SQLiteCommand("DELETE FROM [Favourites] WHERE UserName = @UserName", sqlConnection1)
+                    oCmd.Parameters.AddWithValue("@UserName", Environment.UserName)
+                    oCmd.ExecuteNonQuery()
                 End If
             Catch ex As Exception
                 sharedVars.TD_ErrorReport(ex)

@@ -35,6 +35,7 @@ Partial Public Class mainFrm
 
         LayoutGrid = New System.Windows.Controls.Grid
         LayoutGrid.RowDefinitions.Add(New System.Windows.Controls.RowDefinition With {.Height = GridLength.Auto})
+        LayoutGrid.RowDefinitions.Add(New System.Windows.Controls.RowDefinition With {.Height = GridLength.Auto})
         LayoutGrid.RowDefinitions.Add(New System.Windows.Controls.RowDefinition With {.Height = New GridLength(1, GridUnitType.Star)})
 
         'category selector at the top
@@ -45,7 +46,7 @@ Partial Public Class mainFrm
         LayoutGrid.Children.Add(TopSelector)
 
         tabControl = New DevComponents.WpfEditors.SuperTabControl
-        System.Windows.Controls.Grid.SetRow(tabControl, 1)
+        System.Windows.Controls.Grid.SetRow(tabControl, 2)
         LayoutGrid.Children.Add(tabControl)
 
         'version and licence tab
@@ -53,11 +54,11 @@ Partial Public Class mainFrm
         grid_Ver = New System.Windows.Controls.Grid
         grid_Ver.Children.Add(licTxBlk)
         betaTab = New DevComponents.WpfEditors.SuperTabItem
-        betaTab.Header = "Beta"
+        betaTab.Header = "Start Tab"
         betaTab.Content = grid_Ver
         tabControl.Items.Add(betaTab)
 
-        'search tab
+        'search boxes and tool bar, above the tabs
         Dim searchGrid As New System.Windows.Controls.Grid
         searchGrid.RowDefinitions.Add(New System.Windows.Controls.RowDefinition With {.Height = GridLength.Auto})
         searchGrid.RowDefinitions.Add(New System.Windows.Controls.RowDefinition With {.Height = GridLength.Auto})
@@ -100,10 +101,12 @@ Partial Public Class mainFrm
         DevExpress.Mvvm.UI.Interactivity.Interaction.GetBehaviors(devExpress_Tokin).Add(tokenEditorBehavior)
         System.Windows.Controls.Grid.SetRow(devExpress_Tokin, 2)
         searchGrid.Children.Add(devExpress_Tokin)
+        System.Windows.Controls.Grid.SetRow(searchGrid, 1)
+        LayoutGrid.Children.Add(searchGrid)
 
+        'search tab, filled by tabClick with the results
         searchTab = New DevComponents.WpfEditors.SuperTabItem
         searchTab.Header = "Search"
-        searchTab.Content = searchGrid
         tabControl.Items.Add(searchTab)
 
         'favourites tab

@@ -397,7 +397,7 @@ Partial Public Class mainFrm
             ' DBLoc equal to the per-version cache folder under ApplicationData means the panel is
             ' reading the local copy, so the manager is refused. This is an exact string match, so
             ' a trailing backslash or a different letter case on the same folder will not match.
-            If DBLoc = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\KCFB R2\" + revitVer + "\cache" Then
+            If DBLoc = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" + revitVer + "\cache" Then
 
                 MsgBox("You are running off a Cached copy of the network Database.  You need to connect to it before opening Family Manager.")
 
@@ -476,12 +476,12 @@ Partial Public Class mainFrm
                     If isCacheOutOfDate() Then
                         ' If the network file is missing, File.Copy throws. The Catch then shows
                         ' the message, and openDBConnection and the image flag are skipped.
-                        IO.File.Copy(DBLoc & "\FBDB" + revitVer + ".db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\KCFB R2\" + revitVer + "\cache\FBDB" + revitVer + ".db", True)
+                        IO.File.Copy(DBLoc & "\FBDB" + revitVer + ".db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" + revitVer + "\cache\FBDB" + revitVer + ".db", True)
                         Logger("refreshed Cache DB", True, True)
                     End If
                 Else
 
-                    IO.File.Copy(DBLoc & "\FBDB" + revitVer + ".db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\KCFB R2\" + revitVer + "\cache\FBDB" + revitVer + ".db", True)
+                    IO.File.Copy(DBLoc & "\FBDB" + revitVer + ".db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" + revitVer + "\cache\FBDB" + revitVer + ".db", True)
 
                 End If
 
@@ -516,12 +516,10 @@ Partial Public Class mainFrm
         templist.Add(FBLicInfo.ActivationKey)
         Dim isAdmin As String = ""
         Dim user_Type As String = ""
-        If doesUserExistInDB(Environment.UserName, isAdmin, user_Type) Then
-            templist.Add(user_Type)
-        End If
+        ' An unknown user gets an empty type, so every entry keeps its index as in runFBManager.
+        doesUserExistInDB(Environment.UserName, isAdmin, user_Type)
+        templist.Add(user_Type)
 
-        ' The user type is added only for known users. For an unknown user every later entry sits
-        ' one index earlier than in runFBManager, for example ComputerID at 8 instead of 9.
         templist.Add(isFloating.ToString)
         templist.Add(FBLicInfo.ComputerID)
 
@@ -545,7 +543,7 @@ Partial Public Class mainFrm
         If IO.File.Exists(DBLoc & "\FBDB" + revitVer + ".db") Then
             ' A missing network file skips the copy without notice, but openDBConnection below
             ' still runs against DBLoc.
-            IO.File.Copy(DBLoc & "\FBDB" + revitVer + ".db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\KCFB R2\" + revitVer + "\cache\FBDB" + revitVer + ".db", True)
+            IO.File.Copy(DBLoc & "\FBDB" + revitVer + ".db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" + revitVer + "\cache\FBDB" + revitVer + ".db", True)
         Else
 
         End If
