@@ -261,7 +261,7 @@ Namespace DevComponents.DotNetBar.Controls
         Public Property DropDownButtonVisible As Boolean
         Public Property WatermarkFont As Font
         Public Property WatermarkText As String = ""
-        Public Event ValidateToken As EventHandler(Of ValidateTokenEventArgs)
+        Public Event ValidateToken As ValidateTokenEventHandler
         Public Event SelectedTokensChanged As EventHandler
 
         ''' <summary>The tokens of the text not yet made tokens.</summary>
@@ -317,7 +317,7 @@ Namespace DevComponents.DotNetBar.Controls
 
     ''' <summary>A drop-down whose list is an AdvTree: picking a node selects it and raises SelectedIndexChanged.</summary>
     Partial Public Class ComboTree
-        Inherits Control
+        Inherits PopupItemControl
         Private ReadOnly display As New Label With {.Dock = DockStyle.Fill, .TextAlign = ContentAlignment.MiddleLeft, .BorderStyle = BorderStyle.FixedSingle, .BackColor = SystemColors.Window}
         Private ReadOnly button As New Button With {.Dock = DockStyle.Right, .Width = 20, .Text = "▾", .FlatStyle = FlatStyle.Flat}
         Private ReadOnly host As ToolStripControlHost
@@ -344,7 +344,7 @@ Namespace DevComponents.DotNetBar.Controls
         Public Property Style As eDotNetBarStyle = eDotNetBarStyle.StyleManagerControlled
         Public Event SelectedIndexChanged As EventHandler
 
-        Public ReadOnly Property Nodes As TreeNodeCollection
+        Public ReadOnly Property Nodes As DevComponents.AdvTree.NodeCollection
             Get
                 Return AdvTree.Nodes
             End Get
@@ -360,7 +360,8 @@ Namespace DevComponents.DotNetBar.Controls
         End Property
 
         Public Sub ShowDropDown()
-            host.Size = New Size(Math.Max(Width, 150), DropDownHeight)
+            OnPopupOpen()
+            host.Size = New Size(Math.Max(Math.Max(Width, DropDownWidth), 150), DropDownHeight)
             dropDown.Size = New Size(host.Width + 4, DropDownHeight + 4)
             dropDown.Show(Me, New Point(0, Height))
         End Sub

@@ -16,8 +16,10 @@ Namespace Autodesk.Revit.ApplicationServices
         ''' <summary>Opens a project or family file as a document of this application (its model is not read here).</summary>
         Public Function OpenDocumentFile(fileName As String) As DB.Document
             If Not File.Exists(fileName) Then Throw New FileNotFoundException("The file does not exist.", fileName)
-            Return New DB.Document With {.PathName = fileName, .Title = Path.GetFileNameWithoutExtension(fileName),
+            Dim doc As New DB.Document With {.PathName = fileName, .Title = Path.GetFileNameWithoutExtension(fileName),
                 .IsFamilyDocument = fileName.EndsWith(".rfa", StringComparison.OrdinalIgnoreCase), .Application = Me}
+            Documents.Add(doc)
+            Return doc
         End Function
 
         ''' <summary>Writes the Atom XML describing a family file: its title (the family name), file and date.</summary>
