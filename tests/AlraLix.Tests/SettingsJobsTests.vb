@@ -364,4 +364,59 @@ Public Class SettingsJobsTests
         Assert.Equal({"/mnt/added"}, {CStr(Sql("SELECT group_concat(TRIM(AltPathStr)) FROM AltPaths"))})
         Assert.Equal("45|85", Sql("SELECT Col5 || '|' || Col6 FROM Settings"))
     End Sub
+    Private Shared Function Gates(a As Form) As String
+        Return String.Join(",", {"GroupPanel1", "ButtonX1"}.Select(Function(n) n & If(Find(Of Control)(a, n).Enabled, "+", "-")).Concat(
+                                {"Btn_Activate", "ButtonX3"}.Select(Function(n) n & If(Find(Of Control)(a, n).Visible, "+", "-"))))
+    End Function
+
+    <Fact>
+    Public Sub NonAdminGetsGlobalSettingsAndLicenceButtonsLocked()
+        Dim gate = ""
+        OnAbout(Sub(a) gate = Gates(a), Licence("User"))
+        Assert.Equal("GroupPanel1-,ButtonX1+,Btn_Activate-,ButtonX3-", gate)
+    End Sub
+
+    <Fact>
+    Public Sub OfflineDatabaseLocksGlobalSettingsAndKeepsPersonalOnesInTheCache()
+        ' The cache holds this user's copy of the shared database.
+        Using c As New SQLiteConnection("Data Source=" & Path.Combine(dbDir, "cache", "FBDB2017.db"))
+            c.Open()
+            Using cmd As New SQLiteCommand(IO.File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FBDB.sql")) &
+                                           "INSERT INTO Users (UserID, UserName, UserType) VALUES ('me', @0, 'Admin'); INSERT INTO userSettings (userID, ShowFavTab) VALUES ('me', 'False');", c)
+                cmd.Parameters.AddWithValue("@0", Me_)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim gate = ""
+        OnManager(Sub(f)
+                      ' The shared database goes offline while the manager is open.
+                      IO.File.Move(Path.Combine(dbDir, "FBDB2017.db"), Path.Combine(dbDir, "away.db"))
+                      WhenShown(Of AlraLix.Frm_About)(Sub(a)
+                                                          gate = Gates(a)
+                                                          Find(Of DevComponents.DotNetBar.Controls.SwitchButton)(a, "SwitchButton_FavouritesTab").Value = True
+                                                          a.Close()
+                                                      End Sub)
+                      SelectTab(f, "About/Settings")
+                  End Sub)
+        Assert.Equal("GroupPanel1-,ButtonX1-,Btn_Activate-,ButtonX3-", gate)
+        Using c As New SQLiteConnection("Data Source=" & Path.Combine(dbDir, "cache", "FBDB2017.db"))
+            c.Open()
+            Assert.Equal("True", New SQLiteCommand("SELECT ShowFavTab FROM userSettings WHERE userID = 'me'", c).ExecuteScalar())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DemotingYourselfAsksFirstAndNoKeepsYouAdmin()
+        Sql("INSERT INTO Users (UserID, UserName, UserType) VALUES ('me', @0, 'Admin'), ('u1', 'alice', 'Admin')", Me_)
+        Dim asked As New List(Of String)
+        OnManager(Sub(f)
+                      SelectTab(f, "User Manager")
+                      Dim grid = Find(Of DataGridView)(f, "DataGridView1")
+                      EditCell(grid, grid.Rows.Cast(Of DataGridViewRow).First(Function(r) r.HeaderCell.Value = "alice").Index, 0, "User")
+                      Answer("Warning", "No", asked)
+                      EditCell(grid, grid.Rows.Cast(Of DataGridViewRow).First(Function(r) r.HeaderCell.Value = Me_).Index, 0, "User")
+                  End Sub)
+        Assert.Equal({"Warning"}, asked)
+        Assert.Equal("User|Admin", Sql("SELECT group_concat(UserType, '|') FROM (SELECT UserType FROM Users ORDER BY UserID DESC)"))
+    End Sub
 End Class
