@@ -33,7 +33,8 @@ Partial Public Class mainFrm
             Dim adv As New DevComponents.AdvTree.AdvTree
             Dim isNewTab As Boolean = True
             ' A tab that already has content reuses its host and tree and only clears the nodes.
-            ' The mouse handler and context menu are attached only when the tree is first created.
+            ' The mouse, drag and expand handlers and the context menu are attached only when the
+            ' tree is first created, so a tab clicked again does not run them twice.
             If tab.HasContent Then
                 isNewTab = False
                 wfh = tab.Content
@@ -43,6 +44,9 @@ Partial Public Class mainFrm
                 tab.Content = wfh
                 wfh.Child = adv
                 AddHandler adv.NodeMouseDown, AddressOf familyMouseNodeUp
+                AddHandler adv.DragLeave, AddressOf treeDragLeave
+                AddHandler adv.BeforeNodeDrop, AddressOf treeDragDrop
+                AddHandler adv.AfterExpand, AddressOf beforeTreeNodeExpand
                 adv.ContextMenu = AddContextMenu()
             End If
             Try
@@ -75,9 +79,6 @@ Partial Public Class mainFrm
             elementStyle1.TextColor = System.Drawing.SystemColors.ControlText
             adv.NodeStyle = elementStyle1
             adv.SelectionBoxStyle = eSelectionStyle.FullRowSelect
-            AddHandler adv.DragLeave, AddressOf treeDragLeave
-            AddHandler adv.BeforeNodeDrop, AddressOf treeDragDrop
-            AddHandler adv.AfterExpand, AddressOf beforeTreeNodeExpand
             ' The Search tab has no folder structure, so subfolders are loaded only for library
             ' tabs.
             If selectedTabID <> "Search" Then
