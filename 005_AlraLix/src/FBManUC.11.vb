@@ -117,7 +117,7 @@ Partial Public Class FBManUC
                         ' A folder linked file by file loses the links for its .rfa files in this
                         ' tab only. Their Family rows are left in place.
                         Dim directoryinfo1 As New DirectoryInfo(e.Node.Path)
-                        For Each filty As FileInfo In GetFilesByExtensions(directoryinfo1)
+                        For Each filty As FileInfo In GetFilesByExtensions(directoryinfo1, ".rfa", ".RFA")
 
                             ' The extension is lowercased, so ".RFA" also matches.
                             If filty.Extension.ToLower = ".rfa" Then

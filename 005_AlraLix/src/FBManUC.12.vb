@@ -32,7 +32,7 @@ Partial Public Class FBManUC
         fbd.ShowDialog(Me)
         ' An empty path means no folder was chosen; nothing is written or reloaded.
         If fbd.SelectedPath <> "" Then
-            If System.IO.File.Exists(fbd.SelectedPath & "\FBDB" & revitVer & ".db ") = True Then
+            If System.IO.File.Exists(fbd.SelectedPath & "\FBDB" & revitVer & ".db") = True Then
                 'ask user if they want to overwrite exisiting DB or if they want to use the DB else where or overwrite it with new DB now
                 Dim td As New Autodesk.Revit.UI.TaskDialog("Existign DB Found")
                 td.Id = "TD_ID"

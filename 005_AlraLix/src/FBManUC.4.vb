@@ -160,6 +160,8 @@ Partial Public Class FBManUC
     Private Sub AddTab(ByVal TabName As String, ByVal importFromExistingFB As Boolean, ByVal Order As String)
         Try
             Dim newName As String = TabName
+            ' A tab of its own, so a new tab leaves the Search Manager's tab field as it is.
+            Dim tab As SuperTabItem = Me.tab
             If importFromExistingFB = False Then
                 tab = TC_FamilyBrwoser.CreateTab(newName)
                 With tab

@@ -171,7 +171,6 @@ Public Class frm_mmbClick
         If hasRatingChanged Then
             Dim rating As String = ""
             If hasFamBeenRatedByThisUser Then
-                ' hasFamBeenRatedByThisUser is set only while loading.
                 rating = "Update Rating SET Rating = @rating WHERE FamilyID = @familyID AND UserName = @userName"
             Else
                 rating = "INSERT INTO [Rating] ([FamilyID],[UserName],[Rating]) VALUES(@familyID, @userName, @rating)"
@@ -186,7 +185,7 @@ Public Class frm_mmbClick
             ratingCmd.Parameters.AddWithValue("@familyID", familyGUID)
             ratingCmd.Parameters.AddWithValue("@userName", Environment.UserName)
             ratingCmd.ExecuteNonQuery()
-
+            hasFamBeenRatedByThisUser = True
         End If
 
 
