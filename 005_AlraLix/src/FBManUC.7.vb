@@ -106,14 +106,13 @@ Partial Public Class FBManUC
                     ' Halved, for example a 256x256 preview becomes 128x128.
                     img = bitmapScale(img)
 
-                    ' Encoded as JPEG at quality 100 through WPF, written to the temp file and
+                    ' Encoded as JPEG at quality 100 through GDI+, written to the temp file and
                     ' read back, so the stored bytes and the cached file both come from the JPEG.
-                    Dim jpgEnc As New System.Windows.Media.Imaging.JpegBitmapEncoder
-                    jpgEnc.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(ConvertBitmapToBitmapSource(CType(img, Bitmap))))
-                    jpgEnc.QualityLevel = 100
+                    Dim jpgEnc As ImageCodecInfo = ImageCodecInfo.GetImageEncoders().First(Function(enc) enc.FormatID = ImageFormat.Jpeg.Guid)
+                    Dim jpgPars As New EncoderParameters(1) : jpgPars.Param(0) = New EncoderParameter(Imaging.Encoder.Quality, 100L)
 
                     Dim wrt As FileStream = New FileStream(Path.GetTempPath & "\FBTemp\tmpjpg.jpg", FileMode.Create, FileAccess.ReadWrite)
-                    jpgEnc.Save(wrt)
+                    img.Save(wrt, jpgEnc, jpgPars)
                     wrt.Close()
                     'get image from temppath
                     Dim streamT As FileStream = New FileStream(Path.GetTempPath & "\FBTemp\tmpjpg.jpg", FileMode.Open, FileAccess.Read)
@@ -152,12 +151,11 @@ Partial Public Class FBManUC
                         img1 = My.Resources.mp4
                     End If
                     img1 = bitmapScale(img1)
-                    Dim jpgEnc As New System.Windows.Media.Imaging.JpegBitmapEncoder
-                    jpgEnc.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(ConvertBitmapToBitmapSource(CType(img1, Bitmap))))
-                    jpgEnc.QualityLevel = 100
+                    Dim jpgEnc As ImageCodecInfo = ImageCodecInfo.GetImageEncoders().First(Function(enc) enc.FormatID = ImageFormat.Jpeg.Guid)
+                    Dim jpgPars As New EncoderParameters(1) : jpgPars.Param(0) = New EncoderParameter(Imaging.Encoder.Quality, 100L)
 
                     Dim wrt As FileStream = New FileStream(Path.GetTempPath & "\FBTemp\tmpjpg.jpg", FileMode.Create, FileAccess.ReadWrite)
-                    jpgEnc.Save(wrt)
+                    img1.Save(wrt, jpgEnc, jpgPars)
                     wrt.Close()
                     'get image from temppath
                     Dim streamT As FileStream = New FileStream(Path.GetTempPath & "\FBTemp\tmpjpg.jpg", FileMode.Open, FileAccess.Read)

@@ -1,0 +1,227 @@
+Imports System.Data.SQLite
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+
+' The Content Manager's jobs, each run on the manager as runFromRevit opens it, on its own database
+' made from db/FBDB.sql in a temporary folder, with a folder of small files to link.
+<Collection("Manager")>
+Public Class ContentManagerTests
+    Implements IDisposable
+
+    Private ReadOnly tmp As String = Path.Combine(Path.GetTempPath(), "alralix-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly oldDir As String = Environment.CurrentDirectory
+    Private ReadOnly db As String
+    Private ReadOnly famDir As String
+
+    Public Sub New()
+        Dim config = Path.Combine(tmp, "config")
+        Dim dbDir = Path.Combine(config, "TORBEFEN R2", "2017")
+        Directory.CreateDirectory(dbDir)
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config)
+        Environment.CurrentDirectory = tmp
+        Directory.CreateDirectory("C:\ProgramData\PriraVia\Family Browser R2")
+        db = Path.Combine(dbDir, "FBDB2017.db")
+        Using c As New SQLiteConnection("Data Source=" & db)
+            c.Open()
+            Using cmd As New SQLiteCommand(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FBDB.sql")), c)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        famDir = Path.Combine(tmp, "famDir")
+        Directory.CreateDirectory(famDir)
+        MakeFamily(Path.Combine(famDir, "Chair.rfa"), "Furniture")
+        MakeFamily(Path.Combine(famDir, "Desk.rfa"), "Furniture")
+        File.WriteAllText(Path.Combine(famDir, "Guide.pdf"), "%PDF-1.4")
+    End Sub
+
+    ''' <summary>A family file as Revit keeps one: a compound file with its preview picture and its part atom.</summary>
+    Private Shared Sub MakeFamily(file As String, category As String)
+        Dim png As Byte()
+        Using bmp As New System.Drawing.Bitmap(32, 32), ms As New MemoryStream()
+            bmp.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
+            png = ms.ToArray()
+        End Using
+        Dim name = Path.GetFileNameWithoutExtension(file)
+        Dim atom = "<entry xmlns=""http://www.w3.org/2005/Atom"" xmlns:A=""urn:schemas-autodesk-com:partatom""><title>" & name &
+            "</title><category><term>" & category & "</term></category><A:family type=""user""><A:part type=""user""><title>" & name &
+            " 600</title><Width typeOfParameter=""Length"">600 mm</Width></A:part></A:family></entry>"
+        Using root = OpenMcdf.RootStorage.Create(file)
+            Using st = root.CreateStream("RevitPreview4.0")
+                st.Write(png, 0, png.Length)
+            End Using
+            Dim xml = System.Text.Encoding.UTF8.GetBytes(atom)
+            Using st = root.CreateStream("PartAtom")
+                st.Write(xml, 0, xml.Length)
+            End Using
+        End Using
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Environment.CurrentDirectory = oldDir
+        Try
+            Directory.Delete(tmp, True)
+        Catch
+        End Try
+    End Sub
+
+    Private Shared ReadOnly LicenceList As New List(Of String) From {"Trial", "12", "False", "2.0.1", "2.0.3", "", "", "Admin", "False", "CPU0-user", "False"}
+
+    ''' <summary>Opens the manager as the palette does, runs the job on it once shown, then closes it.
+    ''' Any other window that opens meanwhile (a message) is recorded and closed.</summary>
+    Private Function RunManager(job As Action(Of AlraLix.FBManUC)) As List(Of String)
+        Dim others As New List(Of String)
+        Dim failure As Exception = Nothing
+        Dim started = False
+        Dim timer As New Timer With {.Interval = 300}
+        AddHandler timer.Tick, Sub()
+                                   For Each o In Application.OpenForms.Cast(Of Form)().Where(Function(x) Not TypeOf x Is AlraLix.FBManUC AndAlso x.Visible).ToList()
+                                       others.Add(o.GetType().Name & ": " & o.Text & " " & String.Join(" ", o.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                                       o.Close()
+                                   Next
+                                   Dim f = Application.OpenForms.OfType(Of AlraLix.FBManUC)().FirstOrDefault()
+                                   If started OrElse f Is Nothing OrElse Not f.Visible Then Return
+                                   started = True
+                                   Try
+                                       job(f)
+                                   Catch ex As Exception
+                                       failure = ex
+                                   Finally
+                                       f.Close()
+                                   End Try
+                               End Sub
+        timer.Start()
+        Try
+            Call New AlraLix.runFromRevit().run(RevitHost.Host.UiApp, LicenceList, False, "2017")
+        Finally
+            timer.Dispose()
+        End Try
+        If failure IsNot Nothing Then Throw New Exception("job failed; other windows: " & String.Join(" | ", others), failure)
+        Return others
+    End Function
+
+    Private Shared Function Find(Of T As Control)(f As Form, name As String) As T
+        Return DirectCast(f.Controls.Find(name, True).Single(), T)
+    End Function
+
+    Private Shared Function Member(Of T)(f As Object, name As String) As T
+        Dim fi = f.GetType().GetField("_" & name, BindingFlags.NonPublic Or BindingFlags.Instance)
+        If fi Is Nothing Then fi = f.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+        Return DirectCast(fi.GetValue(f), T)
+    End Function
+
+    Private Function Rows(sql As String) As List(Of String)
+        Dim found As New List(Of String)
+        Using c As New SQLiteConnection("Data Source=" & db)
+            c.Open()
+            Using cmd As New SQLiteCommand(sql, c), r = cmd.ExecuteReader()
+                While r.Read()
+                    found.Add(String.Join("|", Enumerable.Range(0, r.FieldCount).Select(Function(i) Convert.ToString(r.GetValue(i)))))
+                End While
+            End Using
+        End Using
+        Return found
+    End Function
+
+    <Fact>
+    Public Sub AddCollectionAddsARowForEveryUserAndANode()
+        Dim nodes As New List(Of String)
+        Dim others = RunManager(Sub(f)
+                                    Find(Of Button)(f, "Btn_AddUserGroup").PerformClick()
+                                    Dim tree = Find(Of DevComponents.AdvTree.AdvTree)(f, "AdvTree2")
+                                    nodes.AddRange(tree.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))
+                                End Sub)
+        Assert.Empty(others)
+        Assert.Equal({"New User Group"}, nodes)
+        Assert.Equal({"New User Group|Both"}, Rows("SELECT UserGroupName, ColMetricImp FROM UserGroups"))
+        Assert.Equal(Rows("SELECT UserID FROM Users"), Rows("SELECT i.UserID FROM UserGroupItems i JOIN UserGroups g ON g.UserGroupID = i.UserGroupID"))
+    End Sub
+
+    ''' <summary>A collection with one group, so the tab strip holds its 'Default Tab'.</summary>
+    Private Shared Sub AddCollectionAndGroup(f As AlraLix.FBManUC)
+        Find(Of Button)(f, "Btn_AddUserGroup").PerformClick()
+        Dim tree = Find(Of DevComponents.AdvTree.AdvTree)(f, "AdvTree2")
+        tree.SelectedNode = tree.Nodes(0)
+        Find(Of Button)(f, "BTN_AddGroup").PerformClick()
+    End Sub
+
+    Private Shared Function TabTexts(f As AlraLix.FBManUC) As String()
+        Return Find(Of DevComponents.DotNetBar.SuperTabControl)(f, "TC_FamilyBrwoser").Tabs.Cast(Of DevComponents.DotNetBar.BaseItem)().Select(Function(t) t.Text).ToArray()
+    End Function
+
+    Private Shared Sub ClickPlus(f As AlraLix.FBManUC)
+        Find(Of DevComponents.DotNetBar.SuperTabControl)(f, "TC_FamilyBrwoser").ControlBox.SubItems.OfType(Of DevComponents.DotNetBar.ButtonItem)().Last().PerformClick()
+    End Sub
+
+    ''' <summary>Opens the folder browser down to the file and ticks (or unticks) it.</summary>
+    Private Shared Sub Tick(f As AlraLix.FBManUC, file As String, Optional checked As Boolean = True)
+        Dim fv = Find(Of LogicNP.FolderViewControl.FolderView)(f, "FolderView1")
+        Dim node = fv.Nodes.First(Function(n) n.Path = "/")
+        For Each part In file.Split("/"c).Where(Function(p) p <> "")
+            node.Expand()
+            node = node.GetChildNodes(True).First(Function(n) n.Text = part)
+        Next
+        node.Checked = checked
+    End Sub
+
+    <Fact>
+    Public Sub AddGroupAddsItsDefaultTabAndThePickerOpensIt()
+        Dim tabs As String() = Nothing
+        RunManager(Sub(f)
+                       AddCollectionAndGroup(f)
+                       tabs = TabTexts(f)
+                   End Sub)
+        Dim collection = Rows("SELECT UserGroupID FROM UserGroups").Single()
+        Assert.Equal({"New Group|" & collection & "|" & collection}, Rows("SELECT GroupName, GroupPar, GroupUser FROM Groups"))
+        Assert.Equal({"Default Tab|0"}, Rows("SELECT TabName, TabOrder FROM Tabs"))
+        Assert.Equal({"Default Tab"}, tabs)
+    End Sub
+
+    <Fact>
+    Public Sub PlusAddsATabAndLeavesTheSearchManagersTab()
+        Dim tabs As String() = Nothing
+        Dim searchManagerTab As String = Nothing
+        RunManager(Sub(f)
+                       AddCollectionAndGroup(f)
+                       ClickPlus(f)
+                       tabs = TabTexts(f)
+                       searchManagerTab = Member(Of DevComponents.DotNetBar.SuperTabItem)(f, "tab").Text
+                   End Sub)
+        Assert.Equal({"Default Tab", "New Tab"}, tabs)
+        Assert.Equal({"Default Tab|0", "New Tab|1"}, Rows("SELECT TabName, TabOrder FROM Tabs ORDER BY TabOrder"))
+        Assert.Equal("Un Synchronized Families", searchManagerTab)
+    End Sub
+
+    <Fact>
+    Public Sub TickingFilesLinksThemToTheOpenTabWithTheirPictures()
+        Dim others = RunManager(Sub(f)
+                                    AddCollectionAndGroup(f)
+                                    Tick(f, Path.Combine(famDir, "Chair.rfa"))
+                                    Tick(f, Path.Combine(famDir, "Guide.pdf"))
+                                End Sub)
+        Assert.Empty(others)
+        Assert.Equal({"Chair.rfa|1", "Guide.pdf|1"}, Rows("SELECT f.FamilyName, length(f.Image) > 0 FROM Family f JOIN TabItems i ON i.FamilyID = f.FamilyID JOIN Tabs t ON t.TabID = i.TabID ORDER BY 1"))
+    End Sub
+
+    <Fact>
+    Public Sub UntickingUnlinksAndDeletesOnlyRowsNoTabReferences()
+        RunManager(Sub(f)
+                       AddCollectionAndGroup(f)
+                       Tick(f, Path.Combine(famDir, "Chair.rfa"))
+                       Tick(f, Path.Combine(famDir, "Desk.rfa"))
+                       ClickPlus(f)
+                       Tick(f, Path.Combine(famDir, "Desk.rfa"), False)
+                       Tick(f, Path.Combine(famDir, "Desk.rfa"))
+                       Dim strip = Find(Of DevComponents.DotNetBar.SuperTabControl)(f, "TC_FamilyBrwoser")
+                       strip.SelectedTab = strip.Tabs.Cast(Of DevComponents.DotNetBar.SuperTabItem)().First()
+                       strip.SelectedTab.PerformClick()
+                       For Each fam In {"Chair.rfa", "Desk.rfa"}
+                           Tick(f, Path.Combine(famDir, fam))
+                           Tick(f, Path.Combine(famDir, fam), False)
+                       Next
+                   End Sub)
+        Assert.Equal({"Desk.rfa|New Tab"}, Rows("SELECT f.FamilyName, t.TabName FROM Family f JOIN TabItems i ON i.FamilyID = f.FamilyID JOIN Tabs t ON t.TabID = i.TabID ORDER BY 1"))
+        Assert.Equal({"Desk.rfa"}, Rows("SELECT FamilyName FROM Family"))
+    End Sub
+End Class
