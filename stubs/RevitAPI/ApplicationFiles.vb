@@ -20,9 +20,16 @@ Namespace Autodesk.Revit.ApplicationServices
                 .IsFamilyDocument = fileName.EndsWith(".rfa", StringComparison.OrdinalIgnoreCase), .Application = Me}
         End Function
 
-        ''' <summary>Writes the Atom XML describing a family file: its title (the family name), file and date.</summary>
+        ''' <summary>Writes the Atom XML describing a family file: the part atom the file holds (its "PartAtom"
+        ''' stream, with category, types and parameters), else its title (the family name), file and date.</summary>
         Public Sub ExtractPartAtomFromFamilyFile(familyFilePath As String, xmlFilePath As String)
             If Not File.Exists(familyFilePath) Then Throw New FileNotFoundException("The family file does not exist.", familyFilePath)
+            Dim held = PartAtomHeld(familyFilePath)
+            If held IsNot Nothing Then
+                If Path.GetDirectoryName(xmlFilePath) <> "" Then Directory.CreateDirectory(Path.GetDirectoryName(xmlFilePath))
+                XDocument.Parse(held).Save(xmlFilePath)
+                Return
+            End If
             Dim atom As XNamespace = "http://www.w3.org/2005/Atom"
             Dim doc As New XDocument(New XElement(atom + "entry",
                 New XElement(atom + "title", Path.GetFileNameWithoutExtension(familyFilePath)),
@@ -32,6 +39,17 @@ Namespace Autodesk.Revit.ApplicationServices
             If dir <> "" Then Directory.CreateDirectory(dir)
             doc.Save(xmlFilePath)
         End Sub
+
+        ''' <summary>The text of the file's "PartAtom" stream, or Nothing when it is no compound file or has none.</summary>
+        Private Shared Function PartAtomHeld(file As String) As String
+            Try
+                Using root = OpenMcdf.RootStorage.OpenRead(file), s = root.OpenStream("PartAtom"), r As New StreamReader(s)
+                    Return r.ReadToEnd()
+                End Using
+            Catch ex As Exception
+                Return Nothing
+            End Try
+        End Function
     End Class
 
 End Namespace

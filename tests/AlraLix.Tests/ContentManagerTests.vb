@@ -224,4 +224,79 @@ Public Class ContentManagerTests
         Assert.Equal({"Desk.rfa|New Tab"}, Rows("SELECT f.FamilyName, t.TabName FROM Family f JOIN TabItems i ON i.FamilyID = f.FamilyID JOIN Tabs t ON t.TabID = i.TabID ORDER BY 1"))
         Assert.Equal({"Desk.rfa"}, Rows("SELECT FamilyName FROM Family"))
     End Sub
+
+    ''' <summary>Lets the manager's timers and workers run until the condition holds (at most 20 s).</summary>
+    Private Shared Sub WaitFor(condition As Func(Of Boolean))
+        Dim until = DateTime.Now.AddSeconds(20)
+        While Not condition() AndAlso DateTime.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        End While
+    End Sub
+
+    Private Function Exec(sql As String, Optional image As Byte() = Nothing) As Integer
+        Using c As New SQLiteConnection("Data Source=" & db)
+            c.Open()
+            Using cmd As New SQLiteCommand(sql, c)
+                cmd.Parameters.AddWithValue("@image", image)
+                Return cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub ALinkedFamilyIsIndexedWhenAutoIndexIsOn()
+        Dim others = RunManager(Sub(f)
+                                    AddCollectionAndGroup(f)
+                                    Find(Of CheckBox)(f, "CheckBox1").Checked = True
+                                    Tick(f, Path.Combine(famDir, "Chair.rfa"))
+                                    WaitFor(Function() Rows("SELECT Status FROM Family").Contains("Indexed") AndAlso Rows("SELECT 1 FROM Parameters").Any())
+                                    Find(Of CheckBox)(f, "CheckBox1").Checked = False
+                                End Sub)
+        Assert.Empty(others)
+        Assert.Equal({"Chair.rfa|Furniture|Indexed"}, Rows("SELECT FamilyName, FamilyCat, Status FROM Family"))
+        Assert.Equal({"Chair 600|Width|Length|600 mm"}, Rows("SELECT t.TypeName, p.parmName, p.parmType, p.parmValue FROM FamilyTypes t JOIN Parameters p ON p.typeID = t.TypeID"))
+    End Sub
+
+    ''' <summary>Types the tokens into the search box as a user does; returns the Search tab's family nodes.</summary>
+    Private Shared Function Search(f As AlraLix.FBManUC, ParamArray tokens As String()) As String()
+        Dim editor = Find(Of DevComponents.DotNetBar.Controls.TokenEditor)(f, "TokenEditor1")
+        Dim box = editor.Controls.OfType(Of TextBox)().Single()
+        For Each t In tokens
+            box.Text = String.Join("; ", editor.SelectedTokens.Select(Function(s) s.Text).Concat({t}))
+            editor.CommitTyped()
+        Next
+        Dim strip = Find(Of DevComponents.DotNetBar.SuperTabControl)(f, "TC_FamilyBrwoser")
+        Dim tree = strip.SelectedTab.AttachedControl.Controls.OfType(Of DevComponents.AdvTree.AdvTree)().Single()
+        Dim all As New List(Of String)
+        Dim walk As Action(Of IEnumerable) = Sub(ns)
+                                                                          For Each n As DevComponents.AdvTree.Node In ns
+                                                                              all.Add(n.Text)
+                                                                              walk(n.Nodes)
+                                                                          Next
+                                                                      End Sub
+        walk(tree.Nodes)
+        Return {strip.SelectedTab.Text}.Concat(all.OrderBy(Function(n) n)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub EachSearchTokenNarrowsTheResult()
+        Exec("INSERT INTO Family (FamilyID, FamilyName, FamilyPath, FamilyCat, Version, Status) VALUES " &
+             "('c', 'Chair.rfa', '" & Path.Combine(famDir, "Chair.rfa") & "', 'Furniture', '2017', 'Indexed'), " &
+             "('d', 'Desk.rfa', '" & Path.Combine(famDir, "Desk.rfa") & "', 'Furniture', '2017', 'Indexed')")
+        Using bmp As New System.Drawing.Bitmap(64, 64), ms As New MemoryStream()
+            bmp.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
+            Exec("UPDATE Family SET Image = @image", ms.ToArray())
+        End Using
+        Exec("INSERT INTO FamilyTypes (TypeID, FamilyID, TypeName) VALUES ('t', 'd', 'Desk 1200')")
+        Exec("INSERT INTO Tags (FamilyID, Tag, TagID, UserName) VALUES ('c', 'oak', 'g', 'me')")
+        Dim found As New List(Of String())
+        RunManager(Sub(f)
+                       found.Add(Search(f, "furniture"))
+                       found.Add(Search(f, "oak"))
+                   End Sub)
+        Assert.Equal({"Search (2)", "Chair.rfa", "Desk.rfa"}, found(0))
+        Assert.Equal({"Chair.rfa"}, found(1).Skip(1))
+        Assert.Equal({"furniture", "oak"}, Rows("SELECT SearchString FROM SearchData WHERE UserName = '" & Environment.UserName & "'"))
+    End Sub
 End Class
