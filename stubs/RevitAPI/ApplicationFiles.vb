@@ -13,11 +13,13 @@ Namespace Autodesk.Revit.ApplicationServices
             Running = Me
         End Sub
 
-        ''' <summary>Opens a project or family file as a document of this application (its model is not read here).</summary>
+        ''' <summary>Opens a project or family file as a document of this application (a project with the elements its file names, see ProjectFiles.vb).</summary>
         Public Function OpenDocumentFile(fileName As String) As DB.Document
             If Not File.Exists(fileName) Then Throw New FileNotFoundException("The file does not exist.", fileName)
-            Return New DB.Document With {.PathName = fileName, .Title = Path.GetFileNameWithoutExtension(fileName),
+            Dim doc = New DB.Document With {.PathName = fileName, .Title = Path.GetFileNameWithoutExtension(fileName),
                 .IsFamilyDocument = fileName.EndsWith(".rfa", StringComparison.OrdinalIgnoreCase), .Application = Me}
+            If Not doc.IsFamilyDocument Then doc.ReadElements()
+            Return doc
         End Function
 
         ''' <summary>Writes the Atom XML describing a family file: the part atom the file holds (its "PartAtom"

@@ -34,6 +34,13 @@ Public Class ContentManagerTests
         MakeFamily(Path.Combine(famDir, "Chair.rfa"), "Furniture")
         MakeFamily(Path.Combine(famDir, "Desk.rfa"), "Furniture")
         File.WriteAllText(Path.Combine(famDir, "Guide.pdf"), "%PDF-1.4")
+        Using root = OpenMcdf.RootStorage.Create(Path.Combine(famDir, "House.rvt"))
+            Dim list = System.Text.Encoding.UTF8.GetBytes("WallType|Generic 200|Walls|Basic Wall" & vbLf & "Schedule|Door Schedule" & vbLf &
+                                                         "Legend|Symbols" & vbLf & "DraftingView|Eaves Detail" & vbLf & "ModelGroup|Kitchen")
+            Using st = root.CreateStream("Elements")
+                st.Write(list, 0, list.Length)
+            End Using
+        End Using
     End Sub
 
     ''' <summary>A family file as Revit keeps one: a compound file with its preview picture and its part atom.</summary>
@@ -155,10 +162,10 @@ Public Class ContentManagerTests
     End Sub
 
     ''' <summary>Opens the folder browser down to the file and ticks (or unticks) it.</summary>
-    Private Shared Sub Tick(f As AlraLix.FBManUC, file As String, Optional checked As Boolean = True)
+    Private Shared Sub Tick(f As AlraLix.FBManUC, file As String, Optional checked As Boolean = True, Optional inside As String() = Nothing)
         Dim fv = Find(Of LogicNP.FolderViewControl.FolderView)(f, "FolderView1")
         Dim node = fv.Nodes.First(Function(n) n.Path = "/")
-        For Each part In file.Split("/"c).Where(Function(p) p <> "")
+        For Each part In file.Split("/"c).Where(Function(p) p <> "").Concat(If(inside, {}))
             node.Expand()
             node = node.GetChildNodes(True).First(Function(n) n.Text = part)
         Next
@@ -199,9 +206,12 @@ Public Class ContentManagerTests
                                     AddCollectionAndGroup(f)
                                     Tick(f, Path.Combine(famDir, "Chair.rfa"))
                                     Tick(f, Path.Combine(famDir, "Guide.pdf"))
+                                    Tick(f, Path.Combine(famDir, "House.rvt"), inside:={"System Families", "Walls", "Generic 200"})
+                                    Tick(f, Path.Combine(famDir, "House.rvt"), inside:={"Schedules", "Door Schedule"})
+                                    Tick(f, Path.Combine(famDir, "House.rvt"), inside:={"Groups", "Model", "Kitchen"})
                                 End Sub)
         Assert.Empty(others)
-        Assert.Equal({"Chair.rfa|1", "Guide.pdf|1"}, Rows("SELECT f.FamilyName, length(f.Image) > 0 FROM Family f JOIN TabItems i ON i.FamilyID = f.FamilyID JOIN Tabs t ON t.TabID = i.TabID ORDER BY 1"))
+        Assert.Equal({"Chair.rfa|1", "Door Schedule|1", "Generic 200|1", "Guide.pdf|1", "Kitchen|1"}, Rows("SELECT f.FamilyName, length(f.Image) > 0 FROM Family f JOIN TabItems i ON i.FamilyID = f.FamilyID JOIN Tabs t ON t.TabID = i.TabID ORDER BY 1"))
     End Sub
 
     <Fact>
