@@ -132,17 +132,26 @@ Public Class ContentManagerTests
     End Function
 
     <Fact>
-    Public Sub AddCollectionAddsARowForEveryUserAndANode()
+    Public Sub CollectionsAreAddedCopiedGivenUnitsAndRemoved()
         Dim nodes As New List(Of String)
         Dim others = RunManager(Sub(f)
-                                    Find(Of Button)(f, "Btn_AddUserGroup").PerformClick()
+                                    AddCollectionAndGroup(f)
+                                    Tick(f, Path.Combine(famDir, "Chair.rfa"))
                                     Dim tree = Find(Of DevComponents.AdvTree.AdvTree)(f, "AdvTree2")
+                                    tree.SelectedNode = tree.Nodes(0)
+                                    Find(Of Button)(f, "BTN_CopyUserGroup").PerformClick()
                                     nodes.AddRange(tree.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))
+                                    Assert.Equal({"Default Tab", "Default Tab"}, Rows("SELECT t.TabName FROM Tabs t JOIN TabItems i ON i.TabID = t.TabID"))
+                                    tree.SelectedNode = tree.Nodes(0)
+                                    Member(Of ToolStripMenuItem)(f, "MetricCollectionToolStripMenuItem").PerformClick()
+                                    tree.SelectedNode = tree.Nodes(1)
+                                    Find(Of Button)(f, "Btn_removeuserGroup").PerformClick()
                                 End Sub)
         Assert.Empty(others)
-        Assert.Equal({"New User Group"}, nodes)
-        Assert.Equal({"New User Group|Both"}, Rows("SELECT UserGroupName, ColMetricImp FROM UserGroups"))
+        Assert.Equal({"New User Group", "New User Group (Copy)"}, nodes)
+        Assert.Equal({"New User Group|Metric"}, Rows("SELECT UserGroupName, ColMetricImp FROM UserGroups"))
         Assert.Equal(Rows("SELECT UserID FROM Users"), Rows("SELECT i.UserID FROM UserGroupItems i JOIN UserGroups g ON g.UserGroupID = i.UserGroupID"))
+        Assert.Equal({"New Group|Default Tab|Chair.rfa"}, Rows("SELECT g.GroupName, t.TabName, f.FamilyName FROM Groups g JOIN Tabs t ON t.TabGroupID = g.GroupID JOIN TabItems i ON i.TabID = t.TabID JOIN Family f ON f.FamilyID = i.FamilyID"))
     End Sub
 
     ''' <summary>A collection with one group, so the tab strip holds its 'Default Tab'.</summary>
@@ -308,5 +317,32 @@ Public Class ContentManagerTests
         Assert.Equal({"Search (2)", "Chair.rfa", "Desk.rfa"}, found(0))
         Assert.Equal({"Chair.rfa"}, found(1).Skip(1))
         Assert.Equal({"furniture", "oak"}, Rows("SELECT SearchString FROM SearchData WHERE UserName = '" & Environment.UserName & "'"))
+    End Sub
+
+    <Fact>
+    Public Sub GroupsAreRenamedInPlaceReorderedByDropAndRemovedWithTheirTabsAndChildren()
+        Dim others = RunManager(Sub(f)
+                                    AddCollectionAndGroup(f)
+                                    Find(Of Button)(f, "BTN_AddGroup").PerformClick()
+                                    Dim tree = Find(Of DevComponents.AdvTree.AdvTree)(f, "AdvTree2")
+                                    Dim collection = DirectCast(tree.Nodes(0), DevComponents.AdvTree.Node)
+                                    collection.Expand()
+                                    Dim first = DirectCast(collection.Nodes(0), DevComponents.AdvTree.Node)
+                                    Dim second = DirectCast(collection.Nodes(1), DevComponents.AdvTree.Node)
+                                    tree.SelectedNode = first
+                                    Find(Of Button)(f, "BTN_AddGroup").PerformClick()
+                                    first.Expand()
+                                    tree.SelectedNode = second
+                                    second.BeginEdit()
+                                    tree.Controls.OfType(Of TextBox)().Single().Text = "Doors"
+                                    second.EndEdit(False)
+                                    tree.DropNode(first, collection)
+                                    Assert.Equal({"Doors|0", "New Group|1"}, Rows("SELECT GroupName, GroupOrder FROM Groups WHERE GroupPar = GroupUser ORDER BY GroupOrder"))
+                                    tree.SelectedNode = first
+                                    Find(Of Button)(f, "BTN_RemoveGroup").PerformClick()
+                                End Sub)
+        Assert.Empty(others)
+        Assert.Equal({"Doors|Default Tab"}, Rows("SELECT g.GroupName, t.TabName FROM Groups g LEFT JOIN Tabs t ON t.TabGroupID = g.GroupID"))
+        Assert.Equal(1, Rows("SELECT TabID FROM Tabs").Count)
     End Sub
 End Class
