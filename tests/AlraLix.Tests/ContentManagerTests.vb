@@ -77,16 +77,23 @@ Public Class ContentManagerTests
 
     ''' <summary>Opens the manager as the palette does, runs the job on it once shown, then closes it.
     ''' Any other window that opens meanwhile (a message) is recorded and closed.</summary>
-    Private Function RunManager(job As Action(Of AlraLix.FBManUC)) As List(Of String)
+    Private Function RunManager(job As Action(Of AlraLix.FBManUC), Optional dialog As Func(Of Form, Boolean) = Nothing) As List(Of String)
         Dim others As New List(Of String)
         Dim failure As Exception = Nothing
         Dim started = False
+        ' Dialogs the job opens are answered (or closed and recorded) by a timer of their own, as the
+        ' job's timer does not tick again while the job runs.
+        Dim dialogs As New Timer With {.Interval = 200}
+        AddHandler dialogs.Tick, Sub()
+                                     For Each o In Application.OpenForms.Cast(Of Form)().Where(Function(x) Not TypeOf x Is AlraLix.FBManUC AndAlso x.Visible).ToList()
+                                         If dialog IsNot Nothing AndAlso dialog(o) Then Continue For
+                                         others.Add(o.GetType().Name & ": " & o.Text & " " & String.Join(" ", o.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                                         o.Close()
+                                     Next
+                                 End Sub
+        dialogs.Start()
         Dim timer As New Timer With {.Interval = 300}
         AddHandler timer.Tick, Sub()
-                                   For Each o In Application.OpenForms.Cast(Of Form)().Where(Function(x) Not TypeOf x Is AlraLix.FBManUC AndAlso x.Visible).ToList()
-                                       others.Add(o.GetType().Name & ": " & o.Text & " " & String.Join(" ", o.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
-                                       o.Close()
-                                   Next
                                    Dim f = Application.OpenForms.OfType(Of AlraLix.FBManUC)().FirstOrDefault()
                                    If started OrElse f Is Nothing OrElse Not f.Visible Then Return
                                    started = True
@@ -103,6 +110,7 @@ Public Class ContentManagerTests
             Call New AlraLix.runFromRevit().run(RevitHost.Host.UiApp, LicenceList, False, "2017")
         Finally
             timer.Dispose()
+            dialogs.Dispose()
         End Try
         If failure IsNot Nothing Then Throw New Exception("job failed; other windows: " & String.Join(" | ", others), failure)
         Return others
@@ -344,5 +352,34 @@ Public Class ContentManagerTests
         Assert.Empty(others)
         Assert.Equal({"Doors|Default Tab"}, Rows("SELECT g.GroupName, t.TabName FROM Groups g LEFT JOIN Tabs t ON t.TabGroupID = g.GroupID"))
         Assert.Equal(1, Rows("SELECT TabID FROM Tabs").Count)
+    End Sub
+
+    Private Shared Sub CallStrip(f As AlraLix.FBManUC, method As String, ParamArray args As Object())
+        Dim strip = Find(Of DevComponents.DotNetBar.SuperTabControl)(f, "TC_FamilyBrwoser")
+        GetType(DevComponents.DotNetBar.SuperTabControl).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(strip, args)
+    End Sub
+
+    <Fact>
+    Public Sub TabsAreRenamedByDoubleClickReorderedByDragAndDeletedWithTheirItemsOnClose()
+        Dim others = RunManager(Sub(f)
+                                    AddCollectionAndGroup(f)
+                                    ClickPlus(f)
+                                    Tick(f, Path.Combine(famDir, "Chair.rfa"))
+                                    CallStrip(f, "OnStripDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0))
+                                    Dim strip = Find(Of DevComponents.DotNetBar.SuperTabControl)(f, "TC_FamilyBrwoser")
+                                    Dim renamed = strip.SelectedTab
+                                    CallStrip(f, "MoveTab", renamed, 0)
+                                    Assert.Equal({"Chairs|0", "Default Tab|1"}, Rows("SELECT TabName, TabOrder FROM Tabs ORDER BY TabOrder"))
+                                    CallStrip(f, "CloseTab", renamed)
+                                End Sub,
+                                Function(d)
+                                    If Not TypeOf d Is AlraLix.frm_TabRename Then Return False
+                                    Find(Of TextBox)(d, "TextBox1").Text = "Chairs"
+                                    Find(Of Button)(d, "Button1").PerformClick()
+                                    Return True
+                                End Function)
+        Assert.Empty(others)
+        Assert.Equal({"Default Tab|1"}, Rows("SELECT TabName, TabOrder FROM Tabs"))
+        Assert.Empty(Rows("SELECT FamilyID FROM TabItems"))
     End Sub
 End Class
