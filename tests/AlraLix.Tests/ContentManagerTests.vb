@@ -29,7 +29,7 @@ Public Class ContentManagerTests
                 cmd.ExecuteNonQuery()
             End Using
         End Using
-        famDir = Path.Combine(tmp, "famDir")
+        famDir = Path.Combine(tmp, "lib")
         Directory.CreateDirectory(famDir)
         MakeFamily(Path.Combine(famDir, "Chair.rfa"), "Furniture")
         MakeFamily(Path.Combine(famDir, "Desk.rfa"), "Furniture")
@@ -381,5 +381,76 @@ Public Class ContentManagerTests
         Assert.Empty(others)
         Assert.Equal({"Default Tab|1"}, Rows("SELECT TabName, TabOrder FROM Tabs"))
         Assert.Empty(Rows("SELECT FamilyID FROM TabItems"))
+    End Sub
+
+    ''' <summary>Presses the named button of a dialog (a task dialog's buttons are named by their result).</summary>
+    Private Shared Function Press(d As Form, name As String) As Boolean
+        Dim b = d.Controls.Find(name, True).OfType(Of Button)().FirstOrDefault()
+        If b Is Nothing Then Return False
+        b.PerformClick()
+        Return True
+    End Function
+
+    Private Shared Function TabTree(f As AlraLix.FBManUC) As DevComponents.AdvTree.AdvTree
+        Return Find(Of DevComponents.DotNetBar.SuperTabControl)(f, "TC_FamilyBrwoser").SelectedPanel.Controls.OfType(Of DevComponents.AdvTree.AdvTree)().Single()
+    End Function
+
+    Private Shared Function TreeNode(tree As DevComponents.AdvTree.AdvTree, text As String) As DevComponents.AdvTree.Node
+        Return tree.Nodes.Cast(Of DevComponents.AdvTree.Node)().Single(Function(n) n.Text = text)
+    End Function
+
+    <Fact>
+    Public Sub ALiveSubFolderListsItsFilesIsRenamedAddedEmptyAndRemoved()
+        Dim listed As New List(Of String)
+        Dim others = RunManager(Sub(f)
+                                    AddCollectionAndGroup(f)
+                                    Tick(f, famDir)
+                                    Assert.Equal({"lib|True|" & famDir.Replace("'", "''")}, Rows("SELECT SubFolderName, Live, SubFolderPath FROM SubFolders"))
+                                    Assert.Equal({"Chair.rfa", "Desk.rfa"}, Rows("SELECT FamilyName FROM Family ORDER BY 1"))
+                                    MakeFamily(Path.Combine(famDir, "Stool.rfa"), "Furniture")
+                                    Dim folder = TreeNode(TabTree(f), "lib")
+                                    folder.Expand()
+                                    listed.AddRange(folder.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))
+                                    TabTree(f).SelectedNode = folder
+                                    Member(Of ToolStripMenuItem)(f, "CMS_RenameSubFolder").PerformClick()
+                                    TabTree(f).Controls.OfType(Of TextBox)().Single().Text = "Library"
+                                    folder.EndEdit(False)
+                                    Member(Of ToolStripMenuItem)(f, "ToolStripMenuItem4").PerformClick()
+                                    Assert.Equal({"Default Sub Folder|NoPath", "Library|" & famDir}, Rows("SELECT SubFolderName, SubFolderPath FROM SubFolders ORDER BY 1"))
+                                    Dim stool = TreeNode(TabTree(f), "Library")
+                                    stool.Expand()
+                                    TabTree(f).SelectedNode = stool.Nodes.Cast(Of DevComponents.AdvTree.Node)().Single(Function(n) n.Text = "Stool.rfa")
+                                    Member(Of ToolStripMenuItem)(f, "CMS_RemoveSelectedFamiliesToolStripMenuItem").PerformClick()
+                                    TabTree(f).SelectedNode = TreeNode(TabTree(f), "Default Sub Folder")
+                                    Member(Of ToolStripMenuItem)(f, "CMS_RemoveSubFolder").PerformClick()
+                                End Sub,
+                                Function(d) Press(d, "btnOK") OrElse Press(d, "Yes"))
+        Assert.Empty(others)
+        Assert.Equal({"Chair.rfa", "Desk.rfa", "Stool.rfa"}, listed)
+        Assert.Equal({"Library"}, Rows("SELECT SubFolderName FROM SubFolders"))
+        Assert.True(File.Exists(Path.Combine(famDir, "tmp", "Stool.rfa")))
+        Assert.False(File.Exists(Path.Combine(famDir, "Stool.rfa")))
+    End Sub
+
+    <Fact>
+    Public Sub FamilyDetailsRatesAFamilyOncePerUser()
+        Dim shown As String = Nothing
+        Dim others = RunManager(Sub(f)
+                                    AddCollectionAndGroup(f)
+                                    Tick(f, Path.Combine(famDir, "Chair.rfa"))
+                                    TabTree(f).SelectedNode = TreeNode(TabTree(f), "Chair.rfa")
+                                    Member(Of ToolStripMenuItem)(f, "ToolStripMenuItem2").PerformClick()
+                                End Sub,
+                                Function(d)
+                                    If Not TypeOf d Is AlraLix.frm_mmbClick Then Return False
+                                    shown = d.Text
+                                    Dim stars = Find(Of DevComponents.DotNetBar.Controls.RatingStar)(d, "RatingStar_Average")
+                                    stars.Rating = 3
+                                    stars.Rating = 4
+                                    Return Press(d, "Button1")
+                                End Function)
+        Assert.Empty(others)
+        Assert.NotNull(shown)
+        Assert.Equal({"Chair.rfa|" & Environment.UserName & "|4"}, Rows("SELECT f.FamilyName, r.UserName, r.Rating FROM Rating r JOIN Family f ON f.FamilyID = r.FamilyID"))
     End Sub
 End Class
