@@ -22,6 +22,8 @@ Public Class ContentManagerTests
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config)
         Environment.CurrentDirectory = tmp
         Directory.CreateDirectory("C:\ProgramData\PriraVia\Family Browser R2")
+        ' The same folder as the files written into it are found under MONO_IOMAP (C:/ProgramData/...).
+        Directory.CreateDirectory(Path.Combine(tmp, "C:", "ProgramData", "PriraVia", "Family Browser R2"))
         db = Path.Combine(dbDir, "FBDB2017.db")
         Using c As New SQLiteConnection("Data Source=" & db)
             c.Open()
@@ -102,7 +104,7 @@ Public Class ContentManagerTests
                                    Catch ex As Exception
                                        failure = ex
                                    Finally
-                                       f.Close()
+                                       If Not f.IsDisposed Then f.Close()
                                    End Try
                                End Sub
         timer.Start()
@@ -452,5 +454,61 @@ Public Class ContentManagerTests
         Assert.Empty(others)
         Assert.NotNull(shown)
         Assert.Equal({"Chair.rfa|" & Environment.UserName & "|4"}, Rows("SELECT f.FamilyName, r.UserName, r.Rating FROM Rating r JOIN Family f ON f.FamilyID = r.FamilyID"))
+    End Sub
+
+    ''' <summary>Chooses the folder in the folder picker (Mono's FolderBrowserDialog) and presses OK.</summary>
+    Private Shared Function PickFolder(d As Form, folder As String) As Boolean
+        Dim all As New List(Of Control)
+        Dim walk As Action(Of Control) = Sub(c)
+                                             all.Add(c)
+                                             For Each ch As Control In c.Controls
+                                                 walk(ch)
+                                             Next
+                                         End Sub
+        walk(d)
+        Dim tree = all.FirstOrDefault(Function(c) c.GetType().Name = "FolderBrowserTreeView")
+        If tree Is Nothing Then Return False
+        ' As a click on the folder's node does: the dialog's path becomes the folder's.
+        Dim picker = tree.GetType().GetField("parentDialog", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(tree)
+        picker.GetType().GetField("selectedPath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(picker, folder)
+        all.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+        Return True
+    End Function
+
+    <Fact>
+    Public Sub IconSizeResizesThePicturesTheDatabaseMovesToAFolderWithOneAndCloseCloses()
+        Dim other = Path.Combine(tmp, "other")
+        Directory.CreateDirectory(other)
+        File.Copy(db, Path.Combine(other, "FBDB2017.db"))
+        Using c As New SQLiteConnection("Data Source=" & Path.Combine(other, "FBDB2017.db"))
+            c.Open()
+            Using cmd As New SQLiteCommand("INSERT INTO UserGroups (UserGroupID, UserGroupName, UserGroupOrder, ColMetricImp) VALUES ('x', 'Existing', 0, 'Both')", c)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim widths As New List(Of Integer)
+        Dim asked As New List(Of String)
+        Dim collections As String() = Nothing
+        Dim closed As Boolean
+        Dim others = RunManager(Sub(f)
+                                    AddCollectionAndGroup(f)
+                                    Tick(f, Path.Combine(famDir, "Chair.rfa"))
+                                    Find(Of TextBox)(f, "txtBx_IconSize").Text = "128"
+                                    widths.Add(TreeNode(TabTree(f), "Chair.rfa").Image.Width)
+                                    Find(Of Button)(f, "Button1").PerformClick()
+                                    collections = Find(Of DevComponents.AdvTree.AdvTree)(f, "AdvTree2").Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text).ToArray()
+                                    Find(Of Button)(f, "Button8").PerformClick()
+                                    closed = f.IsDisposed OrElse Not f.Visible
+                                End Sub,
+                                Function(d)
+                                    If PickFolder(d, other) Then Return True
+                                    If d.Text = "Existign DB Found" OrElse d.Text = "New or Copy" Then asked.Add(d.Text)
+                                    Return Press(d, "CommandLink2")
+                                End Function)
+        Assert.Empty(others)
+        Assert.Equal({128}, widths)
+        Assert.Equal({"Existign DB Found"}, asked)
+        Assert.Equal({"Existing"}, collections)
+        Assert.True(closed)
     End Sub
 End Class
