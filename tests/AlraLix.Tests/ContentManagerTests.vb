@@ -192,16 +192,32 @@ Public Class ContentManagerTests
     End Sub
 
     <Fact>
-    Public Sub AddGroupAddsItsDefaultTabAndThePickerOpensIt()
-        Dim tabs As String() = Nothing
-        RunManager(Sub(f)
-                       AddCollectionAndGroup(f)
-                       tabs = TabTexts(f)
-                   End Sub)
-        Dim collection = Rows("SELECT UserGroupID FROM UserGroups").Single()
-        Assert.Equal({"New Group|" & collection & "|" & collection}, Rows("SELECT GroupName, GroupPar, GroupUser FROM Groups"))
-        Assert.Equal({"Default Tab|0"}, Rows("SELECT TabName, TabOrder FROM Tabs"))
-        Assert.Equal({"Default Tab"}, tabs)
+    Public Sub ThePickersListAUsersCollectionsAndOpenAGroupsTabsInOrder()
+        Exec("INSERT INTO Users (UserID, UserName, UserType) VALUES ('o', 'other', 'User')")
+        Dim seen As New List(Of String)
+        Dim others = RunManager(Sub(f)
+                                    AddCollectionAndGroup(f)
+                                    Find(Of Button)(f, "BTN_AddGroup").PerformClick()
+                                    Dim picker = Find(Of DevComponents.DotNetBar.Controls.ComboTree)(f, "CT_GroupSelector")
+                                    Dim groups = DirectCast(picker.AdvTree.Nodes(0), DevComponents.AdvTree.Node).Nodes.Cast(Of DevComponents.AdvTree.Node)().ToList()
+                                    picker.SelectedNode = groups(1)
+                                    ClickPlus(f)
+                                    CallStrip(f, "MoveTab", Find(Of DevComponents.DotNetBar.SuperTabControl)(f, "TC_FamilyBrwoser").SelectedTab, 0)
+                                    picker.SelectedNode = groups(0)
+                                    picker.SelectedNode = groups(1)
+                                    Dim strip = Find(Of DevComponents.DotNetBar.SuperTabControl)(f, "TC_FamilyBrwoser")
+                                    seen.Add(String.Join(",", TabTexts(f)) & " open:" & strip.SelectedTab.Text)
+                                    ' A collection of the other user's alone (a user new to the database gets every collection).
+                                    Exec("INSERT INTO UserGroups (UserGroupID, UserGroupName, UserGroupOrder, ColMetricImp) VALUES ('t', 'Theirs', 0, 'Both')")
+                                    Exec("INSERT INTO UserGroupItems (UserGroupItemsID, UserID, UserGroupID, UserGroupOrder) VALUES ('i', 'o', 't', '0')")
+                                    Dim users = Find(Of DevComponents.DotNetBar.Controls.ComboTree)(f, "CT_User")
+                                    users.SelectedNode = users.AdvTree.Nodes.Cast(Of DevComponents.AdvTree.Node)().Single(Function(n) n.Text = Environment.UserName)
+                                    seen.Add(String.Join(",", picker.AdvTree.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text)))
+                                    users.SelectedNode = users.AdvTree.Nodes.Cast(Of DevComponents.AdvTree.Node)().Single(Function(n) n.Text = "other")
+                                    seen.Add(String.Join(",", picker.AdvTree.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text)))
+                                End Sub)
+        Assert.Empty(others)
+        Assert.Equal({"New Tab,Default Tab open:New Tab", "New User Group", "Theirs,New User Group"}, seen)
     End Sub
 
     <Fact>
