@@ -16,6 +16,7 @@ Namespace DevComponents.DotNetBar
     End Enum
 
     Public Enum eDotNetBarStyle
+        Office2000
         OfficeXP
         Office2003
         VS2005
@@ -77,6 +78,7 @@ Namespace DevComponents.DotNetBar
         Office2010BackstageBlue
         OneNote2007
         VisualStudio2008Dock
+        VisualStudio2008Document
         WinMediaPlayer12
         Office2013
     End Enum
@@ -91,6 +93,7 @@ Namespace DevComponents.DotNetBar
     Public Enum eBallonStyle
         Balloon
         Alert
+        Office2007Alert
     End Enum
 
     ' An item shown by a control (a tile panel, a tab strip, a bar): it has a name and a text, holds sub-items

@@ -16,8 +16,9 @@ Namespace Autodesk.Revit.ApplicationServices
         ''' <summary>Opens a project or family file as a document of this application (a project with the elements its file names, see ProjectFiles.vb).</summary>
         Public Function OpenDocumentFile(fileName As String) As DB.Document
             If Not File.Exists(fileName) Then Throw New FileNotFoundException("The file does not exist.", fileName)
-            Dim doc = New DB.Document With {.PathName = fileName, .Title = Path.GetFileNameWithoutExtension(fileName),
+            Dim doc As New DB.Document With {.PathName = fileName, .Title = Path.GetFileNameWithoutExtension(fileName),
                 .IsFamilyDocument = fileName.EndsWith(".rfa", StringComparison.OrdinalIgnoreCase), .Application = Me}
+            Documents.Add(doc)
             If Not doc.IsFamilyDocument Then doc.ReadElements()
             Return doc
         End Function
