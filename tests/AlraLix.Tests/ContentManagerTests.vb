@@ -527,4 +527,37 @@ Public Class ContentManagerTests
         Assert.Equal({"Existing"}, collections)
         Assert.True(closed)
     End Sub
+
+    <Fact>
+    Public Sub DropsMoveFamiliesAndSubFoldersInTheTabsTree()
+        Dim names As New Queue(Of String)({"A", "B"})
+        Dim others = RunManager(Sub(f)
+                                    AddCollectionAndGroup(f)
+                                    Tick(f, Path.Combine(famDir, "Chair.rfa"))
+                                    Member(Of ToolStripMenuItem)(f, "ToolStripMenuItem4").PerformClick()
+                                    Member(Of ToolStripMenuItem)(f, "ToolStripMenuItem4").PerformClick()
+                                    Dim drop = Sub(text As String, target As String)
+                                                   Dim tree = TabTree(f)
+                                                   tree.SelectedNode = TreeNode(tree, text)
+                                                   tree.DropNode(tree.SelectedNode, If(target Is Nothing, Nothing, TreeNode(tree, target)))
+                                               End Sub
+                                    drop("Chair.rfa", "A")
+                                    drop("B", "A")
+                                    Assert.Equal({"A|Chair.rfa"}, Rows("SELECT s.SubFolderName, f.FamilyName FROM SubFolderItems i JOIN SubFolders s ON s.SubFolderID = i.SubFolderID JOIN Family f ON f.FamilyID = i.FamilyID"))
+                                    Assert.Empty(Rows("SELECT FamilyID FROM TabItems"))
+                                    Dim a = TreeNode(TabTree(f), "A")
+                                    a.Expand()
+                                    TabTree(f).SelectedNode = a.Nodes.Cast(Of DevComponents.AdvTree.Node)().Single(Function(n) n.Text = "Chair.rfa")
+                                    TabTree(f).DropNode(TabTree(f).SelectedNode, Nothing)
+                                End Sub,
+                                Function(d)
+                                    If Not TypeOf d Is AlraLix.frm_LiveLink Then Return False
+                                    Find(Of TextBox)(d, "txtName").Text = names.Dequeue()
+                                    Return Press(d, "btnOK")
+                                End Function)
+        Assert.Empty(others)
+        Assert.Equal({"A|root", "B|A"}, Rows("SELECT s.SubFolderName, coalesce(p.SubFolderName, s.ParantID) FROM SubFolders s LEFT JOIN SubFolders p ON p.SubFolderID = s.ParantID ORDER BY 1"))
+        Assert.Equal({"Chair.rfa"}, Rows("SELECT f.FamilyName FROM TabItems i JOIN Family f ON f.FamilyID = i.FamilyID"))
+        Assert.Empty(Rows("SELECT FamilyID FROM SubFolderItems"))
+    End Sub
 End Class
