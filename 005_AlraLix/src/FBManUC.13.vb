@@ -17,8 +17,8 @@ Partial Public Class FBManUC
         ' The capture file in My Documents is used as it stands. Any other family takes its
         ' preview from an Images folder beside the .rfa with the same base name. For example,
         ' C:\Lib\Door.rfa maps to C:\Lib\Images\Door.jpg. This is an exact, case-sensitive string
-        ' match on the full path.
-        If fi.FullName = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\fb_Capture.jpg" Then
+        ' match on the full path, both as FileInfo gives it.
+        If fi.FullName = New FileInfo(My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\fb_Capture.jpg").FullName Then
             imgPath = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\fb_Capture.jpg"
         Else
             imgPath = fi.DirectoryName & "\Images\" & fi.Name.Replace(".rfa", ".jpg")

@@ -560,4 +560,33 @@ Public Class ContentManagerTests
         Assert.Equal({"Chair.rfa"}, Rows("SELECT f.FamilyName FROM TabItems i JOIN Family f ON f.FamilyID = i.FamilyID"))
         Assert.Empty(Rows("SELECT FamilyID FROM SubFolderItems"))
     End Sub
+
+    <Fact>
+    Public Sub ScreenCaptureStoresThePictureFbCaptureLeaves()
+        ' fb_Capture.exe beside the add-in, here a script that leaves a 50 px picture in the documents folder.
+        Dim picture = Path.Combine(tmp, "shot.jpg")
+        Using bmp As New System.Drawing.Bitmap(50, 50)
+            bmp.Save(picture, System.Drawing.Imaging.ImageFormat.Jpeg)
+        End Using
+        Dim capture = Path.Combine(Path.GetDirectoryName(GetType(AlraLix.FBManUC).Assembly.Location), "fb_Capture.exe")
+        File.WriteAllText(capture, "#!/bin/sh" & vbLf & "cp '" & picture & "' """ & Microsoft.VisualBasic.FileIO.SpecialDirectories.MyDocuments & "/fb_Capture.jpg""" & vbLf)
+        Process.Start("chmod", "+x """ & capture & """").WaitForExit()
+        Try
+            Dim others = RunManager(Sub(f)
+                                        AddCollectionAndGroup(f)
+                                        Tick(f, Path.Combine(famDir, "Chair.rfa"))
+                                        TabTree(f).SelectedNode = TreeNode(TabTree(f), "Chair.rfa")
+                                        Member(Of ToolStripMenuItem)(f, "ScreenCaptureFamilyIconToolStripMenuItem").PerformClick()
+                                    End Sub)
+            Assert.Empty(others)
+        Finally
+            File.Delete(capture)
+        End Try
+        Using c As New SQLiteConnection("Data Source=" & db)
+            c.Open()
+            Using cmd As New SQLiteCommand("SELECT Image FROM Family", c), ms As New MemoryStream(DirectCast(cmd.ExecuteScalar(), Byte())), img = System.Drawing.Image.FromStream(ms)
+                Assert.Equal(50, img.Width)
+            End Using
+        End Using
+    End Sub
 End Class
