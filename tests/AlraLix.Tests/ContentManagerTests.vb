@@ -451,8 +451,9 @@ Public Class ContentManagerTests
     End Sub
 
     <Fact>
-    Public Sub FamilyDetailsRatesAFamilyOncePerUser()
-        Dim shown As String = Nothing
+    Public Sub FamilyDetailsRatesOncePerUserTagsShowsStarDetailsAndReIndexes()
+        Dim stars As String = Nothing
+        Dim stage = 0
         Dim others = RunManager(Sub(f)
                                     AddCollectionAndGroup(f)
                                     Tick(f, Path.Combine(famDir, "Chair.rfa"))
@@ -460,16 +461,32 @@ Public Class ContentManagerTests
                                     Member(Of ToolStripMenuItem)(f, "ToolStripMenuItem2").PerformClick()
                                 End Sub,
                                 Function(d)
+                                    If TypeOf d Is AlraLix.frm_starDetails Then
+                                        stars = Find(Of Control)(d, "LabelOverAllAverage").Text & " " & Find(Of Control)(d, "FourStarPerc").Text
+                                        d.Close()
+                                        Return True
+                                    End If
                                     If Not TypeOf d Is AlraLix.frm_mmbClick Then Return False
-                                    shown = d.Text
-                                    Dim stars = Find(Of DevComponents.DotNetBar.Controls.RatingStar)(d, "RatingStar_Average")
-                                    stars.Rating = 3
-                                    stars.Rating = 4
-                                    Return Press(d, "Button1")
+                                    stage += 1
+                                    If stage = 1 Then
+                                        Dim rating = Find(Of DevComponents.DotNetBar.Controls.RatingStar)(d, "RatingStar_Average")
+                                        rating.Rating = 3
+                                        rating.Rating = 4
+                                        Find(Of DevComponents.DotNetBar.Controls.TokenEditor)(d, "TokenEditor1").SelectedTokens.Add(New DevComponents.DotNetBar.Controls.EditToken("oak"))
+                                        Press(d, "Button2")
+                                        ' The star details open from the link, while this dialog stays open.
+                                        Dim link = Find(Of LinkLabel)(d, "LinkLabel1")
+                                        d.BeginInvoke(Sub() GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))}))
+                                    ElseIf stars IsNot Nothing Then
+                                        Press(d, "Button1")
+                                    End If
+                                    Return True
                                 End Function)
         Assert.Empty(others)
-        Assert.NotNull(shown)
+        Assert.Equal("4 out of 5 stars 100%", stars)
         Assert.Equal({"Chair.rfa|" & Environment.UserName & "|4"}, Rows("SELECT f.FamilyName, r.UserName, r.Rating FROM Rating r JOIN Family f ON f.FamilyID = r.FamilyID"))
+        Assert.Equal({"oak"}, Rows("SELECT Tag FROM Tags"))
+        Assert.Equal({"Chair 600|600 mm"}, Rows("SELECT t.TypeName, p.parmValue FROM FamilyTypes t JOIN Parameters p ON p.typeID = t.TypeID"))
     End Sub
 
     ''' <summary>Chooses the folder in the folder picker (Mono's FolderBrowserDialog) and presses OK.</summary>
