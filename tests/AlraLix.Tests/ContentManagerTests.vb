@@ -60,6 +60,7 @@ Public Class ContentManagerTests
             Using st = root.CreateStream("RevitPreview4.0")
                 st.Write(png, 0, png.Length)
             End Using
+            If category Is Nothing Then Return
             Dim xml = System.Text.Encoding.UTF8.GetBytes(atom)
             Using st = root.CreateStream("PartAtom")
                 st.Write(xml, 0, xml.Length)
@@ -290,16 +291,26 @@ Public Class ContentManagerTests
     End Function
 
     <Fact>
-    Public Sub ALinkedFamilyIsIndexedWhenAutoIndexIsOn()
+    Public Sub ALinkedFamilyIsIndexedWhenAutoIndexIsOnAndErrorsShowTheLogButton()
+        Dim errorShown As Boolean
+        Dim logged As String = Nothing
+        ' A family file without a part atom of its own: its types can't be read.
+        MakeFamily(Path.Combine(famDir, "Bare.rfa"), Nothing)
         Dim others = RunManager(Sub(f)
                                     AddCollectionAndGroup(f)
                                     Find(Of CheckBox)(f, "CheckBox1").Checked = True
                                     Tick(f, Path.Combine(famDir, "Chair.rfa"))
                                     WaitFor(Function() Rows("SELECT Status FROM Family").Contains("Indexed") AndAlso Rows("SELECT 1 FROM Parameters").Any())
+                                    Tick(f, Path.Combine(famDir, "Bare.rfa"))
+                                    WaitFor(Function() Find(Of Control)(f, "Btn_ErroLog").Visible)
+                                    errorShown = Find(Of Control)(f, "Btn_ErroLog").Visible
+                                    logged = File.ReadAllText(Path.Combine(tmp, "config", "TORBEFEN R2", "2017", "xml", "error.txt"))
                                     Find(Of CheckBox)(f, "CheckBox1").Checked = False
                                 End Sub)
         Assert.Empty(others)
-        Assert.Equal({"Chair.rfa|Furniture|Indexed"}, Rows("SELECT FamilyName, FamilyCat, Status FROM Family"))
+        Assert.True(errorShown)
+        Assert.Contains("Bare.xml", logged)
+        Assert.Equal({"Bare.rfa||Indexed", "Chair.rfa|Furniture|Indexed"}, Rows("SELECT FamilyName, FamilyCat, Status FROM Family ORDER BY 1"))
         Assert.Equal({"Chair 600|Width|Length|600 mm"}, Rows("SELECT t.TypeName, p.parmName, p.parmType, p.parmValue FROM FamilyTypes t JOIN Parameters p ON p.typeID = t.TypeID"))
     End Sub
 
