@@ -1,5 +1,5 @@
 ' Stand-in for the LogicNP FolderView control (LogicNP.FolderViewControl): a WinForms TreeView over the
-' real file system. The roots are the file-system root and the user's home folder; a folder's
+' real file system. Under Desktop are the user's home folder and Computer (the file-system root); a folder's
 ' entries are read when it is first expanded, each raising NodeAdd (whose handler may delete it).
 ' Custom nodes with their own icons can be added anywhere. Checking and expanding raise
 ' BeforeCheck/AfterCheck and BeforeExpand/AfterExpand; BeforeNodeSort and CompareNodes order the
@@ -240,10 +240,17 @@ Namespace LogicNP.FolderViewControl
             If initialized Then Return
             initialized = True
             RaiseEvent Initialize(Me, New InitializeEventArgs())
+            ' As the control shows the shell: Desktop at the top, holding the home folder and the
+            ' computer, which holds the file-system root (so a file sits at least three levels down).
             Dim home = Environment.GetFolderPath(Environment.SpecialFolder.UserProfile)
-            For Each root In {home, Path.GetPathRoot(home)}
-                If root <> "" AndAlso Directory.Exists(root) Then AddEntry(MyBase.Nodes, root, root, True)
-            Next
+            Dim desktop As New FOVTreeNode("Desktop", home, True, True) With {.Loaded = True, .ShowCheckBox = False}
+            Dim computer As New FOVTreeNode("Computer", "", True, True) With {.Loaded = True, .ShowCheckBox = False}
+            MyBase.Nodes.Add(desktop)
+            If home <> "" AndAlso Directory.Exists(home) Then AddEntry(desktop.Nodes, home, home, True)
+            desktop.Nodes.Add(computer)
+            AddEntry(computer.Nodes, Path.GetPathRoot(If(home, "/")), Path.GetPathRoot(If(home, "/")), True)
+            desktop.Expand()
+            computer.Expand()
         End Sub
 
         Protected Overrides Sub OnHandleCreated(e As EventArgs)
