@@ -617,4 +617,29 @@ Public Class ContentManagerTests
             End Using
         End Using
     End Sub
+
+    <Fact>
+    Public Sub UntickingAFolderLinkedFileByFileUnlinksItsFamiliesFromTheTab()
+        Dim linked As List(Of String) = Nothing
+        Dim others = RunManager(Sub(f)
+                                    AddCollectionAndGroup(f)
+                                    Tick(f, famDir)
+                                    linked = Rows("SELECT f.FamilyName || '|' || i.Live FROM TabItems i JOIN Family f ON f.FamilyID = i.FamilyID ORDER BY 1")
+                                    ' Opened, the folder shows its linked files ticked, and itself with them.
+                                    Find(Of LogicNP.FolderViewControl.FolderView)(f, "FolderView1").Nodes.First(Function(n) n.Path = famDir).Expand()
+                                    Tick(f, famDir, False)
+                                End Sub,
+                                Function(d)
+                                    If Not TypeOf d Is AlraLix.frm_LiveLink Then Return False
+                                    For Each box In d.Controls.OfType(Of CheckBox)()
+                                        box.Checked = False
+                                    Next
+                                    Find(Of TextBox)(d, "txtName").Text = ""
+                                    Return Press(d, "btnOK")
+                                End Function)
+        Assert.Empty(others)
+        Assert.Equal({"Chair.rfa|False", "Desk.rfa|False"}, linked)
+        Assert.Empty(Rows("SELECT FamilyID FROM TabItems"))
+        Assert.Equal({"Chair.rfa", "Desk.rfa"}, Rows("SELECT FamilyName FROM Family ORDER BY 1"))
+    End Sub
 End Class
