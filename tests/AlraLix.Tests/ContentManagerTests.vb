@@ -45,7 +45,8 @@ Public Class ContentManagerTests
         End Using
     End Sub
 
-    ''' <summary>A family file as Revit keeps one: a compound file with its preview picture and its part atom.</summary>
+    ''' <summary>A family file as Revit keeps one: a compound file with its preview picture and its part atom
+    ''' (none without a category).</summary>
     Private Shared Sub MakeFamily(file As String, category As String)
         Dim png As Byte()
         Using bmp As New System.Drawing.Bitmap(32, 32), ms As New MemoryStream()
@@ -187,7 +188,7 @@ Public Class ContentManagerTests
         Dim node = fv.Nodes.First(Function(n) n.Path = "/")
         For Each part In file.Split("/"c).Where(Function(p) p <> "").Concat(If(inside, {}))
             node.Expand()
-            node = node.GetChildNodes(True).First(Function(n) n.Text = part)
+            node = node.GetChildNodes(True).First(Function(n) n.DisplayName = part)
         Next
         node.Checked = checked
     End Sub
@@ -641,5 +642,35 @@ Public Class ContentManagerTests
         Assert.Equal({"Chair.rfa|False", "Desk.rfa|False"}, linked)
         Assert.Empty(Rows("SELECT FamilyID FROM TabItems"))
         Assert.Equal({"Chair.rfa", "Desk.rfa"}, Rows("SELECT FamilyName FROM Family ORDER BY 1"))
+    End Sub
+
+    <Fact>
+    Public Sub ALiveFolderOnATabRegistersNewFamiliesAndIsUnlinkedOnUntick()
+        Dim listed As New List(Of String)
+        Dim registered As List(Of String) = Nothing
+        Dim others = RunManager(Sub(f)
+                                    AddCollectionAndGroup(f)
+                                    Tick(f, famDir)
+                                    Assert.Equal({"FB_Folder|True"}, Rows("SELECT f.FamilyName, i.Live FROM TabItems i JOIN Family f ON f.FamilyID = i.FamilyID"))
+                                    MakeFamily(Path.Combine(famDir, "Stool.rfa"), "Furniture")
+                                    Dim strip = Find(Of DevComponents.DotNetBar.SuperTabControl)(f, "TC_FamilyBrwoser")
+                                    strip.SelectedTab.PerformClick()
+                                    listed.AddRange(TabTree(f).Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))
+                                    registered = Rows("SELECT FamilyName FROM Family ORDER BY 1")
+                                    Find(Of LogicNP.FolderViewControl.FolderView)(f, "FolderView1").Nodes.First(Function(n) n.Path = famDir).Expand()
+                                    Tick(f, famDir, False)
+                                End Sub,
+                                Function(d)
+                                    If Not TypeOf d Is AlraLix.frm_LiveLink Then Return False
+                                    d.Controls.OfType(Of CheckBox)().Single(Function(b) b.Text.StartsWith("Link the folder as a sub folder")).Checked = False
+                                    Find(Of TextBox)(d, "txtName").Text = ""
+                                    Return Press(d, "btnOK")
+                                End Function)
+        Assert.Empty(others)
+        Assert.Equal({"Chair.rfa", "Desk.rfa", "Stool.rfa"}, listed)
+        Assert.Equal({"Chair.rfa", "Desk.rfa", "FB_Folder", "Stool.rfa"}, registered)
+        ' Unlinked, the folder and its families, which no tab references, are gone.
+        Assert.Empty(Rows("SELECT FamilyID FROM TabItems"))
+        Assert.Empty(Rows("SELECT FamilyName FROM Family"))
     End Sub
 End Class
