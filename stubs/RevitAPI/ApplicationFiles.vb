@@ -13,18 +13,26 @@ Namespace Autodesk.Revit.ApplicationServices
             Running = Me
         End Sub
 
-        ''' <summary>Opens a project or family file as a document of this application (its model is not read here).</summary>
+        ''' <summary>Opens a project or family file as a document of this application (a project with the elements its file names, see ProjectFiles.vb).</summary>
         Public Function OpenDocumentFile(fileName As String) As DB.Document
             If Not File.Exists(fileName) Then Throw New FileNotFoundException("The file does not exist.", fileName)
             Dim doc As New DB.Document With {.PathName = fileName, .Title = Path.GetFileNameWithoutExtension(fileName),
                 .IsFamilyDocument = fileName.EndsWith(".rfa", StringComparison.OrdinalIgnoreCase), .Application = Me}
             Documents.Add(doc)
+            If Not doc.IsFamilyDocument Then doc.ReadElements()
             Return doc
         End Function
 
-        ''' <summary>Writes the Atom XML describing a family file: its title (the family name), file and date.</summary>
+        ''' <summary>Writes the Atom XML describing a family file: the part atom the file holds (its "PartAtom"
+        ''' stream, with category, types and parameters), else its title (the family name), file and date.</summary>
         Public Sub ExtractPartAtomFromFamilyFile(familyFilePath As String, xmlFilePath As String)
             If Not File.Exists(familyFilePath) Then Throw New FileNotFoundException("The family file does not exist.", familyFilePath)
+            Dim held = PartAtomHeld(familyFilePath)
+            If held IsNot Nothing Then
+                If Path.GetDirectoryName(xmlFilePath) <> "" Then Directory.CreateDirectory(Path.GetDirectoryName(xmlFilePath))
+                XDocument.Parse(held).Save(xmlFilePath)
+                Return
+            End If
             Dim atom As XNamespace = "http://www.w3.org/2005/Atom"
             Dim doc As New XDocument(New XElement(atom + "entry",
                 New XElement(atom + "title", Path.GetFileNameWithoutExtension(familyFilePath)),
@@ -34,6 +42,17 @@ Namespace Autodesk.Revit.ApplicationServices
             If dir <> "" Then Directory.CreateDirectory(dir)
             doc.Save(xmlFilePath)
         End Sub
+
+        ''' <summary>The text of the file's "PartAtom" stream, or Nothing when it is no compound file or has none.</summary>
+        Private Shared Function PartAtomHeld(file As String) As String
+            Try
+                Using root = OpenMcdf.RootStorage.OpenRead(file), s = root.OpenStream("PartAtom"), r As New StreamReader(s)
+                    Return r.ReadToEnd()
+                End Using
+            Catch ex As Exception
+                Return Nothing
+            End Try
+        End Function
     End Class
 
 End Namespace
