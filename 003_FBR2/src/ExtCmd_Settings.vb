@@ -18,7 +18,8 @@ Public Class ExtCmd_Settings
             Dim asm As Assembly
 
             Dim AsmBytes() As Byte = IO.File.ReadAllBytes(strDir & "\AlraLix.dll")
-            asm = Assembly.Load(AsmBytes)
+            ' Loaded from its file, so that AlraLix finds its own folder (Location) beside the add-in.
+            asm = Assembly.LoadFrom(strDir & "\AlraLix.dll")
 
             Dim t As Type
 

@@ -1,6 +1,6 @@
 ' Stand-in for DevComponents DotNetBar for Windows Forms: the members the user manager (frm_Main) uses
 ' besides those in the other files: the Metro tab panel, tab item and application button of the Metro
-' shell, the label item's look, the progress bar's kind, and of SuperGrid the combo editor, the column
+' shell, the label item's look, and of SuperGrid the combo editor, the column
 ' settings, a row made from a list of strings, an element's parent, a cell's panel and column, a
 ' column looked up by its name, and collapsing every row of a panel.
 Imports System.Drawing
@@ -18,11 +18,6 @@ Namespace DevComponents.DotNetBar
         All = 15
     End Enum
 
-    Public Enum eProgressItemType
-        Standard
-        Marquee
-    End Enum
-
     Partial Public Class LabelItem
         Public Property BackColor As Color = Color.Empty
         Public Property ForeColor As Color = Color.Empty
@@ -32,27 +27,6 @@ Namespace DevComponents.DotNetBar
         Public Property PaddingLeft As Integer
         Public Property PaddingTop As Integer
         Public Property SingleLineColor As Color = Color.Empty
-    End Class
-
-End Namespace
-
-Namespace DevComponents.DotNetBar.Controls
-
-    Partial Public Class ProgressBarX
-        Private _type As eProgressItemType
-
-        Public Property TextVisible As Boolean
-
-        ''' <summary>Standard shows Value; Marquee shows work going on.</summary>
-        Public Property ProgressType As eProgressItemType
-            Get
-                Return _type
-            End Get
-            Set(value As eProgressItemType)
-                _type = value
-                Style = If(value = eProgressItemType.Marquee, ProgressBarStyle.Marquee, ProgressBarStyle.Continuous)
-            End Set
-        End Property
     End Class
 
 End Namespace

@@ -7,25 +7,13 @@ Namespace Autodesk.Revit.DB
 
     Public Enum BuiltInParameter
         INVALID = -1
+        VIEW_DEPENDENCY
     End Enum
 
     Public Enum BuiltInCategory
         INVALID = -1
         OST_IOSModelGroups = -2000095
         OST_IOSDetailGroups = -2000096
-    End Enum
-
-    Public Enum ViewType
-        Undefined
-        FloorPlan
-        CeilingPlan
-        Elevation
-        ThreeD
-        Schedule
-        DrawingSheet
-        DraftingView
-        Legend
-        Section
     End Enum
 
     Public Enum DisplayUnit
@@ -245,6 +233,7 @@ Namespace Autodesk.Revit.DB
 
         Public Function Close(saveModified As Boolean) As Boolean
             IsClosed = True
+            If Application IsNot Nothing Then Application.Documents.Remove(Me)
             Return True
         End Function
 
