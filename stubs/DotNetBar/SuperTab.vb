@@ -1,9 +1,10 @@
 ' Stand-in for DevComponents DotNetBar (Windows Forms): SuperTabControl, a tab control whose strip
-' is drawn here (tabs, close buttons, control-box items) over the panels of its tabs. A click
-' selects a tab (SelectedTabChanging, which may cancel, then SelectedTabChanged and the item's
-' Click), a double click raises TabStripMouseDoubleClick, dragging a tab reorders (TabMoved), and
-' the close button raises TabItemClose (which may cancel). Between BeginInit and EndInit no
-' events are raised.
+' is drawn here (tabs, close buttons, control-box items) over the panels of its tabs (a tab with no
+' panel of its own leaves the shown panel in place). A click selects a tab (SelectedTabChanging,
+' which may cancel, then SelectedTabChanged and the item's Click), a double click raises
+' TabStripMouseDoubleClick, dragging a tab reorders (TabMoved) and leaves it selected, and the
+' close button raises TabItemClose (which may cancel). Between BeginInit and EndInit no events are
+' raised.
 Imports System.ComponentModel
 Imports System.Drawing
 Imports System.Windows.Forms
@@ -91,6 +92,8 @@ Namespace DevComponents.DotNetBar
         Private ReadOnly strip As New TabStrip(Me)
         Private initializing As Boolean
         Private _selected As SuperTabItem
+        Private shownPanel As Control
+        Private moving As Boolean
         Private pendingIndex As Integer = -1
         Private _alignment As eTabStripAlignment = eTabStripAlignment.Top
 
@@ -207,18 +210,20 @@ Namespace DevComponents.DotNetBar
             If raise Then RaiseEvent SelectedTabChanged(Me, New SuperTabStripSelectedTabChangedEventArgs(old, item))
         End Sub
 
+        ''' <summary>Shows the selected tab's page; a tab with no page of its own leaves the page shown before in place.</summary>
         Private Sub ShowSelectedPanel()
+            If _selected IsNot Nothing AndAlso _selected.AttachedControl IsNot Nothing Then shownPanel = _selected.AttachedControl
             For Each t In Tabs
                 Dim item = TryCast(t, SuperTabItem)
                 If item IsNot Nothing AndAlso item.AttachedControl IsNot Nothing Then
                     If item.AttachedControl.Parent IsNot Me Then Controls.Add(item.AttachedControl)
-                    item.AttachedControl.Visible = item Is _selected
+                    item.AttachedControl.Visible = item.AttachedControl Is shownPanel
                 End If
             Next
             For Each c As Control In Controls
                 If TypeOf c Is SuperTabControlPanel Then
                     Dim ti = DirectCast(c, SuperTabControlPanel).TabItem
-                    If ti Is Nothing OrElse Not Tabs.Contains(ti) Then c.Visible = False
+                    If ti Is Nothing OrElse Not Tabs.Contains(ti) Then c.Visible = _selected IsNot Nothing AndAlso c Is shownPanel
                 End If
             Next
             PerformLayout()
@@ -226,7 +231,7 @@ Namespace DevComponents.DotNetBar
         End Sub
 
         Private Sub TabsChanged(sender As Object, e As EventArgs)
-            If initializing Then
+            If initializing OrElse moving Then
                 ShowSelectedPanel()
                 Return
             End If
@@ -288,8 +293,11 @@ Namespace DevComponents.DotNetBar
             Dim args As New SuperTabStripTabMovedEventArgs(item, oldOrder, newOrder)
             RaiseEvent TabMoved(Me, args)
             If args.Cancel Then Return
+            ' The moved tab stays selected: taking it out for the move selects no other.
+            moving = True
             Tabs.Remove(item)
             Tabs.Insert(newOrder.IndexOf(item), item)
+            moving = False
         End Sub
 
         Friend Sub OnStripDoubleClick(e As MouseEventArgs)

@@ -248,7 +248,10 @@ Namespace Autodesk.Revit.DB
                     Using g = Graphics.FromImage(bmp)
                         g.Clear(Color.White)
                     End Using
-                    bmp.Save(options.FilePath & " - " & If(v Is Nothing, id.ToString(), v.Name) & ".png", Imaging.ImageFormat.Png)
+                    ' Through a FileStream, whose path MONO_IOMAP maps as it does the caller's; GDI+ would take a "\" literally.
+                    Using fs As New IO.FileStream(options.FilePath & " - " & If(v Is Nothing, id.ToString(), v.Name) & ".png", IO.FileMode.Create)
+                        bmp.Save(fs, Imaging.ImageFormat.Png)
+                    End Using
                 End Using
             Next
         End Sub

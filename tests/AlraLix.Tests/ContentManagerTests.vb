@@ -246,9 +246,10 @@ Public Class ContentManagerTests
                                     Tick(f, Path.Combine(famDir, "House.rvt"), inside:={"System Families", "Walls", "Generic 200"})
                                     Tick(f, Path.Combine(famDir, "House.rvt"), inside:={"Schedules", "Door Schedule"})
                                     Tick(f, Path.Combine(famDir, "House.rvt"), inside:={"Groups", "Model", "Kitchen"})
+                                    Tick(f, Path.Combine(famDir, "House.rvt"), inside:={"Drafting Views", "Eaves Detail"})
                                 End Sub)
         Assert.Empty(others)
-        Assert.Equal({"Chair.rfa|1", "Door Schedule|1", "Generic 200|1", "Guide.pdf|1", "Kitchen|1"}, Rows("SELECT f.FamilyName, length(f.Image) > 0 FROM Family f JOIN TabItems i ON i.FamilyID = f.FamilyID JOIN Tabs t ON t.TabID = i.TabID ORDER BY 1"))
+        Assert.Equal({"Chair.rfa|1", "Door Schedule|1", "Eaves Detail|1", "Generic 200|1", "Guide.pdf|1", "Kitchen|1"}, Rows("SELECT f.FamilyName, length(f.Image) > 0 FROM Family f JOIN TabItems i ON i.FamilyID = f.FamilyID JOIN Tabs t ON t.TabID = i.TabID ORDER BY 1"))
     End Sub
 
     <Fact>
@@ -389,8 +390,21 @@ Public Class ContentManagerTests
         GetType(DevComponents.DotNetBar.SuperTabControl).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(strip, args)
     End Sub
 
+    ''' <summary>Presses the mouse on one tab of the strip and lets it go on another, as a drag does.</summary>
+    Private Shared Sub MouseOnTabs(tabs As DevComponents.DotNetBar.SuperTabControl, press As String, release As String)
+        Dim bar = tabs.Controls.Cast(Of Control)().Single(Function(c) c.GetType().Name = "TabStrip")
+        Dim places = DirectCast(bar.GetType().GetMethod("TabPlaces", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(bar, Nothing), IEnumerable(Of KeyValuePair(Of DevComponents.DotNetBar.BaseItem, System.Drawing.Rectangle)))
+        Dim mouse = Sub(handler As String, text As String)
+                        Dim r = places.First(Function(kv) kv.Key.Text = text).Value
+                        GetType(Control).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(bar, {New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)})
+                    End Sub
+        mouse("OnMouseDown", press)
+        mouse("OnMouseUp", release)
+    End Sub
+
     <Fact>
     Public Sub TabsAreRenamedByDoubleClickReorderedByDragAndDeletedWithTheirItemsOnClose()
+        Dim shown As String = Nothing
         Dim others = RunManager(Sub(f)
                                     AddCollectionAndGroup(f)
                                     ClickPlus(f)
@@ -398,8 +412,10 @@ Public Class ContentManagerTests
                                     CallStrip(f, "OnStripDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0))
                                     Dim strip = Find(Of DevComponents.DotNetBar.SuperTabControl)(f, "TC_FamilyBrwoser")
                                     Dim renamed = strip.SelectedTab
-                                    CallStrip(f, "MoveTab", renamed, 0)
+                                    MouseOnTabs(strip, "Chairs", "Default Tab")
                                     Assert.Equal({"Chairs|0", "Default Tab|1"}, Rows("SELECT TabName, TabOrder FROM Tabs ORDER BY TabOrder"))
+                                    ' The dragged tab stays open, with its families.
+                                    shown = strip.SelectedTab.Text & ":" & String.Join(",", TabTree(f).Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))
                                     CallStrip(f, "CloseTab", renamed)
                                 End Sub,
                                 Function(d)
@@ -409,6 +425,7 @@ Public Class ContentManagerTests
                                     Return True
                                 End Function)
         Assert.Empty(others)
+        Assert.Equal("Chairs:Chair.rfa", shown)
         Assert.Equal({"Default Tab|1"}, Rows("SELECT TabName, TabOrder FROM Tabs"))
         Assert.Empty(Rows("SELECT FamilyID FROM TabItems"))
     End Sub
@@ -499,6 +516,29 @@ Public Class ContentManagerTests
         Assert.Equal({"Chair.rfa|" & Environment.UserName & "|4"}, Rows("SELECT f.FamilyName, r.UserName, r.Rating FROM Rating r JOIN Family f ON f.FamilyID = r.FamilyID"))
         Assert.Equal({"oak"}, Rows("SELECT Tag FROM Tags"))
         Assert.Equal({"Chair 600|600 mm"}, Rows("SELECT t.TypeName, p.parmValue FROM FamilyTypes t JOIN Parameters p ON p.typeID = t.TypeID"))
+    End Sub
+
+    <Fact>
+    Public Sub FamilyDetailsListsTheParametersOfTheOpenType()
+        Dim listed As String = Nothing
+        Dim others = RunManager(Sub(f)
+                                    AddCollectionAndGroup(f)
+                                    Find(Of CheckBox)(f, "CheckBox1").Checked = True
+                                    Tick(f, Path.Combine(famDir, "Chair.rfa"))
+                                    WaitFor(Function() Rows("SELECT 1 FROM Parameters").Any())
+                                    Find(Of CheckBox)(f, "CheckBox1").Checked = False
+                                    TabTree(f).SelectedNode = TreeNode(TabTree(f), "Chair.rfa")
+                                    Member(Of ToolStripMenuItem)(f, "ToolStripMenuItem2").PerformClick()
+                                End Sub,
+                                Function(d)
+                                    If Not TypeOf d Is AlraLix.frm_mmbClick Then Return False
+                                    Dim list = Find(Of DevComponents.AdvTree.AdvTree)(d, "TypesCol")
+                                    listed = list.Visible & ":" & String.Join(",", list.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text & "|" & String.Join("|", n.Cells.Cast(Of DevComponents.AdvTree.Cell)().Skip(1).Select(Function(c) c.Text))))
+                                    d.Close()
+                                    Return True
+                                End Function)
+        Assert.Empty(others)
+        Assert.Equal("True:Width|600 mm|Length|Null", listed)
     End Sub
 
     ''' <summary>Chooses the folder in the folder picker (Mono's FolderBrowserDialog) and presses OK.</summary>
