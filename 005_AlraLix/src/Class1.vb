@@ -19,10 +19,36 @@ Public Class extCmd
         Dim uiapp As UIApplication = commandData.Application
         Dim assemblypathname As String = System.Reflection.Assembly.GetExecutingAssembly.Location
         Dim assemblydirectoryname As String = System.IO.Path.GetDirectoryName(assemblypathname)
+        ' run takes the licence list in the order FBR2's palette hands it (runFBManager): licence type,
+        ' days left, Pro, installed and latest version, floating XML path, key, the user's type in the
+        ' database, floating, computer ID, registered. The licence is what this library's validator finds
+        ' for the computer ID the licence form registers; a refusal gives FBR2's unregistered values.
+        Dim lv As New QLM.LicenseValidator
+        Dim comID As String = "-" & Environment.UserName
+        Try
+            comID = New frm_LicenseForm().KCGetFirstCPU() & comID
+        Catch ex As Exception
+        End Try
+        Dim registered As Boolean = lv.ValidateLicenseAtStartup(comID, False, "")
+        Dim ver As String = System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString
+        ' The user's type is read from the database run will open, found the way run finds it.
+        DLLrunningPath = assemblydirectoryname
+        revitVer = uiapp.Application.VersionNumber
+        Dim rfr As New runFromRevit()
+        Dim userType As String = ""
+        DBLoc = rfr.getDBLocation()
+        If File.Exists(DBLoc & "\FBDB" & revitVer & ".db") Then
+            rfr.openDBConnection(DBLoc)
+            Dim cmd As New SQLite.SQLiteCommand("SELECT UserType FROM Users WHERE UPPER(UserName) = UPPER(@UserName)", sqlConnection1)
+            cmd.Parameters.AddWithValue("@UserName", Environment.UserName)
+            userType = Convert.ToString(cmd.ExecuteScalar())
+        End If
         ' run sets the add-in folder and the version, opens the database and shows the manager; it
         ' blocks until the dialog closes, so Succeeded is returned only afterwards, whatever happened
         ' inside it.
-        Call New runFromRevit().run(uiapp, FBLicInfo, False, uiapp.Application.VersionNumber)
+        Call rfr.run(uiapp, New List(Of String) From {If(registered, If(lv.QlmLicenseObject.IsFeatureEnabledEx(0, 2), "Trial Version", If(lv.QlmLicenseObject.IsFeatureEnabledEx(0, 1), "Standard Version", "Pro Version")), "Unregistered Version"),
+            If(registered, lv.QlmLicenseObject.DaysLeft, 0).ToString, (Not lv.QlmLicenseObject.IsFeatureEnabledEx(0, 1)).ToString, ver, ver, "", lv.ActivationKey,
+            userType, "False", comID, registered.ToString}, False, uiapp.Application.VersionNumber)
         Return Result.Succeeded
     End Function
 End Class

@@ -18,18 +18,17 @@ Public Class frm_LicenseForm
     End Sub
 
     Private Sub btn_SingleLic_Click(sender As Object, e As EventArgs) Handles btn_SingleLic.Click
-        Dim cID As String = KCGetFirstCPU()
-        Dim sus As String = Environment.UserName()
-        Dim Comp_ID As String
-        ' Computer ID has the form "<ProcessorId>-<user name>". readLicInfoSingle rebuilds the
-        ' same string, so both must keep the same format.
-        Comp_ID = cID & "-" & sus
-
         Dim aPath As String
         aPath = System.Reflection.Assembly.GetExecutingAssembly().Location
         Dim rvtPath As String
         rvtPath = Path.GetDirectoryName(aPath)
         Try
+            Dim cID As String = KCGetFirstCPU()
+            Dim sus As String = Environment.UserName()
+            Dim Comp_ID As String
+            ' Computer ID has the form "<ProcessorId>-<user name>". readLicInfoSingle rebuilds the
+            ' same string, so both must keep the same format.
+            Comp_ID = cID & "-" & sus
             'Launch license registration form
             Dim licenseParams As String = "/settings " + """" + rvtPath + "\Revit Family Browser 2.0.lw.xml""" + " /computerID " + """" + Comp_ID + """" + " /activationKey " + """" + "" + """"
             Dim licenseProc As System.Diagnostics.ProcessStartInfo = New System.Diagnostics.ProcessStartInfo(rvtPath & "\QlmLicenseWizard.exe", licenseParams)
@@ -100,18 +99,17 @@ Public Class frm_LicenseForm
     End Function
 
     Private Sub Btn_NetworkLic_Click(sender As Object, e As EventArgs) Handles Btn_NetworkLic.Click
-        Dim cID As String = KCGetFirstCPU()
-        Dim sus As String = Environment.UserName()
-        Dim Comp_ID As String
-        ' The "-Net_" marker keeps the floating ID distinct from the single-key ID on the same
-        ' machine.
-        Comp_ID = cID & "-Net_" & sus
-
         Dim aPath As String
         aPath = System.Reflection.Assembly.GetExecutingAssembly().Location
         Dim rvtPath As String
         rvtPath = Path.GetDirectoryName(aPath)
         Try
+            Dim cID As String = KCGetFirstCPU()
+            Dim sus As String = Environment.UserName()
+            Dim Comp_ID As String
+            ' The "-Net_" marker keeps the floating ID distinct from the single-key ID on the same
+            ' machine.
+            Comp_ID = cID & "-Net_" & sus
             'Launch license registration form
             Dim licenseParams As String = "/settings " + """" + rvtPath + "\Revit Family Browser 2.0.lw.xml""" + " /computerID " + """" + Comp_ID + """" + " /activationKey " + """" + "" + """" + " /floating_master "
             Logger("Rego Args => " & licenseParams)

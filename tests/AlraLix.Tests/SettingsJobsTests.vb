@@ -105,8 +105,8 @@ Public Class SettingsJobsTests
         Return New List(Of String) From {"Trial", "12", "False", "2.0.1", "2.0.3", "", "", role, floating, "CPU0-user", "False"}
     End Function
 
-    ''' <summary>Opens the manager as Revit does and runs job on it; job's errors fail the test.</summary>
-    Private Sub OnManager(job As Action(Of AlraLix.FBManUC), Optional lic As List(Of String) = Nothing)
+    ''' <summary>Opens the manager as Revit does (FBR2's palette, or the command) and runs job on it; job's errors fail the test.</summary>
+    Private Sub OnManager(job As Action(Of AlraLix.FBManUC), Optional lic As List(Of String) = Nothing, Optional command As Boolean = False)
         Dim failure As Exception = Nothing
         WhenShown(Of AlraLix.FBManUC)(Sub(f)
                                           Try
@@ -117,7 +117,7 @@ Public Class SettingsJobsTests
                                               f.Close()
                                           End Try
                                       End Sub)
-        Call New AlraLix.runFromRevit().run(RevitHost.Host.UiApp, If(lic, Licence()), False, "2017")
+        If command Then RevitHost.Host.RunCommand(New AlraLix.extCmd()) Else Call New AlraLix.runFromRevit().run(RevitHost.Host.UiApp, If(lic, Licence()), False, "2017")
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
@@ -310,6 +310,7 @@ Public Class SettingsJobsTests
                                                              For Each b In {"btn_SingleLic", "Btn_NetworkLic"}
                                                                  Try
                                                                      Find(Of Button)(l, b).PerformClick()
+                                                                     shown.Add(b & If(l.Visible, ":open", ":closed"))
                                                                  Catch ex As Exception
                                                                      shown.Add(b & ":" & ex.GetType().Name)
                                                                  End Try
@@ -359,7 +360,7 @@ Public Class SettingsJobsTests
                     Find(Of Button)(a, "ButtonX2").PerformClick()
                     shown.Add(a.Visible.ToString())
                 End Sub, Licence(floating:="True"))
-        Assert.Equal({"btn_SingleLic:NotImplementedException", "Btn_NetworkLic:NotImplementedException", "Browse For Folder", "message", "door", "user = ann", Path.Combine(tmp, "lib"), "/mnt/old", "Error", "2 rows", "30/80", "True", "False"}, shown)
+        Assert.Equal({"btn_SingleLic:open", "Btn_NetworkLic:open", "Browse For Folder", "message", "door", "user = ann", Path.Combine(tmp, "lib"), "/mnt/old", "Error", "2 rows", "30/80", "True", "False"}, shown)
         Assert.Equal("|" & Path.Combine(net, "qlmFloating.xml").Replace("/", "\"), Sql("SELECT TRIM(ActivationKey) || '|' || REPLACE(TRIM(FloatingXMLLocation), '/', '\') FROM Settings"))
         Assert.Equal({"/mnt/added"}, {CStr(Sql("SELECT group_concat(TRIM(AltPathStr)) FROM AltPaths"))})
         Assert.Equal("45|85", Sql("SELECT Col5 || '|' || Col6 FROM Settings"))
@@ -368,6 +369,31 @@ Public Class SettingsJobsTests
         Return String.Join(",", {"GroupPanel1", "ButtonX1"}.Select(Function(n) n & If(Find(Of Control)(a, n).Enabled, "+", "-")).Concat(
                                 {"Btn_Activate", "ButtonX3"}.Select(Function(n) n & If(Find(Of Control)(a, n).Visible, "+", "-"))))
     End Function
+
+    <Theory>
+    <InlineData("Admin", "False")>
+    <InlineData("User", "True")>
+    Public Sub ExtCmdAboutShowsTheRefusedLicenceAndOnlyAnAdminChangesGlobalSettings(role As String, famCount As String)
+        Sql("INSERT INTO Users (UserID, UserName, UserType) VALUES ('me', @0, @1)", Me_, role)
+        Dim shown As New List(Of String)
+        ' An error the window shows is answered, and seen.
+        Answer(Nothing, "OK", shown)
+        OnManager(Sub(f)
+                      WhenShown(Of AlraLix.Frm_About)(Sub(a)
+                                                          shown.AddRange({"Label1", "LicInfo_LType", "LicInfo_DaysLeft", "LicInfo_IVersion", "LicInfo_SVersion"}.Select(Function(n) Find(Of Control)(a, n).Text))
+                                                          shown.Add(Gates(a))
+                                                          ' A click reaches the switch only where it is enabled.
+                                                          Dim sw = Find(Of DevComponents.DotNetBar.Controls.SwitchButton)(a, "SwitchButton_FamiliesCount")
+                                                          If sw.Enabled Then sw.Value = Not sw.Value
+                                                          a.Close()
+                                                      End Sub)
+                      SelectTab(f, "About/Settings")
+                  End Sub, command:=True)
+        Dim ver = GetType(AlraLix.extCmd).Assembly.GetName().Version.ToString()
+        Dim gate = If(role = "Admin", "GroupPanel1+,ButtonX1+,Btn_Activate+,ButtonX3+", "GroupPanel1-,ButtonX1+,Btn_Activate-,ButtonX3-")
+        Assert.Equal({"Family Browser Pro", "Unregistered Version", "0", ver, ver, gate}, shown)
+        Assert.Equal(famCount, Sql("SELECT ShowFamCount FROM Settings"))
+    End Sub
 
     <Fact>
     Public Sub NonAdminGetsGlobalSettingsAndLicenceButtonsLocked()
