@@ -167,7 +167,7 @@ Partial Public Class FBManUC
                     Dim folderGUID As String = Nothing
                     Dim liveLink As Boolean
 
-                    liveLink = isLiveFolder(e.Node.Path, folderGUID)
+                    liveLink = isLiveFolder(e.Node.Parent.Path, folderGUID)
 
                     ' A live file cannot be checked while its folder is linked in this tab, so the
                     ' check is cancelled.

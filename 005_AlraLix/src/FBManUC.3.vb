@@ -526,7 +526,7 @@ Partial Public Class FBManUC
             e.Cancel = True
             MsgBox("You can not place a User Group Here.")
             AdvTree2.Nodes.Clear()
-            LoadEXGroups2Tree(AdvTree2, Nothing, sqlConnection1, Nothing)
+            LoadEXGroups2Tree(AdvTree2, Nothing, sqlConnection1, CMS_CollectionRMC)
             Exit Sub
         End If
         ' True saves the new parent given by the drop.

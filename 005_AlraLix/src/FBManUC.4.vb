@@ -8,7 +8,7 @@ Partial Public Class FBManUC
 
     ''' <summary>
     ''' Tag(2) selects the table: "UserGroup" updates UserGroups, any other value is written as the
-    ''' group's GroupPar. Tag(0) is the row id in both cases.
+    ''' group's GroupPar, after a drop's new parent pn is put there. Tag(0) is the row id in both cases.
     ''' </summary>
     Private Sub nodeUpdate(ByVal n As Node, ByVal pn As Node, ByVal reorder As Boolean)
         If n.Tag(2) = "UserGroup" Then
@@ -49,6 +49,7 @@ Partial Public Class FBManUC
             End If
 
         Else
+            If pn IsNot Nothing Then n.Tag(2) = pn.Tag(0)
             Dim groupPar As String = n.Tag(2)
 
             Dim sql As String = "Update Groups SET GroupName = @GroupName,GroupPar = @GroupPar WHERE GroupID = @GroupID"

@@ -178,8 +178,9 @@ Partial Public Class FBManUC
                 End If
 
             Catch ex As Exception
-                ' After this message the INSERT below still runs.
+                ' After this message the INSERT below still runs, without a picture.
                 MsgBox(ex.Message.ToString & vbCrLf & ex.StackTrace.ToString)
+                sqlCmd.Parameters.AddWithValue("@0", DBNull.Value)
             End Try
         End If
 

@@ -191,7 +191,7 @@ Partial Public Class FBManUC
         Loop
 
         AdvTree2.Nodes.Clear()
-        LoadEXGroups2Tree(AdvTree2, Nothing, sqlConnection1, Nothing)
+        LoadEXGroups2Tree(AdvTree2, Nothing, sqlConnection1, CMS_CollectionRMC)
         rebuilduserGroupSelctor()
 
     End Sub
@@ -427,7 +427,7 @@ Partial Public Class FBManUC
 
             End If
             Me.removeSelectedGroup(AdvTree2.SelectedNode.Tag(0))
-            LoadEXGroups2Tree(AdvTree2, Nothing, sqlConnection1, Nothing)
+            LoadEXGroups2Tree(AdvTree2, Nothing, sqlConnection1, CMS_CollectionRMC)
             rebuilduserGroupSelctor()
         End If
 
@@ -550,7 +550,7 @@ Partial Public Class FBManUC
             If AdvTree2.SelectedNode.Parent Is Nothing Then
                 Me.removeSelectedUserGroup(AdvTree2.SelectedNode.Tag(0))
                 AdvTree2.Nodes.Clear()
-                LoadEXGroups2Tree(AdvTree2, Nothing, sqlConnection1, Nothing)
+                LoadEXGroups2Tree(AdvTree2, Nothing, sqlConnection1, CMS_CollectionRMC)
                 rebuilduserGroupSelctor()
             Else
                 MsgBox("Please Select a user Group to delete.")

@@ -166,6 +166,49 @@ Public Class ContentManagerTests
         Assert.Equal({"New Group|Default Tab|Chair.rfa"}, Rows("SELECT g.GroupName, t.TabName, f.FamilyName FROM Groups g JOIN Tabs t ON t.TabGroupID = g.GroupID JOIN TabItems i ON i.TabID = t.TabID JOIN Family f ON f.FamilyID = i.FamilyID"))
     End Sub
 
+    ''' <summary>Right-clicks the node as the mouse does (button down and up on it); True when the menu opens.</summary>
+    Private Shared Function RightClickShowsMenu(tree As DevComponents.AdvTree.AdvTree, n As DevComponents.AdvTree.Node, menu As ContextMenuStrip) As Boolean
+        Dim at = (n.Bounds.Y + n.Bounds.Height \ 2) << 16 Or (n.Bounds.X + 5)
+        Dim wndProc = GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance)
+        For Each msg In {&H204, &H205}
+            wndProc.Invoke(tree, {Message.Create(tree.Handle, msg, New IntPtr(If(msg = &H204, 2, 0)), New IntPtr(at))})
+        Next
+        Application.DoEvents()
+        Dim shown = menu.Visible
+        menu.Close()
+        Return shown
+    End Function
+
+    <Fact>
+    Public Sub CollectionsKeepTheirUnitsMenuAfterARefusedDropACopyAndARemove()
+        Dim shown As New List(Of Boolean)
+        Dim told As New List(Of String)
+        RunManager(Sub(f)
+                       AddCollectionAndGroup(f)
+                       Dim tree = Find(Of DevComponents.AdvTree.AdvTree)(f, "AdvTree2")
+                       Dim menu = Member(Of ContextMenuStrip)(f, "CMS_CollectionRMC")
+                       Dim check = Sub() shown.Add(RightClickShowsMenu(tree, DirectCast(tree.Nodes(0), DevComponents.AdvTree.Node), menu))
+                       tree.SelectedNode = tree.Nodes(0)
+                       Find(Of Button)(f, "BTN_CopyUserGroup").PerformClick()
+                       check()
+                       tree.DropNode(tree.Nodes(1), tree.Nodes(0))
+                       check()
+                       tree.Nodes(0).Expand()
+                       tree.SelectedNode = tree.Nodes(0).Nodes(0)
+                       Find(Of Button)(f, "BTN_RemoveGroup").PerformClick()
+                       check()
+                       tree.SelectedNode = tree.Nodes(1)
+                       Find(Of Button)(f, "Btn_removeuserGroup").PerformClick()
+                       check()
+                   End Sub,
+                   Function(d)
+                       told.Add(MessageText(d))
+                       Return False
+                   End Function)
+        Assert.Equal({"You can not place a User Group Here."}, told)
+        Assert.Equal({True, True, True, True}, shown)
+    End Sub
+
     ''' <summary>A collection with one group, so the tab strip holds its 'Default Tab'.</summary>
     Private Shared Sub AddCollectionAndGroup(f As AlraLix.FBManUC)
         Find(Of Button)(f, "Btn_AddUserGroup").PerformClick()
@@ -249,6 +292,17 @@ Public Class ContentManagerTests
                                 End Sub)
         Assert.Empty(others)
         Assert.Equal({"Chair.rfa|1", "Door Schedule|1", "Generic 200|1", "Guide.pdf|1", "Kitchen|1"}, Rows("SELECT f.FamilyName, length(f.Image) > 0 FROM Family f JOIN TabItems i ON i.FamilyID = f.FamilyID JOIN Tabs t ON t.TabID = i.TabID ORDER BY 1"))
+    End Sub
+
+    <Fact>
+    Public Sub AFamilyWhosePreviewCantBeReadIsLinkedWithoutAPicture()
+        File.WriteAllText(Path.Combine(famDir, "Notes.rfa"), "not a family")
+        Dim others = RunManager(Sub(f)
+                                    AddCollectionAndGroup(f)
+                                    Tick(f, Path.Combine(famDir, "Notes.rfa"))
+                                End Sub)
+        Assert.Single(others)
+        Assert.Equal({"Notes.rfa|"}, Rows("SELECT f.FamilyName, f.Image FROM Family f JOIN TabItems i ON i.FamilyID = f.FamilyID"))
     End Sub
 
     <Fact>
@@ -384,6 +438,25 @@ Public Class ContentManagerTests
         Assert.Equal(1, Rows("SELECT TabID FROM Tabs").Count)
     End Sub
 
+    <Fact>
+    Public Sub AGroupDroppedUnderAnotherIsSavedUnderItsNewParent()
+        Dim moved As String = Nothing, parent As String = Nothing
+        Dim others = RunManager(Sub(f)
+                                    AddCollectionAndGroup(f)
+                                    Find(Of Button)(f, "BTN_AddGroup").PerformClick()
+                                    Dim tree = Find(Of DevComponents.AdvTree.AdvTree)(f, "AdvTree2")
+                                    Dim collection = DirectCast(tree.Nodes(0), DevComponents.AdvTree.Node)
+                                    collection.Expand()
+                                    Dim first = DirectCast(collection.Nodes(0), DevComponents.AdvTree.Node)
+                                    Dim second = DirectCast(collection.Nodes(1), DevComponents.AdvTree.Node)
+                                    tree.DropNode(second, first)
+                                    moved = second.Tag(0)
+                                    parent = first.Tag(0)
+                                End Sub)
+        Assert.Empty(others)
+        Assert.Equal({parent}, Rows("SELECT GroupPar FROM Groups WHERE GroupID = '" & moved & "'"))
+    End Sub
+
     Private Shared Sub CallStrip(f As AlraLix.FBManUC, method As String, ParamArray args As Object())
         Dim strip = Find(Of DevComponents.DotNetBar.SuperTabControl)(f, "TC_FamilyBrwoser")
         GetType(DevComponents.DotNetBar.SuperTabControl).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(strip, args)
@@ -419,6 +492,11 @@ Public Class ContentManagerTests
         If b Is Nothing Then Return False
         b.PerformClick()
         Return True
+    End Function
+
+    ''' <summary>The text of a message box (Mono's MessageBoxForm draws it rather than showing it in a control).</summary>
+    Private Shared Function MessageText(d As Form) As String
+        Return TryCast(d.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(d), String)
     End Function
 
     Private Shared Function TabTree(f As AlraLix.FBManUC) As DevComponents.AdvTree.AdvTree
@@ -672,5 +750,27 @@ Public Class ContentManagerTests
         ' Unlinked, the folder and its families, which no tab references, are gone.
         Assert.Empty(Rows("SELECT FamilyID FROM TabItems"))
         Assert.Empty(Rows("SELECT FamilyName FROM Family"))
+    End Sub
+
+    <Fact>
+    Public Sub AFileInALiveFolderCantBeUntickedAndKeepsItsRow()
+        Dim before As List(Of String) = Nothing
+        Dim told As New List(Of String)
+        RunManager(Sub(f)
+                       AddCollectionAndGroup(f)
+                       Tick(f, famDir)
+                       before = Rows("SELECT FamilyID FROM Family WHERE FamilyName = 'Chair.rfa'")
+                       Tick(f, Path.Combine(famDir, "Chair.rfa"), False)
+                   End Sub,
+                   Function(d)
+                       If MessageText(d) IsNot Nothing Then told.Add(MessageText(d))
+                       If Not TypeOf d Is AlraLix.frm_LiveLink Then Return False
+                       d.Controls.OfType(Of CheckBox)().Single(Function(b) b.Text.StartsWith("Link the folder as a sub folder")).Checked = False
+                       Find(Of TextBox)(d, "txtName").Text = ""
+                       Return Press(d, "btnOK")
+                   End Function)
+        Assert.Equal({"This is a live File."}, told)
+        Assert.Single(before)
+        Assert.Equal(before, Rows("SELECT FamilyID FROM Family WHERE FamilyName = 'Chair.rfa'"))
     End Sub
 End Class
