@@ -530,11 +530,11 @@ Module sharedVars
 
         ' On first run the pointer file is written, then the bundled database is copied from the
         ' add-in folder, overwriting any copy already there.
-        If Not IO.Directory.Exists("C:\ProgramData\PriraVia\Family Browser R2") Then
-            IO.Directory.CreateDirectory("C:\ProgramData\PriraVia\Family Browser R2")
+        If Not IO.Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2") Then
+            IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2")
 
             Try
-                Dim locFile As New System.IO.StreamWriter("C:\ProgramData\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt", False)
+                Dim locFile As New System.IO.StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt", False)
                 locFile.WriteLine(Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments) & "\TORBEFEN R2\" & revitVer)
                 locFile.Close()
             Catch ex As Exception
@@ -548,13 +548,13 @@ Module sharedVars
             ' The marker folder exists but the pointer file is missing. The pointer is rewritten,
             ' and the bundled database is copied only if none exists, so an existing database is
             ' not replaced.
-            If Not File.Exists("C:\ProgramData\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt") Then
+            If Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt") Then
 
                 Try
                     If Not IO.Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments) & "\PriraVia\Family Browser R2") Then
                         IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments) & "\PriraVia\Family Browser R2")
                     End If
-                    Dim file2 As New System.IO.StreamWriter("C:\ProgramData\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt", False)
+                    Dim file2 As New System.IO.StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt", False)
                     file2.WriteLine(Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments) & "\TORBEFEN R2\" & revitVer)
                     file2.Close()
                 Catch ex As Exception
@@ -569,9 +569,9 @@ Module sharedVars
 
                 Return Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments) & "\TORBEFEN R2\" & revitVer
             End If
-            SharedCode.Logger("C:\ProgramData\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt -> Exists", True, True)
+            SharedCode.Logger(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt -> Exists", True, True)
             ' Only the first line of the pointer file is used.
-            Dim file_base As New System.IO.StreamReader("C:\ProgramData\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt")
+            Dim file_base As New System.IO.StreamReader(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt")
             Dim cntStr As String = file_base.ReadLine
             file_base.Close()
 

@@ -58,7 +58,7 @@ Partial Public Class FBManUC
                         ' The per-version dbloc file is overwritten, so it only ever holds the
                         ' latest folder. It is written before the copy, so a failed copy leaves it
                         ' pointing at the new folder.
-                        Dim writer As New System.IO.StreamWriter("C:\ProgramData\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt", False)
+                        Dim writer As New System.IO.StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt", False)
                         writer.WriteLine(TextBoxDBLoc.Text)
                         writer.Close()
                         System.IO.File.Copy(oldDBLoc & "\FBDB" & revitVer & ".db", fbd.SelectedPath & "\FBDB" & revitVer & ".db", True)
@@ -67,13 +67,13 @@ Partial Public Class FBManUC
                         openDBConnection(TextBoxDBLoc.Text)
                     Case TaskDialogResult.CommandLink2
                         TextBoxDBLoc.Text = fbd.SelectedPath
-                        Dim writer As New System.IO.StreamWriter("C:\ProgramData\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt", False)
+                        Dim writer As New System.IO.StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt", False)
                         writer.WriteLine(TextBoxDBLoc.Text)
                         writer.Close()
                         openDBConnection(TextBoxDBLoc.Text)
                     Case TaskDialogResult.CommandLink3
                         TextBoxDBLoc.Text = fbd.SelectedPath
-                        Dim writer As New System.IO.StreamWriter("C:\ProgramData\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt", False)
+                        Dim writer As New System.IO.StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt", False)
                         writer.WriteLine(TextBoxDBLoc.Text)
                         writer.Close()
                         ' The database file beside the add-in serves as the blank database for
@@ -98,14 +98,14 @@ Partial Public Class FBManUC
                 Select Case restDisplay
                     Case TaskDialogResult.CommandLink1
                         TextBoxDBLoc.Text = fbd.SelectedPath
-                        Dim writer As New System.IO.StreamWriter("C:\ProgramData\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt", False)
+                        Dim writer As New System.IO.StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt", False)
                         writer.WriteLine(TextBoxDBLoc.Text)
                         writer.Close()
                         System.IO.File.Copy(DLLrunningPath & "\FBDB" & revitVer & ".db", fbd.SelectedPath & "\FBDB" & revitVer & ".db", True)
                         openDBConnection(TextBoxDBLoc.Text)
                     Case TaskDialogResult.CommandLink2
                         TextBoxDBLoc.Text = fbd.SelectedPath
-                        Dim writer As New System.IO.StreamWriter("C:\ProgramData\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt", False)
+                        Dim writer As New System.IO.StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt", False)
                         writer.WriteLine(TextBoxDBLoc.Text)
                         writer.Close()
                         System.IO.File.Copy(oldDBLoc & "\FBDB" & (revitVer) & ".db", fbd.SelectedPath & "\FBDB" & revitVer & ".db", True)

@@ -47,20 +47,20 @@ Partial Public Class FBManUC
 
         ' First run on this machine: creates pointer files and seeded databases for 2015–2017
         ' together, then returns the default folder for the running version.
-        If System.IO.Directory.Exists("C:\ProgramData\PriraVia\Family Browser R2") = False Then
-            System.IO.Directory.CreateDirectory("C:\ProgramData\PriraVia\Family Browser R2")
+        If System.IO.Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2") = False Then
+            System.IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2")
             System.IO.Directory.CreateDirectory(System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2015")
             System.IO.Directory.CreateDirectory(System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2016")
             System.IO.Directory.CreateDirectory(System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2017")
 
             Try
-                Dim objWriter As New System.IO.StreamWriter("C:\ProgramData\PriraVia\Family Browser R2\dbloc2015.txt", False)
+                Dim objWriter As New System.IO.StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc2015.txt", False)
                 objWriter.WriteLine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2015" & "")
                 objWriter.Close()
-                objWriter = New System.IO.StreamWriter("C:\ProgramData\PriraVia\Family Browser R2\dbloc2016.txt", False)
+                objWriter = New System.IO.StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc2016.txt", False)
                 objWriter.WriteLine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2016" & "")
                 objWriter.Close()
-                objWriter = New System.IO.StreamWriter("C:\ProgramData\PriraVia\Family Browser R2\dbloc2017.txt", False)
+                objWriter = New System.IO.StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc2017.txt", False)
                 objWriter.WriteLine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2017" & "")
                 objWriter.Close()
             Catch ex As Exception
@@ -75,13 +75,13 @@ Partial Public Class FBManUC
         End If
         ' A version with no pointer file, such as one newer than 2017, gets one written pointing
         ' at the default per-user folder.
-        If System.IO.File.Exists("C:\ProgramData\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt") = False Then
+        If System.IO.File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt") = False Then
             'fix a bug when userr delet the d rive
             Try
                 If System.IO.Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\PriraVia\Family Browser R2") = False Then
                     System.IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\PriraVia\Family Browser R2")
                 End If
-                Dim objWriter As New System.IO.StreamWriter("C:\ProgramData\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt", False)
+                Dim objWriter As New System.IO.StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt", False)
                 objWriter.WriteLine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & revitVer & "")
                 objWriter.Close()
 
@@ -98,7 +98,7 @@ Partial Public Class FBManUC
         Else
             ' Only the first line is read. It holds the database folder, which may have been
             ' changed to point elsewhere.
-            Dim objreader As New System.IO.StreamReader("C:\ProgramData\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt")
+            Dim objreader As New System.IO.StreamReader(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt")
             Dim readText As String = objreader.ReadLine()
             objreader.Close()
             Return readText

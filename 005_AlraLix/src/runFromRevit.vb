@@ -88,19 +88,19 @@ Public Class runFromRevit
     ''' pointer file, when present, decides which folder that is.
     ''' </summary>
     Public Function getDBLocation() As String
-        If (Not Directory.Exists("C:\ProgramData\PriraVia\Family Browser R2")) Then
-            Directory.CreateDirectory("C:\ProgramData\PriraVia\Family Browser R2")
+        If (Not Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2")) Then
+            Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2")
             Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2015")
             Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2016")
             Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2017")
             Try
-                Dim sW As StreamWriter = New StreamWriter("C:\ProgramData\PriraVia\Family Browser R2\dbloc2015.txt", False)
+                Dim sW As StreamWriter = New StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc2015.txt", False)
                 sW.WriteLine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2015")
                 sW.Close()
-                sW = New StreamWriter("C:\ProgramData\PriraVia\Family Browser R2\dbloc2016.txt", False)
+                sW = New StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc2016.txt", False)
                 sW.WriteLine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2016")
                 sW.Close()
-                sW = New StreamWriter("C:\ProgramData\PriraVia\Family Browser R2\dbloc2017.txt", False)
+                sW = New StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc2017.txt", False)
                 sW.WriteLine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2017")
                 sW.Close()
             Catch ex As Exception
@@ -114,12 +114,12 @@ Public Class runFromRevit
             File.Copy(DLLrunningPath & "\FBDB.db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2017\FBDB2017.db", True)
             Return Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & revitVer
         Else
-            If Not File.Exists("C:\ProgramData\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt") Then
+            If Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt") Then
                 Try
                     If Not Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Sample Vendor\Family Browser R2") Then
                         Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Sample Vendor\Family Browser R2")
                     End If
-                    Dim sW As StreamWriter = New StreamWriter("C:\ProgramData\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt", False)
+                    Dim sW As StreamWriter = New StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt", False)
                     sW.WriteLine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & revitVer)
                     sW.Close()
                 Catch ex As Exception
@@ -135,7 +135,7 @@ Public Class runFromRevit
             Else
                 ' The first line of the pointer file is returned unchecked as the folder. This
                 ' lets it name a shared location.
-                Dim sR As StreamReader = New StreamReader("C:\ProgramData\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt")
+                Dim sR As StreamReader = New StreamReader(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt")
                 Dim dbloc As String = sR.ReadLine
                 sR.Close()
                 Return dbloc

@@ -21,9 +21,7 @@ Public Class ContentManagerTests
         Directory.CreateDirectory(dbDir)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config)
         Environment.CurrentDirectory = tmp
-        Directory.CreateDirectory("C:\ProgramData\PriraVia\Family Browser R2")
-        ' The same folder as the files written into it are found under MONO_IOMAP (C:/ProgramData/...).
-        Directory.CreateDirectory(Path.Combine(tmp, "C:", "ProgramData", "PriraVia", "Family Browser R2"))
+        PointerFile.Clear()
         db = Path.Combine(dbDir, "FBDB2017.db")
         Using c As New SQLiteConnection("Data Source=" & db)
             c.Open()
@@ -71,6 +69,7 @@ Public Class ContentManagerTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.CurrentDirectory = oldDir
+        PointerFile.Clear()
         Try
             Directory.Delete(tmp, True)
         Catch
@@ -521,7 +520,7 @@ Public Class ContentManagerTests
     End Function
 
     <Fact>
-    Public Sub IconSizeResizesThePicturesTheDatabaseMovesToAFolderWithOneAndCloseCloses()
+    Public Sub IconSizeResizesThePicturesTheDatabaseMovesToAFolderWithOneKeptOnTheNextStartAndCloseCloses()
         Dim other = Path.Combine(tmp, "other")
         Directory.CreateDirectory(other)
         File.Copy(db, Path.Combine(other, "FBDB2017.db"))
@@ -555,6 +554,14 @@ Public Class ContentManagerTests
         Assert.Equal({"Existign DB Found"}, asked)
         Assert.Equal({"Existing"}, collections)
         Assert.True(closed)
+        ' Started again, the manager opens the database it was moved to.
+        Dim shown As String = Nothing
+        Assert.Empty(RunManager(Sub(f)
+                                    shown = Find(Of TextBox)(f, "TextBoxDBLoc").Text
+                                    collections = Find(Of DevComponents.AdvTree.AdvTree)(f, "AdvTree2").Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text).ToArray()
+                                End Sub))
+        Assert.Equal(other, shown)
+        Assert.Equal({"Existing"}, collections)
     End Sub
 
     <Fact>

@@ -18,8 +18,8 @@ Public Class OpeningTests
         Directory.CreateDirectory(dbDir)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config)
         Environment.CurrentDirectory = tmp
-        ' The ProgramData folder exists, so the manager keeps the database it finds for 2017.
-        Directory.CreateDirectory("C:\ProgramData\PriraVia\Family Browser R2")
+        ' With no pointer, the manager keeps the database it finds for 2017.
+        PointerFile.Clear()
         Using c As New SQLiteConnection("Data Source=" & Path.Combine(dbDir, "FBDB2017.db"))
             c.Open()
             Using cmd As New SQLiteCommand(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FBDB.sql")), c)
@@ -30,6 +30,7 @@ Public Class OpeningTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.CurrentDirectory = oldDir
+        PointerFile.Clear()
         Try
             Directory.Delete(tmp, True)
         Catch

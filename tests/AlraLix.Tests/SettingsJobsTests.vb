@@ -21,13 +21,14 @@ Public Class SettingsJobsTests
         Directory.CreateDirectory(Path.Combine(dbDir, "xml"))
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(tmp, "config"))
         Environment.CurrentDirectory = tmp
-        Directory.CreateDirectory("C:\ProgramData\PriraVia\Family Browser R2")
+        PointerFile.Clear()
         Sql(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FBDB.sql")))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         timers.ForEach(Sub(t) t.Dispose())
         Environment.CurrentDirectory = oldDir
+        PointerFile.Clear()
         Try
             Directory.Delete(tmp, True)
         Catch

@@ -16,7 +16,7 @@ Public Class SettingsCommandTests
         Directory.CreateDirectory(Path.GetDirectoryName(dbFile))
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(tmp, "config"))
         Environment.CurrentDirectory = tmp
-        Directory.CreateDirectory("C:\ProgramData\PriraVia\Family Browser R2")
+        ClearPointer()
         Using c As New SQLiteConnection("Data Source=" & dbFile)
             c.Open()
             Using cmd As New SQLiteCommand(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FBDB.sql")), c)
@@ -27,10 +27,18 @@ Public Class SettingsCommandTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.CurrentDirectory = oldDir
+        ClearPointer()
         Try
             Directory.Delete(tmp, True)
         Catch
         End Try
+    End Sub
+
+    ''' <summary>Deletes the manager's database pointer for 2017 (in its folder under the common application
+    ''' data, /usr/share under Mono), so the command writes it anew, pointing at this test's folder.</summary>
+    Private Shared Sub ClearPointer()
+        Dim pointer = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "PriraVia", "Family Browser R2", "dbloc2017.txt")
+        If File.Exists(pointer) Then File.Delete(pointer)
     End Sub
 
     <Fact>
