@@ -3,10 +3,11 @@
 ' the primary panel, with the rows and sub-panels of an expanded row below it (a sub-panel shows its
 ' caption, its own column names and its rows, each cell edited as its column says: a combo editor
 ' offers the items of its EditorParams). A click on the expand cell raises BeforeExpand (which may
-' cancel) and opens the row; editing a cell raises CellValueChanged; the Delete key raises
-' RowDeleting (which may cancel) and removes the selected rows; typing into the insert row adds a
-' row. Selected rows stay selected when the view is filled again; the model may change from any
-' thread (the view is filled on the control's own).
+' cancel) and opens the row; a click selects a cell and a second click, F2 or typing edits it (a
+' combo opens on the cell's value and commits the item picked); a changed value raises
+' CellValueChanged; the Delete key raises RowDeleting (which may cancel) and removes the selected
+' rows; typing into the insert row adds a row. Selected rows stay selected when the view is filled
+' again; the model may change from any thread (the view is filled on the control's own).
 Imports System.ComponentModel
 Imports System.Drawing
 Imports System.Windows.Forms
@@ -314,7 +315,7 @@ Namespace DevComponents.DotNetBar.SuperGrid
             Rows.Clear()
         End Sub
 
-        ''' <summary>The rows of this panel selected (or checked) in the grid.</summary>
+        ''' <summary>The rows of this panel selected in the grid.</summary>
         Public Function GetSelectedRows() As List(Of GridElement)
             Return If(SuperGrid?.GetSelectedRows().Where(Function(r) r.ParentContainer Is Me).ToList(), New List(Of GridElement))
         End Function
@@ -379,7 +380,7 @@ Namespace DevComponents.DotNetBar.SuperGrid
             AllowUserToAddRows = False
             RowHeadersVisible = False
             SelectionMode = DataGridViewSelectionMode.FullRowSelect
-            EditMode = DataGridViewEditMode.EditOnEnter
+            EditMode = DataGridViewEditMode.EditOnKeystrokeOrF2
             BackgroundColor = SystemColors.Window
         End Sub
 
@@ -402,11 +403,11 @@ Namespace DevComponents.DotNetBar.SuperGrid
             If updating = 0 Then ModelChanged()
         End Sub
 
-        ''' <summary>The selected rows (and the checked ones when rows show check boxes).</summary>
+        ''' <summary>The selected rows.</summary>
         Public Function GetSelectedRows() As List(Of GridElement)
             Dim result As New List(Of GridElement)
             For Each r As DataGridViewRow In Rows
-                If r.Index < shown.Count AndAlso (r.Selected OrElse (TypeOf shown(r.Index) Is GridRow AndAlso DirectCast(shown(r.Index), GridRow).Checked)) Then
+                If r.Index < shown.Count AndAlso r.Selected Then
                     If Not result.Contains(shown(r.Index)) Then result.Add(shown(r.Index))
                 End If
             Next
@@ -460,7 +461,8 @@ Namespace DevComponents.DotNetBar.SuperGrid
                     If c.EditorType Is GetType(GridImageEditControl) Then
                         col = New DataGridViewImageColumn() With {.ImageLayout = DataGridViewImageCellLayout.Zoom}
                     ElseIf ComboItems(c) IsNot Nothing Then
-                        col = New DataGridViewComboBoxColumn() With {.DataSource = ComboItems(c)}
+                        col = New DataGridViewComboBoxColumn()
+                        DirectCast(col, DataGridViewComboBoxColumn).Items.AddRange(ComboItems(c).ToArray())
                     Else
                         col = New DataGridViewTextBoxColumn()
                     End If
@@ -558,7 +560,27 @@ Namespace DevComponents.DotNetBar.SuperGrid
 
         Protected Overrides Sub OnCurrentCellDirtyStateChanged(e As EventArgs)
             MyBase.OnCurrentCellDirtyStateChanged(e)
-            If IsCurrentCellDirty AndAlso (TypeOf CurrentCell Is DataGridViewCheckBoxCell OrElse TypeOf CurrentCell Is DataGridViewComboBoxCell) Then CommitEdit(DataGridViewDataErrorContexts.Commit)
+            If IsCurrentCellDirty AndAlso TypeOf CurrentCell Is DataGridViewCheckBoxCell Then CommitEdit(DataGridViewDataErrorContexts.Commit)
+        End Sub
+
+        ''' <summary>A combo cell's editor commits the item the user picks from its list.</summary>
+        Protected Overrides Sub OnEditingControlShowing(e As DataGridViewEditingControlShowingEventArgs)
+            MyBase.OnEditingControlShowing(e)
+            Dim combo = TryCast(e.Control, ComboBox)
+            If combo Is Nothing Then Return
+            RemoveHandler combo.SelectionChangeCommitted, AddressOf ComboPicked
+            AddHandler combo.SelectionChangeCommitted, AddressOf ComboPicked
+        End Sub
+
+        Private Sub ComboPicked(sender As Object, e As EventArgs)
+            CommitEdit(DataGridViewDataErrorContexts.Commit)
+        End Sub
+
+        ''' <summary>The grid is bound to no data source. Mono's grid rebinds, ending (committing) the edit
+        ''' in progress, when the form's binding context is first made: a combo editor asks for it while
+        ''' it is set up.</summary>
+        Protected Overrides Sub OnBindingContextChanged(e As EventArgs)
+            If Not IsCurrentCellInEditMode Then MyBase.OnBindingContextChanged(e)
         End Sub
 
         Protected Overrides Sub OnCellValueChanged(e As DataGridViewCellEventArgs)
@@ -592,6 +614,7 @@ Namespace DevComponents.DotNetBar.SuperGrid
                 r.Cells.Add(New GridCell(Nothing) With {.GridRow = r})
             End While
             Dim old = r.Cells(c).Value
+            If Equals(old, v) Then Return
             filling = True
             r.Cells(c).Value = v
             filling = False

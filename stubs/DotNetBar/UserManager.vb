@@ -214,7 +214,11 @@ Namespace DevComponents.DotNetBar.SuperGrid
         Private Shared Function NewCell(c As GridColumn) As DataGridViewCell
             If c.EditorType Is GetType(GridImageEditControl) Then Return New DataGridViewImageCell() With {.ImageLayout = DataGridViewImageCellLayout.Zoom}
             Dim items = ComboItems(c)
-            If items IsNot Nothing Then Return New DataGridViewComboBoxCell() With {.DataSource = items}
+            If items IsNot Nothing Then
+                Dim cell As New DataGridViewComboBoxCell()
+                cell.Items.AddRange(items.ToArray())
+                Return cell
+            End If
             Return New DataGridViewTextBoxCell()
         End Function
 

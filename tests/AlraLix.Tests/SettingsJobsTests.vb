@@ -141,6 +141,16 @@ Public Class SettingsJobsTests
         grid.EndEdit()
     End Sub
 
+    ''' <summary>A click on a grid's cell, as the mouse gives it: it selects the cell, or opens the
+    ''' editor of the cell already selected.</summary>
+    Private Shared Sub Click(row As DataGridViewRow, col As Integer)
+        Dim r = row.DataGridView.GetCellDisplayRectangle(col, row.Index, False)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
+        For Each raise In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
+            GetType(Control).GetMethod(raise, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(row.DataGridView, {e})
+        Next
+    End Sub
+
     Private Shared Sub HeaderClick(grid As DataGridView, col As Integer)
         Dim raise = GetType(DataGridView).GetMethod("OnColumnHeaderMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance)
         raise.Invoke(grid, {New DataGridViewCellMouseEventArgs(col, -1, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))})
@@ -174,8 +184,13 @@ Public Class SettingsJobsTests
                       WhenShown(Of AlraLix.frm_EnvironUsers)(Sub(d)
                                                                  Dim g = Find(Of DevComponents.DotNetBar.SuperGrid.SuperGridControl)(d, "SuperGridControl1")
                                                                  shown.Add("accounts:" & g.PrimaryGrid.Rows.Count)
-                                                                 ' The environment lists one account (WMI lists none under Mono).
-                                                                 g.PrimaryGrid.Rows.Add(New DevComponents.DotNetBar.SuperGrid.GridRow("carol") With {.Tag = "carol", .Checked = True})
+                                                                 ' The environment lists two accounts (WMI lists none under Mono):
+                                                                 ' dave is ticked, carol is selected; the selected one is added.
+                                                                 g.PrimaryGrid.Rows.Add(New DevComponents.DotNetBar.SuperGrid.GridRow("carol") With {.Tag = "carol"})
+                                                                 g.PrimaryGrid.Rows.Add(New DevComponents.DotNetBar.SuperGrid.GridRow("dave") With {.Tag = "dave"})
+                                                                 Click(g.Rows(1), 1)
+                                                                 Click(g.Rows(0), 2)
+                                                                 shown.Add("dave ticked:" & DirectCast(g.PrimaryGrid.Rows(1), DevComponents.DotNetBar.SuperGrid.GridRow).Checked)
                                                                  Find(Of Button)(d, "ButtonX2").PerformClick()
                                                                  d.Close()
                                                              End Sub)
@@ -192,6 +207,8 @@ Public Class SettingsJobsTests
         Assert.Equal("Admin", Sql("SELECT UserType FROM Users WHERE UserName = 'carol'"))
         Assert.Equal(2L, Count("UserGroupItems", "UserID = (SELECT UserID FROM Users WHERE UserName = 'carol')"))
         Assert.Contains("after:carol", shown)
+        Assert.Contains("dave ticked:True", shown)
+        Assert.Equal(0L, Count("Users", "UserName = 'dave'"))
     End Sub
     ''' <summary>A family file on disk and its Family row (with a thumbnail) in the given state.</summary>
     Private Function Family(name As String, status As Object, famDate As Object) As String
@@ -335,14 +352,15 @@ Public Class SettingsJobsTests
                                                            shown.AddRange(g.PrimaryGrid.Rows.Cast(Of DevComponents.DotNetBar.SuperGrid.GridRow).Select(Function(r) CStr(r.Cells(0).Value)))
                                                            EditCell(g, 1, 1, "/mnt/new")
                                                            EditCell(g, 2, 1, "/mnt/added")
-                                                           g.ClearSelection()
-                                                           g.Rows(1).Selected = True
-                                                           g.DeleteSelectedRows()
-                                                           g.ClearSelection()
-                                                           g.Rows(0).Selected = True
+                                                           ' The Delete key on a selected row removes it; on the common path it is refused.
+                                                           Dim deleteKey = Sub() GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New KeyEventArgs(Keys.Delete)})
+                                                           Click(g.Rows(0), 1)
+                                                           Click(g.Rows(2), 1)
+                                                           deleteKey()
+                                                           Click(g.Rows(0), 1)
                                                            Answer("Error", "OK", shown)
-                                                           g.DeleteSelectedRows()
-                                                           shown.Add(g.PrimaryGrid.Rows.Count & " rows")
+                                                           deleteKey()
+                                                           shown.Add(g.PrimaryGrid.Rows.Count & " rows, " & CStr(DirectCast(g.PrimaryGrid.Rows(0), DevComponents.DotNetBar.SuperGrid.GridRow).Cells(0).Value))
                                                            p.Close()
                                                        End Sub)
                     Find(Of Button)(a, "ButtonX4").PerformClick()
@@ -359,9 +377,9 @@ Public Class SettingsJobsTests
                     Find(Of Button)(a, "ButtonX2").PerformClick()
                     shown.Add(a.Visible.ToString())
                 End Sub, Licence(floating:="True"))
-        Assert.Equal({"btn_SingleLic:NotImplementedException", "Btn_NetworkLic:NotImplementedException", "Browse For Folder", "message", "door", "user = ann", Path.Combine(tmp, "lib"), "/mnt/old", "Error", "2 rows", "30/80", "True", "False"}, shown)
+        Assert.Equal({"btn_SingleLic:NotImplementedException", "Btn_NetworkLic:NotImplementedException", "Browse For Folder", "message", "door", "user = ann", Path.Combine(tmp, "lib"), "/mnt/old", "Error", "2 rows, " & Path.Combine(tmp, "lib"), "30/80", "True", "False"}, shown)
         Assert.Equal("|" & Path.Combine(net, "qlmFloating.xml").Replace("/", "\"), Sql("SELECT TRIM(ActivationKey) || '|' || REPLACE(TRIM(FloatingXMLLocation), '/', '\') FROM Settings"))
-        Assert.Equal({"/mnt/added"}, {CStr(Sql("SELECT group_concat(TRIM(AltPathStr)) FROM AltPaths"))})
+        Assert.Equal({"/mnt/new"}, {CStr(Sql("SELECT group_concat(TRIM(AltPathStr)) FROM AltPaths"))})
         Assert.Equal("45|85", Sql("SELECT Col5 || '|' || Col6 FROM Settings"))
     End Sub
     Private Shared Function Gates(a As Form) As String

@@ -1,5 +1,6 @@
 Imports System.Data.SQLite
 Imports System.IO
+Imports System.Reflection
 Imports System.Threading
 Imports System.Windows.Forms
 Imports DevComponents.DotNetBar
@@ -154,6 +155,24 @@ Public Class UserManagerTests
         Return Grid().Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Index > after AndAlso Convert.ToString(r.Cells(1).Value) = text)
     End Function
 
+    ''' <summary>A click on a grid's cell, as the mouse gives it: it selects the cell, or opens the
+    ''' editor of the cell already selected.</summary>
+    Private Shared Sub Click(row As DataGridViewRow, col As Integer)
+        Dim r = row.DataGridView.GetCellDisplayRectangle(col, row.Index, False)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
+        For Each raise In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
+            GetType(Control).GetMethod(raise, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(row.DataGridView, {e})
+        Next
+    End Sub
+
+    ''' <summary>Picks the item in the open combo editor's list, as a click on it does.</summary>
+    Private Sub Pick(item As String)
+        Dim combo = DirectCast(Grid().EditingControl, ComboBox)
+        combo.SelectedItem = item
+        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(combo, {EventArgs.Empty})
+        combo.DroppedDown = False
+    End Sub
+
     Private Function UserRow(name As String) As GridRow
         Return Grid().PrimaryGrid.Rows.OfType(Of GridRow)().Single(Function(r) CStr(r.Cells(0).Value) = name)
     End Function
@@ -177,14 +196,29 @@ Public Class UserManagerTests
     <Fact>
     Public Sub UserTypesAreWrittenButYouCannotDemoteYourself()
         Open()
-        ViewRow("alice").Cells(2).Value = "Admin"
+        ' A click selects alice's type and writes nothing; a second click opens its list on her own
+        ' type, and Escape closes it writing nothing.
+        Click(ViewRow("alice"), 2)
+        Click(ViewRow("alice"), 2)
+        Assert.Equal("User", Grid().EditingControl.Text)
+        GetType(DataGridView).GetMethod("ProcessDialogKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Grid(), {Keys.Escape})
+        Assert.Equal({"alice|User"}, Rows("SELECT UserName, UserType FROM Users WHERE UserID = 'u2'"))
+        Click(ViewRow("alice"), 2)
+        Pick("Admin")
         Assert.Equal({"alice|Admin"}, Rows("SELECT UserName, UserType FROM Users WHERE UserID = 'u2'"))
+        ' bob's list opens on his own type, not on the last pick, and leaving it writes nothing.
+        Click(ViewRow("bob"), 2)
+        Click(ViewRow("bob"), 2)
+        Assert.Equal("User", Grid().EditingControl.Text)
+        Click(ViewRow(Environment.UserName), 2)
+        Assert.Equal({"bob|User"}, Rows("SELECT UserName, UserType FROM Users WHERE UserID = 'u3'"))
         Dim caption As String = Nothing
         Using WhenShown(Of Form)(Sub(box)
                                      caption = box.Text
                                      box.Close()
                                  End Sub)
-            ViewRow(Environment.UserName).Cells(2).Value = "User"
+            Click(ViewRow(Environment.UserName), 2)
+            Pick("User")
         End Using
         Assert.Equal("Error.", caption)
         Assert.True(RunUntil(Function() CStr(ViewRow(Environment.UserName).Cells(2).Value) = "Admin"))
@@ -203,9 +237,16 @@ Public Class UserManagerTests
         Dim memberships = Grid().Rows(groups.Index + 1)
         Assert.Equal({"False", "True"}, {memberships.Cells(1).Value, memberships.Cells(2).Value})
 
-        Grid().Rows(settings.Index + 1).Cells(2).Value = "48"
-        Grid().Rows(groups.Index + 1).Cells(1).Value = "True"
-        Grid().Rows(groups.Index + 1).Cells(2).Value = "False"
+        ' The icon size is typed in; the memberships are picked from their lists.
+        Click(Grid().Rows(settings.Index + 1), 2)
+        Click(Grid().Rows(settings.Index + 1), 2)
+        Grid().EditingControl.Text = "48"
+        For Each item In {"True", "False"}
+            Dim col = If(item = "True", 1, 2)
+            Click(memberships, col)
+            Click(memberships, col)
+            Pick(item)
+        Next
         Assert.Equal({"Right|48|False"}, Rows("SELECT tabOrentation, iconSize, ShowFavTab FROM userSettings WHERE userID = 'u2'"))
         Assert.Equal({"g1|0"}, Rows("SELECT UserGroupID, UserGroupOrder FROM UserGroupItems WHERE UserID = 'u2'"))
     End Sub
@@ -235,7 +276,8 @@ Public Class UserManagerTests
                 Dim pickerGrid = DirectCast(picker.Controls.Find("SuperGridControl1", True).Single(), SuperGridControl)
                 ' WMI gives no accounts under Mono: an account is listed here as the picker lists them.
                 listed = pickerGrid.PrimaryGrid.Rows.Count
-                pickerGrid.PrimaryGrid.Rows.Add(New GridRow(New Object() {"carol"}) With {.Tag = "carol", .ShowCheckBox = True, .Checked = True})
+                pickerGrid.PrimaryGrid.Rows.Add(New GridRow(New Object() {"carol"}) With {.Tag = "carol", .ShowCheckBox = True})
+                Click(pickerGrid.Rows(0), 2)
                 DirectCast(picker.Controls.Find("ButtonX2", True).Single(), ButtonX).PerformClick()
                 picker.Close()
             End Sub)
