@@ -1,7 +1,8 @@
 ' Stand-in for DevComponents AdvTree (part of DotNetBar for Windows Forms): AdvTree on the WinForms
 ' TreeView, Node on TreeNode. Nodes show their image and their cells (drawn at the column widths);
-' clicking, checking, expanding, dragging a node onto another, editing a node's text in place and
-' right-clicking (showing the node's ContextMenu) raise the AdvTree events the code handles.
+' clicking, checking (a click on the check box of a node with CheckBoxVisible), expanding, dragging
+' a node onto another, editing a node's text in place and right-clicking (selecting the node, then
+' showing its ContextMenu) raise the AdvTree events the code handles.
 Imports System.ComponentModel
 Imports System.Drawing
 Imports System.Windows.Forms
@@ -306,6 +307,7 @@ Namespace DevComponents.AdvTree
         Private initializing As Boolean
         Private _selected As Node
         Private settingSelection As Boolean
+        Private tickByMouse As Boolean
 
         Public Sub New()
             ImageList = images
@@ -431,14 +433,14 @@ Namespace DevComponents.AdvTree
         Protected Overrides Sub OnBeforeCheck(e As TreeViewCancelEventArgs)
             MyBase.OnBeforeCheck(e)
             Dim n = TryCast(e.Node, Node)
-            If n IsNot Nothing AndAlso (Not n.Enabled) AndAlso e.Action <> TreeViewAction.Unknown Then e.Cancel = True
+            If n IsNot Nothing AndAlso (Not n.Enabled) AndAlso tickByMouse Then e.Cancel = True
         End Sub
 
         Protected Overrides Sub OnAfterCheck(e As TreeViewEventArgs)
             MyBase.OnAfterCheck(e)
             Dim n = TryCast(e.Node, Node)
             If n IsNot Nothing AndAlso Not initializing Then
-                RaiseEvent AfterCheck(Me, New AdvTreeCellEventArgs(If(e.Action = TreeViewAction.Unknown, eTreeAction.Code, eTreeAction.Mouse), n.Cells(0)))
+                RaiseEvent AfterCheck(Me, New AdvTreeCellEventArgs(If(tickByMouse, eTreeAction.Mouse, eTreeAction.Code), n.Cells(0)))
             End If
         End Sub
 
@@ -470,7 +472,6 @@ Namespace DevComponents.AdvTree
             Dim n = TryCast(e.Node, Node)
             If n Is Nothing Then Return
             If e.Button = MouseButtons.Right Then
-                SelectedNode = n
                 If TypeOf n.ContextMenu Is ContextMenuStrip AndAlso n.ContextMenuStrip Is Nothing Then
                     DirectCast(n.ContextMenu, ContextMenuStrip).Show(Me, e.Location)
                 End If
@@ -478,9 +479,26 @@ Namespace DevComponents.AdvTree
             RaiseEvent NodeClick(Me, New TreeNodeMouseEventArgs(n, e.Button, e.Clicks, e.X, e.Y))
         End Sub
 
+        ''' <summary>The check box of a node with CheckBoxVisible, drawn at the start of its text.</summary>
+        Friend Shared Function CheckBoxBounds(nodeBounds As Rectangle) As Rectangle
+            Return New Rectangle(nodeBounds.X + 1, nodeBounds.Y + (nodeBounds.Height - 13) \ 2, 13, 13)
+        End Function
+
+        ''' <summary>A click on a node's check box ticks it (no more); a right click selects the node before
+        ''' its ContextMenu shows on the button's release.</summary>
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
-            MyBase.OnMouseDown(e)
             Dim n = TryCast(GetNodeAt(e.Location), Node)
+            If n IsNot Nothing AndAlso n.CheckBoxVisible AndAlso e.Button = MouseButtons.Left AndAlso CheckBoxBounds(n.Bounds).Contains(e.Location) Then
+                tickByMouse = True
+                Try
+                    n.Checked = Not n.Checked
+                Finally
+                    tickByMouse = False
+                End Try
+                Return
+            End If
+            If n IsNot Nothing AndAlso e.Button = MouseButtons.Right AndAlso n.Selectable Then SelectedNode = n
+            MyBase.OnMouseDown(e)
             If n IsNot Nothing Then RaiseEvent NodeMouseDown(Me, New TreeNodeMouseEventArgs(n, e.Button, e.Clicks, e.X, e.Y))
         End Sub
 
@@ -552,7 +570,9 @@ Namespace DevComponents.AdvTree
             Dim font = If(n.Style?.Font, If(n.NodeFont, Me.Font))
             Dim color = If(sel, SystemColors.HighlightText, If(n.Style IsNot Nothing AndAlso Not n.Style.TextColor.IsEmpty, n.Style.TextColor, If(n.Enabled, ForeColor, SystemColors.GrayText)))
             Dim textWidth = TextRenderer.MeasureText(n.Text, font).Width
-            Dim r As New Rectangle(e.Bounds.X, e.Bounds.Y, textWidth, e.Bounds.Height)
+            Dim box = If(n.CheckBoxVisible, 16, 0)
+            If n.CheckBoxVisible Then ControlPaint.DrawCheckBox(e.Graphics, CheckBoxBounds(e.Bounds), If(n.Checked, ButtonState.Checked, ButtonState.Normal) Or If(n.Enabled, ButtonState.Normal, ButtonState.Inactive))
+            Dim r As New Rectangle(e.Bounds.X + box, e.Bounds.Y, textWidth, e.Bounds.Height)
             If sel Then e.Graphics.FillRectangle(SystemBrushes.Highlight, r)
             TextRenderer.DrawText(e.Graphics, n.Text, font, r, color, TextFormatFlags.VerticalCenter Or TextFormatFlags.Left Or TextFormatFlags.NoPrefix)
             ' The further cells go into the columns after the first, or one after another.

@@ -1,8 +1,9 @@
 ' Stand-in for DevComponents DotNetBar (Windows Forms): the editing controls of
 ' DevComponents.DotNetBar.Controls and DevComponents.Editors, each on the nearest WinForms control
 ' (SwitchButton on CheckBox, TextBoxX on TextBox, ComboBoxEx on ComboBox, IntegerInput on
-' NumericUpDown, ProgressBarX on ProgressBar, GroupPanel on GroupBox). ComboTree drops down an
-' AdvTree, TokenEditor keeps tokens typed or picked, RatingStar draws five stars.
+' NumericUpDown, ProgressBarX on ProgressBar, GroupPanel on GroupBox). ComboBoxEx draws its items'
+' text when set to owner draw, ComboTree drops down an AdvTree, TokenEditor keeps tokens typed or
+' picked, RatingStar draws five stars.
 Imports System.ComponentModel
 Imports System.Drawing
 Imports System.Windows.Forms
@@ -75,10 +76,20 @@ Namespace DevComponents.DotNetBar.Controls
         Public Property WatermarkText As String = ""
     End Class
 
-    ''' <summary>A drop-down list.</summary>
+    ''' <summary>A drop-down list; set to owner draw (as the forms set it), it draws its items' text itself.</summary>
     Partial Public Class ComboBoxEx
         Inherits ComboBox
         Public Property Style As eDotNetBarStyle = eDotNetBarStyle.StyleManagerControlled
+
+        Protected Overrides Sub OnDrawItem(e As DrawItemEventArgs)
+            If e.Index >= 0 Then
+                e.DrawBackground()
+                Dim sel = (e.State And DrawItemState.Selected) <> 0
+                TextRenderer.DrawText(e.Graphics, GetItemText(Items(e.Index)), e.Font, e.Bounds, If(sel, SystemColors.HighlightText, ForeColor), TextFormatFlags.VerticalCenter Or TextFormatFlags.Left Or TextFormatFlags.NoPrefix)
+                e.DrawFocusRectangle()
+            End If
+            MyBase.OnDrawItem(e)
+        End Sub
     End Class
 
     ''' <summary>A group box drawn with a caption.</summary>

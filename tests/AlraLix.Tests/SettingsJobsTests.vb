@@ -141,6 +141,26 @@ Public Class SettingsJobsTests
         grid.EndEdit()
     End Sub
 
+    ''' <summary>Picks the item showing text from the combo's list, as a user does. The forms' combos are
+    ''' owner-drawn: a list that draws its items blank or alike shows nothing to pick.</summary>
+    Private Shared Sub Pick(combo As ComboBox, text As String)
+        combo.DroppedDown = True
+        Dim drawn = Enumerable.Range(0, combo.Items.Count).Select(Function(i) DrawnItem(combo, i)).ToList()
+        Dim item = Enumerable.Range(0, combo.Items.Count).First(Function(i) combo.GetItemText(combo.Items(i)) = text)
+        If drawn(item) <> "" AndAlso drawn.Where(Function(d) d = drawn(item)).Count() = 1 Then combo.SelectedIndex = item
+        combo.DroppedDown = False
+    End Sub
+
+    ''' <summary>Where the list draws item i dark on a white row.</summary>
+    Private Shared Function DrawnItem(combo As ComboBox, i As Integer) As String
+        Using bmp As New Drawing.Bitmap(combo.Width, combo.ItemHeight), g = Drawing.Graphics.FromImage(bmp)
+            g.Clear(Drawing.Color.White)
+            Dim raise = GetType(ComboBox).GetMethod("OnDrawItem", BindingFlags.NonPublic Or BindingFlags.Instance)
+            raise.Invoke(combo, {New DrawItemEventArgs(g, combo.Font, New Drawing.Rectangle(0, 0, bmp.Width, bmp.Height), i, DrawItemState.None, combo.ForeColor, Drawing.Color.White)})
+            Return String.Join(",", From x In Enumerable.Range(0, bmp.Width) From y In Enumerable.Range(0, bmp.Height) Where bmp.GetPixel(x, y).GetBrightness() < 0.5 Select x & ":" & y)
+        End Using
+    End Function
+
     Private Shared Sub HeaderClick(grid As DataGridView, col As Integer)
         Dim raise = GetType(DataGridView).GetMethod("OnColumnHeaderMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance)
         raise.Invoke(grid, {New DataGridViewCellMouseEventArgs(col, -1, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))})
@@ -211,6 +231,7 @@ Public Class SettingsJobsTests
     Public Sub SearchManagerListsFamiliesByStateAndReindexesTheTicked()
         Family("Door", "Indexed", Nothing)
         Family("Window", "Indexed", "01/01/2001 00:00:00")
+        Family("Table", "Indexed", "01/01/2001 00:00:00")
         Family("Chair", Nothing, "")
         Dim shown As New List(Of String)
         OnManager(Sub(f)
@@ -222,14 +243,22 @@ Public Class SettingsJobsTests
                           WaitFor(Function() caption().EndsWith(")"))
                           Dim tree = lists.SelectedPanel.Controls.OfType(Of DevComponents.AdvTree.AdvTree)().Single()
                           shown.Add(caption() & ": " & String.Join(",", tree.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) Path.GetFileName(n.Text))))
-                          ' Check all on the Un Synchronized and Not Indexed lists.
+                          ' Check all on the Un Synchronized and Not Indexed lists; Table is then unticked
+                          ' by a click on its check box.
                           If i > 0 Then Find(Of Button)(f, If(i = 1, "Button4", "Button7")).PerformClick()
+                          If i = 1 Then
+                              Dim table = tree.Nodes(1)
+                              Mouse.Click(tree, MouseButtons.Left, New Drawing.Point(table.Bounds.X + 6, table.Bounds.Y + table.Bounds.Height \ 2))
+                              shown.Add(Find(Of Button)(f, "Button3").Text)
+                          End If
                       Next
                       shown.Add(Find(Of Button)(f, "Button3").Text)
                       Find(Of Button)(f, "Button3").PerformClick()
                       WaitFor(Function() Count("Family", "Status = 'Indexed'") = 3)
                   End Sub)
-        Assert.Equal({"Synchronized Families (1): Door.rfa", "Un Synchronized Families (1): Window.rfa", "Families Not Indexed (1): Chair.rfa", "Index Selected Families (2)"}, shown)
+        Assert.Equal({"Synchronized Families (1): Door.rfa", "Un Synchronized Families (2): Window.rfa,Table.rfa", "Index Selected Families (1)",
+                      "Families Not Indexed (1): Chair.rfa", "Index Selected Families (2)"}, shown)
+        Assert.Equal("OutSync", Sql("SELECT TRIM(Status) FROM Family WHERE FamilyID = 'Table'"))
         Assert.Equal(New FileInfo(Path.Combine(tmp, "lib", "Window.rfa")).LastWriteTime.ToString(), Sql("SELECT TRIM(FamilyDate) FROM Family WHERE FamilyID = 'Window'"))
     End Sub
     Private Sub WriteLocalSettings(byPassDBCopy As String)
@@ -254,7 +283,7 @@ Public Class SettingsJobsTests
                                                               Dim b = Find(Of DevComponents.DotNetBar.Controls.SwitchButton)(a, "SwitchButton_" & sw)
                                                               b.Value = Not b.Value
                                                           Next
-                                                          Find(Of ComboBox)(a, "ComboBoxEx1").SelectedIndex = 1
+                                                          Pick(Find(Of ComboBox)(a, "ComboBoxEx1"), "User")
                                                           Find(Of TextBox)(a, "TextBoxX1").Text = "250"
                                                           Find(Of TextBox)(a, "TextBox_IconSize").Text = "64"
                                                           Find(Of Button)(a, "ButtonX2").PerformClick()

@@ -1,0 +1,24 @@
+Imports System.Drawing
+Imports System.Reflection
+Imports System.Windows.Forms
+
+' A mouse click on a control as the window system delivers it: the button-down and button-up
+' messages go into the window's message queue together (Mono's XplatUI.PostMessage), and the
+' message loop dispatches them, so whatever runs the loop while the press is handled sees the release.
+Module Mouse
+
+    Public Sub Click(c As Control, button As MouseButtons, p As Point)
+        Dim msg = GetType(Control).Assembly.GetType("System.Windows.Forms.Msg")
+        Dim post = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI").GetMethod("PostMessage", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Static,
+                                                                                                 Nothing, {GetType(IntPtr), msg, GetType(IntPtr), GetType(IntPtr)}, Nothing)
+        Dim down = If(button = MouseButtons.Right, &H204, &H201) ' WM_RBUTTONDOWN, WM_LBUTTONDOWN; the up message follows
+        ' Both carry the button (MK_RBUTTON, MK_LBUTTON), as X11 gives the buttons held before the event.
+        Dim wParam As New IntPtr(If(button = MouseButtons.Right, 2, 1))
+        Dim lParam As New IntPtr((p.Y << 16) Or (p.X And &HFFFF))
+        For Each m In {down, down + 1}
+            post.Invoke(Nothing, {c.Handle, [Enum].ToObject(msg, m), wParam, lParam})
+        Next
+        Application.DoEvents()
+    End Sub
+
+End Module
