@@ -179,12 +179,7 @@ Public Class ContentManagerTests
 
     ''' <summary>Right-clicks the node as the mouse does (button down and up on it); True when the menu opens.</summary>
     Private Shared Function RightClickShowsMenu(tree As DevComponents.AdvTree.AdvTree, n As DevComponents.AdvTree.Node, menu As ContextMenuStrip) As Boolean
-        Dim at = (n.Bounds.Y + n.Bounds.Height \ 2) << 16 Or (n.Bounds.X + 5)
-        Dim wndProc = GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance)
-        For Each msg In {&H204, &H205}
-            wndProc.Invoke(tree, {Message.Create(tree.Handle, msg, New IntPtr(If(msg = &H204, 2, 0)), New IntPtr(at))})
-        Next
-        Application.DoEvents()
+        Mouse.Click(tree, MouseButtons.Right, New Drawing.Point(n.Bounds.X + 5, n.Bounds.Y + n.Bounds.Height \ 2))
         Dim shown = menu.Visible
         menu.Close()
         Return shown
