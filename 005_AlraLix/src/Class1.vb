@@ -41,7 +41,9 @@ Public Class extCmd
             rfr.openDBConnection(DBLoc)
             Dim cmd As New SQLite.SQLiteCommand("SELECT UserType FROM Users WHERE UPPER(UserName) = UPPER(@UserName)", sqlConnection1)
             cmd.Parameters.AddWithValue("@UserName", Environment.UserName)
-            userType = Convert.ToString(cmd.ExecuteScalar())
+            ' A user with no row yet is the one the manager adds as Admin when it opens.
+            Dim found As Object = cmd.ExecuteScalar()
+            userType = If(found Is Nothing, "Admin", Convert.ToString(found))
         End If
         ' run sets the add-in folder and the version, opens the database and shows the manager; it
         ' blocks until the dialog closes, so Succeeded is returned only afterwards, whatever happened

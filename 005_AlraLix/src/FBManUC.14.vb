@@ -176,7 +176,7 @@ Partial Public Class FBManUC
         If File.Exists(strConfigpath) Then
             addUserGroup("Imported Groups", True, strConfigpath)
 
-            LoadEXGroups2Tree(AdvTree2, Nothing, sqlConnection1, Nothing)
+            LoadEXGroups2Tree(AdvTree2, Nothing, sqlConnection1, CMS_CollectionRMC)
             rebuilduserGroupSelctor()
 
         Else

@@ -63,6 +63,20 @@ Partial Public Class FBManUC
             sqlCnt.Parameters.AddWithValue("@GroupID", n.Tag(0))
             sqlCnt.ExecuteNonQuery()
 
+            ' A drop also hands the moved group, and the groups under it, the collection at the top
+            ' of the new parent's branch, as GroupUser names it at every depth.
+            If pn IsNot Nothing Then
+                Dim collection As Node = pn
+                While collection.Parent IsNot Nothing
+                    collection = collection.Parent
+                End While
+                sqlCnt = New SQLiteCommand("WITH RECURSIVE moved(id) AS (SELECT @GroupID UNION SELECT g.GroupID FROM Groups g JOIN moved ON g.GroupPar = moved.id) " &
+                                           "UPDATE Groups SET GroupUser = @GroupUser WHERE GroupID IN moved", sqlConnection1)
+                sqlCnt.Parameters.AddWithValue("@GroupUser", collection.Tag(0))
+                sqlCnt.Parameters.AddWithValue("@GroupID", n.Tag(0))
+                sqlCnt.ExecuteNonQuery()
+            End If
+
             If reorder Then
 
                 Dim nodeList As New List(Of Node)

@@ -178,9 +178,10 @@ Partial Public Class FBManUC
                 End If
 
             Catch ex As Exception
-                ' After this message the INSERT below still runs, without a picture.
+                ' After this message the INSERT below still runs, with the no-preview picture the
+                ' folder browser shows for such a file.
                 MsgBox(ex.Message.ToString & vbCrLf & ex.StackTrace.ToString)
-                sqlCmd.Parameters.AddWithValue("@0", DBNull.Value)
+                sqlCmd.Parameters.AddWithValue("@0", ConvertImage(My.Resources.noPreviewBMP))
             End Try
         End If
 

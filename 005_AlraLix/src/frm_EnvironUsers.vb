@@ -117,16 +117,17 @@ Public Class frm_EnvironUsers
                 .CommandType = CommandType.Text,
                 .Connection = sqlConnection1
             }
-            Dim sqlReader As SQLiteDataReader = sqlCommand.ExecuteReader()
+            Using sqlReader As SQLiteDataReader = sqlCommand.ExecuteReader()
 
-            If sqlReader.HasRows Then
-                While sqlReader.Read()
+                If sqlReader.HasRows Then
+                    While sqlReader.Read()
 
-                    ' Only the first row counts; a NULL value comes back as an empty string.
-                    Return (sqlReader.GetValue(0)).ToString
+                        ' Only the first row counts; a NULL value comes back as an empty string.
+                        Return (sqlReader.GetValue(0)).ToString
 
-                End While
-            End If
+                    End While
+                End If
+            End Using
             Return ""
 
         Catch ex As Exception

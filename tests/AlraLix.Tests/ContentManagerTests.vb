@@ -302,14 +302,19 @@ Public Class ContentManagerTests
     End Sub
 
     <Fact>
-    Public Sub AFamilyWhosePreviewCantBeReadIsLinkedWithoutAPicture()
+    Public Sub AFamilyWhosePreviewCantBeReadIsLinkedWithTheNoPreviewPictureAndTheTabListsItAndTheNext()
         File.WriteAllText(Path.Combine(famDir, "Notes.rfa"), "not a family")
+        Dim listed As String() = Nothing
         Dim others = RunManager(Sub(f)
                                     AddCollectionAndGroup(f)
                                     Tick(f, Path.Combine(famDir, "Notes.rfa"))
+                                    Tick(f, Path.Combine(famDir, "Chair.rfa"))
+                                    Find(Of DevComponents.DotNetBar.SuperTabControl)(f, "TC_FamilyBrwoser").SelectedTab.PerformClick()
+                                    listed = TabTree(f).Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text).OrderBy(Function(t) t).ToArray()
                                 End Sub)
         Assert.Single(others)
-        Assert.Equal({"Notes.rfa|"}, Rows("SELECT f.FamilyName, f.Image FROM Family f JOIN TabItems i ON i.FamilyID = f.FamilyID"))
+        Assert.Equal({"Chair.rfa|1", "Notes.rfa|1"}, Rows("SELECT f.FamilyName, length(f.Image) > 0 FROM Family f JOIN TabItems i ON i.FamilyID = f.FamilyID ORDER BY 1"))
+        Assert.Equal({"Chair.rfa", "Notes.rfa"}, listed)
     End Sub
 
     <Fact>
@@ -446,7 +451,7 @@ Public Class ContentManagerTests
     End Sub
 
     <Fact>
-    Public Sub AGroupDroppedUnderAnotherIsSavedUnderItsNewParent()
+    Public Sub AGroupDroppedUnderAnotherIsSavedUnderItsNewParentAndItsCollection()
         Dim moved As String = Nothing, parent As String = Nothing
         Dim others = RunManager(Sub(f)
                                     AddCollectionAndGroup(f)
@@ -459,9 +464,48 @@ Public Class ContentManagerTests
                                     tree.DropNode(second, first)
                                     moved = second.Tag(0)
                                     parent = first.Tag(0)
+                                    ' Then the group, with the one under it, goes to a second collection.
+                                    Find(Of Button)(f, "Btn_AddUserGroup").PerformClick()
+                                    tree.DropNode(first, tree.Nodes(1))
                                 End Sub)
         Assert.Empty(others)
         Assert.Equal({parent}, Rows("SELECT GroupPar FROM Groups WHERE GroupID = '" & moved & "'"))
+        Dim listed As New List(Of String)
+        RunManager(Sub(f)
+                       Dim tree = Find(Of DevComponents.AdvTree.AdvTree)(f, "AdvTree2")
+                       Dim target = DirectCast(tree.Nodes(1), DevComponents.AdvTree.Node)
+                       ' The collection shows its expand button, and opens on the group.
+                       listed.Add(target.Nodes.Count.ToString)
+                       target.Expand()
+                       listed.AddRange(target.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))
+                   End Sub)
+        Assert.Equal({"1", "New Group"}, listed)
+        Assert.Equal({"2"}, Rows("SELECT COUNT(*) FROM Groups g JOIN UserGroups u ON u.UserGroupID = g.GroupUser WHERE u.UserGroupOrder = 1"))
+    End Sub
+
+    <Fact>
+    Public Sub ImportingAnExistingSetupAddsItsCollectionGroupTabAndLiveFolderWithTheUnitsMenu()
+        Dim setup = Path.Combine(tmp, "config", "ZenmeRix2017")
+        Directory.CreateDirectory(setup)
+        File.WriteAllText(Path.Combine(setup, "FamilyBrowserMaster.txt"), Path.Combine(setup, "groups.txt") & vbLf)
+        File.WriteAllText(Path.Combine(setup, "groups.txt"), Path.Combine(setup, "tabs.txt") & "####Furniture" & vbLf)
+        File.WriteAllText(Path.Combine(setup, "tabs.txt"), "Seating####" & famDir & vbLf)
+        Dim shown As Boolean
+        Dim others = RunManager(Sub(f)
+                                    Find(Of Button)(f, "BTN_ImportFB").PerformClick()
+                                    WaitFor(Function() Not Member(Of System.ComponentModel.BackgroundWorker)(f, "BKWker_ImportExistingFB").IsBusy)
+                                    Dim tree = Find(Of DevComponents.AdvTree.AdvTree)(f, "AdvTree2")
+                                    shown = RightClickShowsMenu(tree, TreeNode(tree, "Imported Groups"), Member(Of ContextMenuStrip)(f, "CMS_CollectionRMC"))
+                                End Sub,
+                                Function(d)
+                                    Dim yes = d.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
+                                    yes?.PerformClick()
+                                    Return yes IsNot Nothing
+                                End Function)
+        Assert.Empty(others)
+        Assert.Equal({"Imported Groups|Furniture|Seating|FB_Folder|True"}, Rows("SELECT u.UserGroupName, g.GroupName, t.TabName, f.FamilyName, i.Live FROM UserGroups u JOIN Groups g ON g.GroupUser = u.UserGroupID " &
+                                                                               "JOIN Tabs t ON t.TabGroupID = g.GroupID JOIN TabItems i ON i.TabID = t.TabID JOIN Family f ON f.FamilyID = i.FamilyID"))
+        Assert.True(shown)
     End Sub
 
     Private Shared Sub CallStrip(f As AlraLix.FBManUC, method As String, ParamArray args As Object())

@@ -421,8 +421,10 @@ Public Class SettingsJobsTests
     <Theory>
     <InlineData("Admin", "False")>
     <InlineData("User", "True")>
+    <InlineData(Nothing, "False")>
     Public Sub ExtCmdAboutShowsTheRefusedLicenceAndOnlyAnAdminChangesGlobalSettings(role As String, famCount As String)
-        Sql("INSERT INTO Users (UserID, UserName, UserType) VALUES ('me', @0, @1)", Me_, role)
+        ' With no row, the user is the one the manager adds as Admin.
+        If role IsNot Nothing Then Sql("INSERT INTO Users (UserID, UserName, UserType) VALUES ('me', @0, @1)", Me_, role)
         Dim shown As New List(Of String)
         ' An error the window shows is answered, and seen.
         Answer(Nothing, "OK", shown)
@@ -438,7 +440,7 @@ Public Class SettingsJobsTests
                       SelectTab(f, "About/Settings")
                   End Sub, command:=True)
         Dim ver = GetType(AlraLix.extCmd).Assembly.GetName().Version.ToString()
-        Dim gate = If(role = "Admin", "GroupPanel1+,ButtonX1+,Btn_Activate+,ButtonX3+", "GroupPanel1-,ButtonX1+,Btn_Activate-,ButtonX3-")
+        Dim gate = If(role <> "User", "GroupPanel1+,ButtonX1+,Btn_Activate+,ButtonX3+", "GroupPanel1-,ButtonX1+,Btn_Activate-,ButtonX3-")
         Assert.Equal({"Family Browser Pro", "Unregistered Version", "0", ver, ver, gate}, shown)
         Assert.Equal(famCount, Sql("SELECT ShowFamCount FROM Settings"))
     End Sub

@@ -268,25 +268,28 @@ Public Class UserManagerTests
     End Sub
 
     <Fact>
-    Public Sub AddSelectedUsersAddsThePickedAccountsToEveryGroup()
+    Public Sub AddSelectedUsersAddsThePickedAccountsToEveryGroupAgainInTheSameSession()
         Open()
-        Dim listed As Integer = -1
-        Using WhenShown(Of AlraLix.frm_EnvironUsers)(
-            Sub(picker)
-                Dim pickerGrid = DirectCast(picker.Controls.Find("SuperGridControl1", True).Single(), SuperGridControl)
-                ' WMI gives no accounts under Mono: an account is listed here as the picker lists them.
-                listed = pickerGrid.PrimaryGrid.Rows.Count
-                pickerGrid.PrimaryGrid.Rows.Add(New GridRow(New Object() {"carol"}) With {.Tag = "carol", .ShowCheckBox = True})
-                Click(pickerGrid.Rows(0), 2)
-                DirectCast(picker.Controls.Find("ButtonX2", True).Single(), ButtonX).PerformClick()
-                picker.Close()
-            End Sub)
-            Find(Of ButtonX)("ButtonX4").PerformClick()
-        End Using
-        Assert.Equal(0, listed)
-        Assert.Equal({"carol|Admin"}, Rows("SELECT UserName, UserType FROM Users WHERE UserName = 'carol'"))
-        Assert.Equal({"g1", "g2"}, Rows("SELECT i.UserGroupID FROM UserGroupItems i JOIN Users u ON u.UserID = i.UserID WHERE u.UserName = 'carol' ORDER BY 1"))
-        Assert.Contains(Grid().PrimaryGrid.Rows.OfType(Of GridRow)(), Function(r) CStr(r.Cells(0).Value) = "carol")
+        Connect()
+        Dim listed As New List(Of Integer)
+        For Each name In {"carol", "dave"}
+            Using WhenShown(Of AlraLix.frm_EnvironUsers)(
+                Sub(picker)
+                    Dim pickerGrid = DirectCast(picker.Controls.Find("SuperGridControl1", True).Single(), SuperGridControl)
+                    ' WMI gives no accounts under Mono: an account is listed here as the picker lists them.
+                    listed.Add(pickerGrid.PrimaryGrid.Rows.Count)
+                    pickerGrid.PrimaryGrid.Rows.Add(New GridRow(New Object() {name}) With {.Tag = name, .ShowCheckBox = True})
+                    Click(pickerGrid.Rows(0), 2)
+                    DirectCast(picker.Controls.Find("ButtonX2", True).Single(), ButtonX).PerformClick()
+                    picker.Close()
+                End Sub)
+                Find(Of ButtonX)("ButtonX4").PerformClick()
+            End Using
+        Next
+        Assert.Equal({0, 0}, listed)
+        Assert.Equal({"carol|Admin", "dave|Admin"}, Rows("SELECT UserName, UserType FROM Users WHERE UserName IN ('carol', 'dave') ORDER BY 1"))
+        Assert.Equal({"carol|g1", "carol|g2", "dave|g1", "dave|g2"}, Rows("SELECT u.UserName, i.UserGroupID FROM UserGroupItems i JOIN Users u ON u.UserID = i.UserID WHERE u.UserName IN ('carol', 'dave') ORDER BY 1, 2"))
+        Assert.Contains(Grid().PrimaryGrid.Rows.OfType(Of GridRow)(), Function(r) CStr(r.Cells(0).Value) = "dave")
     End Sub
 
     <Fact>
