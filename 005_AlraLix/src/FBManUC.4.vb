@@ -91,8 +91,11 @@ Partial Public Class FBManUC
                     Next
                 End If
 
+                ' A collapsed parent still holds the empty placeholder child that gives it its expand
+                ' button; it has no Tag and is passed over before i counts it.
                 Dim i As Integer = 0
                 For Each n2 As Node In nodeList
+                    If n2.Tag Is Nothing Then Continue For
                     Dim _sql As String = "Update Groups SET GroupOrder = " & i.ToString() & " WHERE GroupID = @GroupID"
                     sqlCnt = New SQLiteCommand()
                     sqlCnt.CommandText = _sql

@@ -456,6 +456,7 @@ Public Class ContentManagerTests
         Dim others = RunManager(Sub(f)
                                     AddCollectionAndGroup(f)
                                     Find(Of Button)(f, "BTN_AddGroup").PerformClick()
+                                    Find(Of Button)(f, "BTN_AddGroup").PerformClick()
                                     Dim tree = Find(Of DevComponents.AdvTree.AdvTree)(f, "AdvTree2")
                                     Dim collection = DirectCast(tree.Nodes(0), DevComponents.AdvTree.Node)
                                     collection.Expand()
@@ -470,17 +471,26 @@ Public Class ContentManagerTests
                                 End Sub)
         Assert.Empty(others)
         Assert.Equal({parent}, Rows("SELECT GroupPar FROM Groups WHERE GroupID = '" & moved & "'"))
-        Dim listed As New List(Of String)
-        RunManager(Sub(f)
-                       Dim tree = Find(Of DevComponents.AdvTree.AdvTree)(f, "AdvTree2")
-                       Dim target = DirectCast(tree.Nodes(1), DevComponents.AdvTree.Node)
-                       ' The collection shows its expand button, and opens on the group.
-                       listed.Add(target.Nodes.Count.ToString)
-                       target.Expand()
-                       listed.AddRange(target.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))
-                   End Sub)
-        Assert.Equal({"1", "New Group"}, listed)
-        Assert.Equal({"2"}, Rows("SELECT COUNT(*) FROM Groups g JOIN UserGroups u ON u.UserGroupID = g.GroupUser WHERE u.UserGroupOrder = 1"))
+        Dim listed As New List(Of String), picked As String() = Nothing, dropped As String = Nothing
+        others = RunManager(Sub(f)
+                                Dim tree = Find(Of DevComponents.AdvTree.AdvTree)(f, "AdvTree2")
+                                Dim target = DirectCast(tree.Nodes(1), DevComponents.AdvTree.Node)
+                                ' The collection shows its expand button; the first collection's last group is
+                                ' dropped onto it while it is still collapsed.
+                                listed.Add(target.Nodes.Count.ToString)
+                                tree.Nodes(0).Expand()
+                                Dim third = DirectCast(tree.Nodes(0).Nodes(0), DevComponents.AdvTree.Node)
+                                dropped = third.Tag(0)
+                                tree.DropNode(third, target)
+                                Dim pickerCollection = Find(Of DevComponents.DotNetBar.Controls.ComboTree)(f, "CT_GroupSelector").AdvTree.Nodes.Cast(Of DevComponents.AdvTree.Node)().Single(Function(n) n.Tag(0) = target.Tag(0))
+                                picked = pickerCollection.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) CStr(n.Tag(0))).ToArray()
+                                target.Expand()
+                                listed.AddRange(target.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) CStr(n.Tag(0))).OrderBy(Function(id) id))
+                            End Sub)
+        Assert.Empty(others)
+        Assert.Contains(dropped, picked)
+        Assert.Equal({"1"}.Concat({parent, dropped}.OrderBy(Function(id) id)), listed)
+        Assert.Equal({"3"}, Rows("SELECT COUNT(*) FROM Groups g JOIN UserGroups u ON u.UserGroupID = g.GroupUser WHERE u.UserGroupOrder = 1"))
     End Sub
 
     <Fact>
