@@ -223,6 +223,17 @@ Public Class ContentManagerTests
         Find(Of Button)(f, "BTN_AddGroup").PerformClick()
     End Sub
 
+    ''' <summary>Adds a collection with the given number of groups, opens it and returns its groups.</summary>
+    Private Shared Function AddCollectionOfGroups(f As AlraLix.FBManUC, count As Integer) As DevComponents.AdvTree.Node()
+        AddCollectionAndGroup(f)
+        For i = 2 To count
+            Find(Of Button)(f, "BTN_AddGroup").PerformClick()
+        Next
+        Dim collection = DirectCast(Find(Of DevComponents.AdvTree.AdvTree)(f, "AdvTree2").Nodes(0), DevComponents.AdvTree.Node)
+        collection.Expand()
+        Return collection.Nodes.Cast(Of DevComponents.AdvTree.Node)().ToArray()
+    End Function
+
     Private Shared Function TabTexts(f As AlraLix.FBManUC) As String()
         Return Find(Of DevComponents.DotNetBar.SuperTabControl)(f, "TC_FamilyBrwoser").Tabs.Cast(Of DevComponents.DotNetBar.BaseItem)().Select(Function(t) t.Text).ToArray()
     End Function
@@ -426,13 +437,9 @@ Public Class ContentManagerTests
     <Fact>
     Public Sub GroupsAreRenamedInPlaceReorderedByDropAndRemovedWithTheirTabsAndChildren()
         Dim others = RunManager(Sub(f)
-                                    AddCollectionAndGroup(f)
-                                    Find(Of Button)(f, "BTN_AddGroup").PerformClick()
                                     Dim tree = Find(Of DevComponents.AdvTree.AdvTree)(f, "AdvTree2")
-                                    Dim collection = DirectCast(tree.Nodes(0), DevComponents.AdvTree.Node)
-                                    collection.Expand()
-                                    Dim first = DirectCast(collection.Nodes(0), DevComponents.AdvTree.Node)
-                                    Dim second = DirectCast(collection.Nodes(1), DevComponents.AdvTree.Node)
+                                    Dim groups = AddCollectionOfGroups(f, 2)
+                                    Dim first = groups(0), second = groups(1), collection = first.Parent
                                     tree.SelectedNode = first
                                     Find(Of Button)(f, "BTN_AddGroup").PerformClick()
                                     first.Expand()
@@ -454,14 +461,9 @@ Public Class ContentManagerTests
     Public Sub AGroupDroppedUnderAnotherIsSavedUnderItsNewParentAndItsCollection()
         Dim moved As String = Nothing, parent As String = Nothing
         Dim others = RunManager(Sub(f)
-                                    AddCollectionAndGroup(f)
-                                    Find(Of Button)(f, "BTN_AddGroup").PerformClick()
-                                    Find(Of Button)(f, "BTN_AddGroup").PerformClick()
                                     Dim tree = Find(Of DevComponents.AdvTree.AdvTree)(f, "AdvTree2")
-                                    Dim collection = DirectCast(tree.Nodes(0), DevComponents.AdvTree.Node)
-                                    collection.Expand()
-                                    Dim first = DirectCast(collection.Nodes(0), DevComponents.AdvTree.Node)
-                                    Dim second = DirectCast(collection.Nodes(1), DevComponents.AdvTree.Node)
+                                    Dim groups = AddCollectionOfGroups(f, 3)
+                                    Dim first = groups(0), second = groups(1)
                                     tree.DropNode(second, first)
                                     moved = second.Tag(0)
                                     parent = first.Tag(0)

@@ -142,16 +142,6 @@ Public Class SettingsJobsTests
         grid.EndEdit()
     End Sub
 
-    ''' <summary>A click on a grid's cell, as the mouse gives it: it selects the cell, or opens the
-    ''' editor of the cell already selected.</summary>
-    Private Shared Sub Click(row As DataGridViewRow, col As Integer)
-        Dim r = row.DataGridView.GetCellDisplayRectangle(col, row.Index, False)
-        Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
-        For Each raise In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
-            GetType(Control).GetMethod(raise, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(row.DataGridView, {e})
-        Next
-    End Sub
-
     ''' <summary>Picks the item showing text from the combo's list, as a user does. The forms' combos are
     ''' owner-drawn: a list that draws its items blank or alike shows nothing to pick.</summary>
     Private Shared Sub Pick(combo As ComboBox, text As String)

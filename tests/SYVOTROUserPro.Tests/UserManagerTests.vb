@@ -155,16 +155,6 @@ Public Class UserManagerTests
         Return Grid().Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Index > after AndAlso Convert.ToString(r.Cells(1).Value) = text)
     End Function
 
-    ''' <summary>A click on a grid's cell, as the mouse gives it: it selects the cell, or opens the
-    ''' editor of the cell already selected.</summary>
-    Private Shared Sub Click(row As DataGridViewRow, col As Integer)
-        Dim r = row.DataGridView.GetCellDisplayRectangle(col, row.Index, False)
-        Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
-        For Each raise In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
-            GetType(Control).GetMethod(raise, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(row.DataGridView, {e})
-        Next
-    End Sub
-
     ''' <summary>Picks the item in the open combo editor's list, as a click on it does.</summary>
     Private Sub Pick(item As String)
         Dim combo = DirectCast(Grid().EditingControl, ComboBox)
