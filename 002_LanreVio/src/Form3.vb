@@ -63,16 +63,18 @@ Public Class Form3
         Dim strlocationOfQlmWebservice As String = "https://quicklicensemanager.com/priravia/qlm/qlmservice.asmx"
         latestVersion = mylicenseValidator.QlmLicenseObject.GetLatestVersion(strlocationOfQlmWebservice, 26, 1, 0, errorMessage, strcustomerName,
                                                                         strcustomerEmailAddress)
-        MetroTileItem4.Text = MetroTileItem4.Text.Replace("Installed Version: Retrieving...", "Installed Version: " & installedVersion.ToString)
+        Me.Invoke(Sub()
+            MetroTileItem4.Text = MetroTileItem4.Text.Replace("Installed Version: Retrieving...", "Installed Version: " & installedVersion.ToString)
 
-        MetroTileItem4.Text = MetroTileItem4.Text.Replace("Latest Version:     Retrieving...", "Latest Version:     " & latestVersion.ToString)
+            MetroTileItem4.Text = MetroTileItem4.Text.Replace("Latest Version:     Retrieving...", "Latest Version:     " & latestVersion.ToString)
 
-        If installedVersion.ToString <> latestVersion.ToString Then
-            MetroTileItem4.AutoRotateFramesInterval = 6000
-            AddHandler MetroTileItem4.Click, AddressOf MetroTileItem4_Click
-        Else
-            MetroTileItem4.AutoRotateFramesInterval = 0
-        End If
+            If installedVersion.ToString <> latestVersion.ToString Then
+                MetroTileItem4.AutoRotateFramesInterval = 6000
+                AddHandler MetroTileItem4.Click, AddressOf MetroTileItem4_Click
+            Else
+                MetroTileItem4.AutoRotateFramesInterval = 0
+            End If
+        End Sub)
     End Sub
     Private Sub MetroTileItem4_Click(sender As Object, e As EventArgs)
         Process.Start("http://www.priravia-support.com/Family_Browser:User_Guide#Current_version.")
