@@ -13,12 +13,12 @@ Public Class AlphanumComparator
 
     Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
         Dim s1 As String = CStr(x)
-        ' In VB, = treats Nothing and "" as equal, so an empty string also makes this return 0.
-        If s1 = Nothing Then
+        ' Only a missing string makes this return 0; an empty string is compared by length below.
+        If s1 Is Nothing Then
             Return 0
         End If
         Dim s2 As String = CStr(y)
-        If s2 = Nothing Then
+        If s2 Is Nothing Then
             Return 0
         End If
 
@@ -72,10 +72,13 @@ Public Class AlphanumComparator
             Dim thisResult As Integer
             ' if both numbers then compare numbers.
             If Char.IsDigit(space1(0)) And Char.IsDigit(space2(0)) Then
-                ' A digit run beyond the Integer range makes Parse throw an OverflowException.
-                Dim thisNumericChunk As Integer = Integer.Parse(str1)
-                Dim thatNumericChunk As Integer = Integer.Parse(str2)
-                thisResult = thisNumericChunk.CompareTo(thatNumericChunk)
+                ' Digit runs of any length are compared by significant digit count, then digit by digit.
+                Dim thisNumericChunk As String = New String(space1, 0, loc1).TrimStart("0"c)
+                Dim thatNumericChunk As String = New String(space2, 0, loc2).TrimStart("0"c)
+                thisResult = thisNumericChunk.Length.CompareTo(thatNumericChunk.Length)
+                If thisResult = 0 Then
+                    thisResult = String.CompareOrdinal(thisNumericChunk, thatNumericChunk)
+                End If
             Else
                 ' otherwise compare as strings.
                 thisResult = str1.CompareTo(str2)
