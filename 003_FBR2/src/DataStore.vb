@@ -6,6 +6,8 @@ Imports Autodesk.Revit.UI
 Module dataStore
     Public Function createDataSchema() As Schema
         Try
+            Dim existingSchema As Schema = Schema.Lookup(New Guid("0f003a81-4b7f-42cf-a49b-26985a4cef07"))
+            If existingSchema IsNot Nothing Then Return existingSchema
             Dim schemaBuilder As New SchemaBuilder(New Guid("0f003a81-4b7f-42cf-a49b-26985a4cef07"))
             ' allow anyone to read the object
             schemaBuilder.SetReadAccessLevel(AccessLevel.Public)
@@ -27,8 +29,8 @@ Module dataStore
     End Function
 
     Public Function StorageExistsQuick() As Boolean
-        Dim schemas As IList(Of Schema) = Schema.ListSchemas()
-        If (schemas IsNot Nothing AndAlso 0 < schemas.Count) Then Return True Else Return False
+        Dim ownSchema As Schema = Schema.Lookup(New Guid("0f003a81-4b7f-42cf-a49b-26985a4cef07"))
+        If (ownSchema IsNot Nothing) Then Return True Else Return False
     End Function
 
     Public Function StorageExistSlow(doc As Document) As Boolean
