@@ -36,14 +36,16 @@ Public Class ExtApp : Implements Autodesk.Revit.UI.IExternalApplication
 
         Try
             Dim CreateT As String = "CREATE TABLE IF NOT EXISTS [AltPaths] ([Id] bigint NULL , [AltPathID] nchar(100) NOT NULL , [AltPathStr] nchar(100) NOT NULL, CONSTRAINT [sqlite_master_PK_AltPaths] PRIMARY KEY ([Id]))"
-            Dim cmdT2 As New SQLite.SQLiteCommand
-            Dim connStrT As String = "Data Source=" & DBLoc & "\FBDB" & revitVer & ".db"
-            connStrT = connStrT.Replace("\\", "\\\\")
-            Dim cncT As New SQLiteConnection(connStrT)
-            cncT.Open()
-            cmdT2.Connection = cncT
-            cmdT2.CommandText = CreateT
-            cmdT2.ExecuteNonQuery()
+            Using cmdT2 As New SQLite.SQLiteCommand
+                Dim connStrT As String = "Data Source=" & DBLoc & "\FBDB" & revitVer & ".db"
+                connStrT = connStrT.Replace("\\", "\\\\")
+                Using cncT As New SQLiteConnection(connStrT)
+                    cncT.Open()
+                    cmdT2.Connection = cncT
+                    cmdT2.CommandText = CreateT
+                    cmdT2.ExecuteNonQuery()
+                End Using
+            End Using
             SharedCode.Logger("Read Table AltPaths Sucessfully.", True, True)
 
         Catch ex As Exception
@@ -69,7 +71,8 @@ Public Class ExtApp : Implements Autodesk.Revit.UI.IExternalApplication
             wStrSpChar = System.IO.Path.GetFileName(fi.FullName)
             wStrSpChar = wStrSpChar.Replace(".txt", "")
             wStrSpChar = wStrSpChar.Replace("Journal_", "")
-            Dim i As Integer = Convert.ToInt32(wStrSpChar)
+            Dim i As Integer
+            If Not Integer.TryParse(wStrSpChar, i) Then Continue For
             If i < prevYearDay Then lstFiles.Add(fi.FullName)
         Next
         Try
@@ -173,31 +176,32 @@ Public Class ExtApp : Implements Autodesk.Revit.UI.IExternalApplication
                     SQLiteCmd.CommandType = CommandType.Text
                     SQLiteCmd.Connection = sqlConnection1
                     SQLiteCmd.Parameters.AddWithValue("@UserName", Environment.UserName)
-                    Dim myReader As SQLiteDataReader = SQLiteCmd.ExecuteReader
+                    Using myReader As SQLiteDataReader = SQLiteCmd.ExecuteReader
 
-                    If myReader.HasRows Then
-                        Dim settings As New XmlWriterSettings
-                        settings.Indent = True
+                        If myReader.HasRows Then
+                            Dim settings As New XmlWriterSettings
+                            settings.Indent = True
 
-                        Dim mStream As New MemoryStream()
-                        Using w As XmlWriter = XmlWriter.Create(mStream, settings)
-                            w.WriteStartDocument()
-                            w.WriteStartElement("Favourites")
-                            Dim bob As Integer = 1
-                            While myReader.Read
-                                w.WriteElementString("favourite" & bob.ToString, myReader.GetString(0))
-                                bob += 1
-                            End While
+                            Dim mStream As New MemoryStream()
+                            Using w As XmlWriter = XmlWriter.Create(mStream, settings)
+                                w.WriteStartDocument()
+                                w.WriteStartElement("Favourites")
+                                Dim bob As Integer = 1
+                                While myReader.Read
+                                    w.WriteElementString("favourite" & bob.ToString, myReader.GetString(0))
+                                    bob += 1
+                                End While
 
-                            w.WriteEndElement()
-                            w.WriteEndDocument()
-                        End Using
-                        mStream.Position = 0
+                                w.WriteEndElement()
+                                w.WriteEndDocument()
+                            End Using
+                            mStream.Position = 0
 
-                        xmlData = XElement.Load(mStream)
-                    Else
+                            xmlData = XElement.Load(mStream)
+                        Else
 
-                    End If
+                        End If
+                    End Using
 
                 End If
 
