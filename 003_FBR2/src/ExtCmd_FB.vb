@@ -90,6 +90,8 @@ Public Class ExtCmd_FB
             Return Result.Succeeded
         Catch ex As Exception
             Logger(ex.Message.ToString & vbNewLine & ex.StackTrace.ToString, True, True)
+            message = ex.Message
+            Return Result.Failed
         End Try
     End Function
 
