@@ -31,6 +31,7 @@ Public Class ExtCmd_Settings
             Dim parameterModifiers As ParameterModifier() = {New ParameterModifier(3)}
             parameterModifiers(0)(1) = True
             Dim returned As Result = t.InvokeMember("Execute", BindingFlags.Default Or BindingFlags.InvokeMethod, Nothing, obj, [paramArray], parameterModifiers, Nothing, Nothing)
+            message = CStr([paramArray](1))
 
             Return returned
 
