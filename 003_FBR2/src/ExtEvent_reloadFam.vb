@@ -10,10 +10,11 @@ Public Class ExtEvent_reloadFam
     End Sub
 
     Public Sub Execute(app As UIApplication) Implements IExternalEventHandler.Execute
-        Dim rt1 As New Autodesk.Revit.DB.Transaction(app.ActiveUIDocument.Document, "Family Browser Reload")
-        rt1.Start()
-        app.ActiveUIDocument.Document.LoadFamily(famPath, Me, Nothing)
-        rt1.Commit()
+        Using rt1 As New Autodesk.Revit.DB.Transaction(app.ActiveUIDocument.Document, "Family Browser Reload")
+            rt1.Start()
+            app.ActiveUIDocument.Document.LoadFamily(famPath, Me, Nothing)
+            rt1.Commit()
+        End Using
     End Sub
 
     'IfamilyLoadOptions
