@@ -3,6 +3,8 @@ Imports System.Management
 
 Module SharedCode
 
+    Private Declare Function DeleteObject Lib "gdi32.dll" (ByVal hObject As IntPtr) As Boolean
+
     Function ConvertImage(ByVal myImage As Image) As Byte()
         Try
             Dim myStream As IO.MemoryStream = New IO.MemoryStream
@@ -34,7 +36,8 @@ Module SharedCode
             srm.Close()
             sharedVars.handler3.famPath = str2
 
-            System.IO.File.Move(tmpDir(0), (Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & sharedVars.revitVer & "\dashboard" & "\mined\" & System.IO.Path.GetFileNameWithoutExtension(str2) & ".txt"))
+            System.IO.File.Copy(tmpDir(0), (Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & sharedVars.revitVer & "\dashboard" & "\mined\" & System.IO.Path.GetFileNameWithoutExtension(str2) & ".txt"), True)
+            System.IO.File.Delete(tmpDir(0))
 
             sharedVars.extEvent3.Raise()
         End If
@@ -319,6 +322,7 @@ Module SharedCode
 
                 Loop
             End If
+            sqlReader1.Close()
 
             Logger("Read Table AltPaths Sucessfully. " & sharedVars.altLibPaths.Count.ToString & " Paths added.", True, True)
 
@@ -343,6 +347,7 @@ Module SharedCode
                     End If
                 Loop
             End If
+            sqlReader1.Close()
 
             Dim listOfLktsPaths = From len In Enumerable.Reverse(Enumerable.Range(0, sPaths.Min(Function(s) s.Length)))
                Let possibleMatch = sPaths.First.Substring(0, len)
@@ -557,13 +562,14 @@ Module SharedCode
         ' Attach the connection for the command object
         sqlCommand1.Connection = sharedVars.sqlConnection1
         ' Execute the command
-        Dim sqlReader1 As SQLite.SQLiteDataReader = sqlCommand1.ExecuteReader()
-        If sqlReader1.HasRows Then
-            Do While sqlReader1.Read()
-                Return sqlReader1.GetValue(0).ToString
-            Loop
-        End If
-        Return ""
+        Using sqlReader1 As SQLite.SQLiteDataReader = sqlCommand1.ExecuteReader()
+            If sqlReader1.HasRows Then
+                Do While sqlReader1.Read()
+                    Return sqlReader1.GetValue(0).ToString
+                Loop
+            End If
+            Return ""
+        End Using
     End Function
 
     Public Function getDefaultGlobalValue(var As String, Optional runAtStartup As Boolean = False) As String
@@ -662,14 +668,15 @@ Module SharedCode
         ' Attach the connection for the command object
         sqlCommand1.Connection = sharedVars.sqlConnection1
         ' Execute the command
-        Dim sqlReader1 As SQLite.SQLiteDataReader = sqlCommand1.ExecuteReader()
+        Using sqlReader1 As SQLite.SQLiteDataReader = sqlCommand1.ExecuteReader()
 
-        If sqlReader1.HasRows Then
-            Do While sqlReader1.Read()
-                Return sqlReader1.GetValue(0).ToString
-            Loop
-        End If
-        Return ""
+            If sqlReader1.HasRows Then
+                Do While sqlReader1.Read()
+                    Return sqlReader1.GetValue(0).ToString
+                Loop
+            End If
+            Return ""
+        End Using
     End Function
 
 
@@ -925,89 +932,90 @@ GoNext:
 
             Dim str As String = "Data Source=" & sharedVars.DBLoc & "\FBDB" & sharedVars.revitVer & ".db"
             str = str.Replace("\\", "\\\\")
-            Dim sqlConnection1 As New SQLite.SQLiteConnection(str)
-            sqlConnection1.Open()
+            Using sqlConnection1 As New SQLite.SQLiteConnection(str)
+                sqlConnection1.Open()
 
-            'first check if anything is written, if not write the basics back into the db.
-            Dim mSQL As String = "SELECT DBPath, DBVersion  FROM Settings"
-            Dim sqlCommand1 As New SQLite.SQLiteCommand
-            sqlCommand1.CommandText = mSQL
-            sqlCommand1.CommandType = CommandType.Text
-            sqlCommand1.Connection = sqlConnection1
-            Dim sqlReader1 As SQLite.SQLiteDataReader = sqlCommand1.ExecuteReader()
-
-            If Not sqlReader1.HasRows Then
-
-                mSQL = "INSERT INTO [Settings] ([DBPath],[ShowFavTab],[ShowFamCount],[LimitSearchResults],[DefaultNewUserType],[DBVersion],[ShowRevitVerIcon],[ShowLiveIcon],[ShowRefreshIcon]) VALUES(@DBPath,'True','True','100','Admin','2017-01-27','True','True','True')"
-                sqlCommand1 = New SQLite.SQLiteCommand
-                sqlCommand1.CommandText = mSQL
-                sqlCommand1.CommandType = CommandType.Text
-                sqlCommand1.Parameters.AddWithValue("@DBPath", sharedVars.DBLoc)
-                sqlCommand1.Connection = sqlConnection1
-                sqlCommand1.ExecuteNonQuery()
-
-                Try
-
-                    Dim str2 As String = "Data Source=" & Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & sharedVars.revitVer & "\cache\FBDBCacheData.db"
-                    str2 = str2.Replace("\\", "\\\\")
-                    Dim local_sqlConnection1 As New SQLite.SQLiteConnection(str2)
-                    local_sqlConnection1.Open()
-                    Dim local_sqlCommand1 As New SQLite.SQLiteCommand
-                    local_sqlCommand1.CommandText = mSQL
-                    local_sqlCommand1.CommandType = CommandType.Text
-                    local_sqlCommand1.Parameters.AddWithValue("@DBPath", sharedVars.DBLoc)
-                    local_sqlCommand1.Connection = local_sqlConnection1
-                    local_sqlCommand1.ExecuteNonQuery()
-                    local_sqlConnection1.Close()
-
-                Catch ex As Exception
-                    Logger("Failed inisettingstable 741" & vbNewLine & ex.Message.ToString, True, True)
-                End Try
-
-
-            Else
-                Do While sqlReader1.Read()
-                    If sqlReader1.GetString(1) = "2016-10-20" Then
-                        UpgradeDBFrom_2016_10_20()
-                    ElseIf sqlReader1.GetString(1) = "2017-01-02" Then
-                        UpgradeDBFrom_2017_01_02()
-                        UpgradeDBFrom_2016_10_20()
-                    End If
-
-                Loop
-
-            End If
-
-            Dim globalShowAnalyticsButton As String = getDefaultGlobalValue("Col4", True)
-            If Not globalShowAnalyticsButton = "False" Then
-
-                mSQL = "Update Settings SET Col4 = 'False'"
-                sqlCommand1 = New SQLite.SQLiteCommand
+                'first check if anything is written, if not write the basics back into the db.
+                Dim mSQL As String = "SELECT DBPath, DBVersion  FROM Settings"
+                Dim sqlCommand1 As New SQLite.SQLiteCommand
                 sqlCommand1.CommandText = mSQL
                 sqlCommand1.CommandType = CommandType.Text
                 sqlCommand1.Connection = sqlConnection1
-                sqlCommand1.ExecuteNonQuery()
+                Dim sqlReader1 As SQLite.SQLiteDataReader = sqlCommand1.ExecuteReader()
 
-                Try
+                If Not sqlReader1.HasRows Then
 
-                    Dim str2 As String = "Data Source=" & Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & sharedVars.revitVer & "\cache\FBDBCacheData.db"
-                    str2 = str2.Replace("\\", "\\\\")
-                    Dim local_sqlConnection1 As New SQLite.SQLiteConnection(str2)
-                    local_sqlConnection1.Open()
-                    Dim local_sqlCommand1 As New SQLite.SQLiteCommand
-                    local_sqlCommand1.CommandText = mSQL
-                    local_sqlCommand1.CommandType = CommandType.Text
-                    local_sqlCommand1.Connection = local_sqlConnection1
-                    local_sqlCommand1.ExecuteNonQuery()
-                    local_sqlConnection1.Close()
+                    mSQL = "INSERT INTO [Settings] ([DBPath],[ShowFavTab],[ShowFamCount],[LimitSearchResults],[DefaultNewUserType],[DBVersion],[ShowRevitVerIcon],[ShowLiveIcon],[ShowRefreshIcon]) VALUES(@DBPath,'True','True','100','Admin','2017-01-27','True','True','True')"
+                    sqlCommand1 = New SQLite.SQLiteCommand
+                    sqlCommand1.CommandText = mSQL
+                    sqlCommand1.CommandType = CommandType.Text
+                    sqlCommand1.Parameters.AddWithValue("@DBPath", sharedVars.DBLoc)
+                    sqlCommand1.Connection = sqlConnection1
+                    sqlCommand1.ExecuteNonQuery()
 
-                Catch ex As Exception
-                    Logger("Failed inisettingstable 780" & vbNewLine & ex.Message.ToString, True, True)
-                End Try
+                    Try
 
-            End If
+                        Dim str2 As String = "Data Source=" & Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & sharedVars.revitVer & "\cache\FBDBCacheData.db"
+                        str2 = str2.Replace("\\", "\\\\")
+                        Dim local_sqlConnection1 As New SQLite.SQLiteConnection(str2)
+                        local_sqlConnection1.Open()
+                        Dim local_sqlCommand1 As New SQLite.SQLiteCommand
+                        local_sqlCommand1.CommandText = mSQL
+                        local_sqlCommand1.CommandType = CommandType.Text
+                        local_sqlCommand1.Parameters.AddWithValue("@DBPath", sharedVars.DBLoc)
+                        local_sqlCommand1.Connection = local_sqlConnection1
+                        local_sqlCommand1.ExecuteNonQuery()
+                        local_sqlConnection1.Close()
 
-            sqlConnection1.Close()
+                    Catch ex As Exception
+                        Logger("Failed inisettingstable 741" & vbNewLine & ex.Message.ToString, True, True)
+                    End Try
+
+
+                Else
+                    Do While sqlReader1.Read()
+                        If sqlReader1.GetString(1) = "2016-10-20" Then
+                            UpgradeDBFrom_2016_10_20()
+                            UpgradeDBFrom_2017_01_02()
+                        ElseIf sqlReader1.GetString(1) = "2017-01-02" Then
+                            UpgradeDBFrom_2017_01_02()
+                        End If
+
+                    Loop
+
+                End If
+
+                Dim globalShowAnalyticsButton As String = getDefaultGlobalValue("Col4", True)
+                If Not globalShowAnalyticsButton = "False" Then
+
+                    mSQL = "Update Settings SET Col4 = 'False'"
+                    sqlCommand1 = New SQLite.SQLiteCommand
+                    sqlCommand1.CommandText = mSQL
+                    sqlCommand1.CommandType = CommandType.Text
+                    sqlCommand1.Connection = sqlConnection1
+                    sqlCommand1.ExecuteNonQuery()
+
+                    Try
+
+                        Dim str2 As String = "Data Source=" & Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & sharedVars.revitVer & "\cache\FBDBCacheData.db"
+                        str2 = str2.Replace("\\", "\\\\")
+                        Dim local_sqlConnection1 As New SQLite.SQLiteConnection(str2)
+                        local_sqlConnection1.Open()
+                        Dim local_sqlCommand1 As New SQLite.SQLiteCommand
+                        local_sqlCommand1.CommandText = mSQL
+                        local_sqlCommand1.CommandType = CommandType.Text
+                        local_sqlCommand1.Connection = local_sqlConnection1
+                        local_sqlCommand1.ExecuteNonQuery()
+                        local_sqlConnection1.Close()
+
+                    Catch ex As Exception
+                        Logger("Failed inisettingstable 780" & vbNewLine & ex.Message.ToString, True, True)
+                    End Try
+
+                End If
+
+                sqlConnection1.Close()
+            End Using
 
         Catch ex As Exception
             Logger("Failed inisettingstable 783" & vbNewLine & ex.Message.ToString & vbNewLine & ex.StackTrace.ToString, True, True)
@@ -1065,13 +1073,20 @@ GoNext:
         Dim gr As Graphics = Graphics.FromImage(scaledBitmap)
 
         gr.DrawImage(bmp, 0, 0, scaledBitmap.Width + 1, scaledBitmap.Height + 1)
+        gr.Dispose()
+        bmp.Dispose()
 
         Return scaledBitmap
 
     End Function
     Function ConvertBitmapToBitmapSource(ByVal bmp As Bitmap) As System.Windows.Media.Imaging.BitmapSource
 
-        Return (System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(bmp.GetHbitmap, IntPtr.Zero, System.Windows.Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions))
+        Dim hBmp As IntPtr = bmp.GetHbitmap
+        Try
+            Return (System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hBmp, IntPtr.Zero, System.Windows.Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions))
+        Finally
+            DeleteObject(hBmp)
+        End Try
 
     End Function
 
@@ -1083,6 +1098,8 @@ GoNext:
         Dim gr As Graphics = Graphics.FromImage(scaledBitmap)
 
         gr.DrawImage(bmp, 0, 0, scaledBitmap.Width + 1, scaledBitmap.Height + 1)
+        gr.Dispose()
+        bmp.Dispose()
 
         Return scaledBitmap
 
@@ -1103,6 +1120,8 @@ GoNext:
             KCList.Add(itm.FamilyName)
         Next
 
+        KCList = KCList.Distinct.ToList
+
         Dim strLu() As String = KCList.ToArray
         System.Array.Sort(strLu, New AlphanumComparator)
         Dim _tmpFamDicFolders1 As New List(Of cl_Family)
@@ -1122,7 +1141,7 @@ GoNext:
     Function sortStringList(ByVal famNodeLst As List(Of String)) As List(Of String)
 
 
-        Dim strLu() As String = famNodeLst.ToArray
+        Dim strLu() As String = famNodeLst.Distinct.ToArray
         System.Array.Sort(strLu, New AlphanumComparator)
         Dim _tmpFamDicFolders1 As New List(Of String)
 
@@ -1170,6 +1189,8 @@ GoNext:
         For Each itm In famNodeLst
             KCList.Add(itm.Name)
         Next
+
+        KCList = KCList.Distinct.ToList
 
         Dim strLu() As String = KCList.ToArray
         System.Array.Sort(strLu, New AlphanumComparator)
