@@ -74,6 +74,7 @@ Public Class frm_mmbClick
             RatingStar_Average.AverageRating = 0
             RatingStar_Average.Text = "Not Rated"
         End If
+        sqlReader.Close()
 
         'Get Number of times family has been loaded into a project
         sqlQuery = "SELECT ActivityID FROM Activity WHERE FamilyID = @familyID AND (ActivityType = 'Family Load' OR ActivityType = 'Family Type Load')"
@@ -91,6 +92,7 @@ Public Class frm_mmbClick
                loadedCount += 1
             End While
         End If
+        sqlReader.Close()
         Lbl_LoadedInPro.Text = loadedCount.ToString
 
         'Get Number of times family has been used to place a family in a project
@@ -107,6 +109,7 @@ Public Class frm_mmbClick
                 placedCount += 1
             End While
         End If
+        sqlReader.Close()
         Lbl_PLacedinProj.Text = placedCount.ToString
 
 
@@ -279,11 +282,12 @@ Public Class frm_mmbClick
                 ' and selected by sharedVars.revitVer.
                 Dim connStringCache As String = "Data Source=" & Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & sharedVars.revitVer & "\cache\" & "FBDBCacheData.db"
                 connStringCache = connStringCache.Replace("\\", "\\\\")
-                Dim sqlConnectionCache As SQLiteConnection = New SQLiteConnection(connStringCache)
-                sqlConnectionCache.Open()
-                SqlCommand.Connection = sqlConnectionCache
-                SqlCommand.ExecuteNonQuery()
-                sqlConnectionCache.Close()
+                Using sqlConnectionCache As SQLiteConnection = New SQLiteConnection(connStringCache)
+                    sqlConnectionCache.Open()
+                    SqlCommand.Connection = sqlConnectionCache
+                    SqlCommand.ExecuteNonQuery()
+                    sqlConnectionCache.Close()
+                End Using
 
             Catch ex As Exception
 
@@ -326,11 +330,11 @@ Public Class frm_mmbClick
                 SqlCommand.Parameters.AddWithValue("@userName", Environment.UserName)
                 Dim connStringCache As String = "Data Source=" & Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & sharedVars.revitVer & "\cache\" & "FBDBCacheData.db"
                 connStringCache = connStringCache.Replace("\\", "\\\\")
-                Dim sqlConnectionCache As SQLiteConnection = New SQLiteConnection(connStringCache)
-                sqlConnectionCache.Open()
-                SqlCommand.Connection = sqlConnectionCache
-                SqlCommand.ExecuteNonQuery()
-                sqlConnectionCache.Close()
+                Using sqlConnectionCache As SQLiteConnection = New SQLiteConnection(connStringCache)
+                    sqlConnectionCache.Open()
+                    SqlCommand.Connection = sqlConnectionCache
+                    SqlCommand.ExecuteNonQuery()
+                End Using
 
             Catch ex As Exception
 
@@ -374,6 +378,19 @@ Public Class frm_mmbClick
 
             'Enter information into cache database for users that are not working in Network. This can be done better
             Try
+                Dim connStringCacheDelete As String = "Data Source=" & Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & sharedVars.revitVer & "\cache\" & "FBDBCacheData.db"
+                connStringCacheDelete = connStringCacheDelete.Replace("\\", "\\\\")
+                Using sqlConnectionCacheDelete As SQLiteConnection = New SQLiteConnection(connStringCacheDelete)
+                    sqlConnectionCacheDelete.Open()
+                    SqlCommand = New SQLiteCommand
+                    SqlCommand.CommandText = "DELETE FROM [Tags] WHERE FamilyID = @familyID AND UserName = @userName"
+                    SqlCommand.CommandType = CommandType.Text
+                    SqlCommand.Parameters.AddWithValue("@familyID", familyGUID)
+                    SqlCommand.Parameters.AddWithValue("@userName", Environment.UserName)
+                    SqlCommand.Connection = sqlConnectionCacheDelete
+                    SqlCommand.ExecuteNonQuery()
+                End Using
+
                 ' A separate cache connection is opened and closed for each token inserted.
                 For Each token As DevComponents.DotNetBar.Controls.EditToken In TokenEditor1.SelectedTokens
                     If token.Tag <> "Admin" Then
@@ -389,11 +406,11 @@ Public Class frm_mmbClick
 
                         Dim connStringCache As String = "Data Source=" & Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & sharedVars.revitVer & "\cache\" & "FBDBCacheData.db"
                         connStringCache = connStringCache.Replace("\\", "\\\\")
-                        Dim sqlConnectionCache As SQLiteConnection = New SQLiteConnection(connStringCache)
-                        sqlConnectionCache.Open()
-                        SqlCommand.Connection = sqlConnectionCache
-                        SqlCommand.ExecuteNonQuery()
-                        sqlConnectionCache.Close()
+                        Using sqlConnectionCache As SQLiteConnection = New SQLiteConnection(connStringCache)
+                            sqlConnectionCache.Open()
+                            SqlCommand.Connection = sqlConnectionCache
+                            SqlCommand.ExecuteNonQuery()
+                        End Using
                     End If
 
                 Next
