@@ -81,6 +81,9 @@ Public Class frm_mmbClickNonRFA
         End If
 
 
+        rdrYesNo.Close()
+        objYesNo.Dispose()
+
         'load no times loaded
         strYesNo = "SELECT ActivityID FROM Activity WHERE FamilyID = @familyID AND (ActivityType = 'Family Load' OR ActivityType = 'Family Type Load')"
         objYesNo = New SQLiteCommand
@@ -102,6 +105,9 @@ Public Class frm_mmbClickNonRFA
 
         Lbl_LoadedInPro.Text = noLoaded.ToString
 
+        rdrYesNo.Close()
+        objYesNo.Dispose()
+
         'load no times Placed
         strYesNo = "SELECT ActivityID FROM Activity WHERE FamilyID = @familyID AND ActivityType = 'Family Place'"
         objYesNo = New SQLiteCommand
@@ -119,6 +125,9 @@ Public Class frm_mmbClickNonRFA
                 noPlaced += 1
             End While
         End If
+
+        rdrYesNo.Close()
+        objYesNo.Dispose()
 
         Lbl_PLacedinProj.Text = noPlaced.ToString
 
@@ -258,6 +267,9 @@ Public Class frm_mmbClickNonRFA
         End If
 
 
+        rdrYesNo.Close()
+        objYesNo.Dispose()
+
         'add tags that are currently associated with  a fam
         'ADMIN #####################################################################################################
         strYesNo = "SELECT Tag FROM Tags WHERE FamilyID = @familyID AND UserName = 'Admin' ORDER BY Tag"
@@ -288,6 +300,9 @@ Public Class frm_mmbClickNonRFA
 
         '########################################################################################
 
+        rdrYesNo.Close()
+        objYesNo.Dispose()
+
         'get all tags pre used by this user
         strYesNo = "SELECT Tag FROM Tags WHERE FamilyID = @familyID AND UserName = @userName ORDER BY Tag"
         objYesNo = New SQLiteCommand
@@ -316,6 +331,9 @@ Public Class frm_mmbClickNonRFA
             End While
 
         End If
+
+        rdrYesNo.Close()
+        objYesNo.Dispose()
 
 
     End Sub
@@ -370,12 +388,12 @@ Public Class frm_mmbClickNonRFA
                 ' Only doubled backslashes are doubled again, so "C:\\x" becomes "C:\\\\x". A path
                 ' with single backslashes passes unchanged.
                 cs = cs.Replace("\\", "\\\\")
-                Dim csqlConnection1 = New SQLiteConnection(cs)
-                csqlConnection1.Open()
+                Using csqlConnection1 As New SQLiteConnection(cs)
+                    csqlConnection1.Open()
 
-                cmd2.Connection = csqlConnection1
-                Dim rowsAffected2 As Integer = cmd2.ExecuteNonQuery()
-                csqlConnection1.Close()
+                    cmd2.Connection = csqlConnection1
+                    Dim rowsAffected2 As Integer = cmd2.ExecuteNonQuery()
+                End Using
 
             Catch ex As Exception
             End Try
@@ -426,12 +444,12 @@ Public Class frm_mmbClickNonRFA
 
                 Dim cs = "Data Source=" & Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & sharedVars.revitVer & "\cache\FBDBCacheData.db"
                 cs = cs.Replace("\\", "\\\\")
-                Dim csqlConnection1 = New SQLiteConnection(cs)
-                csqlConnection1.Open()
+                Using csqlConnection1 As New SQLiteConnection(cs)
+                    csqlConnection1.Open()
 
-                cmd2.Connection = csqlConnection1
-                Dim rowsAffected2 As Integer = cmd2.ExecuteNonQuery()
-                csqlConnection1.Close()
+                    cmd2.Connection = csqlConnection1
+                    Dim rowsAffected2 As Integer = cmd2.ExecuteNonQuery()
+                End Using
 
             Catch ex As Exception
             End Try
@@ -483,6 +501,16 @@ Public Class frm_mmbClickNonRFA
 
             'add the tags added to the database cache
             Try
+                Dim csDel = "Data Source=" & Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & sharedVars.revitVer & "\cache\FBDBCacheData.db"
+                csDel = csDel.Replace("\\", "\\\\")
+                Using cDelConnection As New SQLiteConnection(csDel)
+                    cDelConnection.Open()
+                    Using cmdDel As New SQLiteCommand(strSQL, cDelConnection)
+                        cmdDel.Parameters.AddWithValue("@familyID", familyGUID)
+                        cmdDel.Parameters.AddWithValue("@userName", Environment.UserName)
+                        cmdDel.ExecuteNonQuery()
+                    End Using
+                End Using
                 ' Each token opens and closes its own cache connection. Any failure stops the
                 ' remaining cache inserts, but the shared database writes above are already done.
                 For Each et As DevComponents.DotNetBar.Controls.EditToken In TokenEditor1.SelectedTokens
@@ -503,12 +531,12 @@ Public Class frm_mmbClickNonRFA
 
                         Dim cs = "Data Source=" & Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & sharedVars.revitVer & "\cache\FBDBCacheData.db"
                         cs = cs.Replace("\\", "\\\\")
-                        Dim csqlConnection1 = New SQLiteConnection(cs)
-                        csqlConnection1.Open()
+                        Using csqlConnection1 As New SQLiteConnection(cs)
+                            csqlConnection1.Open()
 
-                        cmdInsert.Connection = csqlConnection1
-                        Dim rowsAffected2 As Integer = cmdInsert.ExecuteNonQuery()
-                        csqlConnection1.Close()
+                            cmdInsert.Connection = csqlConnection1
+                            Dim rowsAffected2 As Integer = cmdInsert.ExecuteNonQuery()
+                        End Using
 
                     End If
                 Next
