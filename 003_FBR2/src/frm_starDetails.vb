@@ -57,6 +57,8 @@ Public Class frm_starDetails
             ' Not rounded: ratings 5, 4, 4 show "4.33333333333333 out of 5 stars".
             LabelOverAllAverage.Text = ((cumulativeRating / numRatings).ToString() + " out of 5 stars")
         End If
+        SQdataread.Close()
+        sqlComm.Dispose()
         Me.Focus()
     End Sub
 End Class
