@@ -126,11 +126,15 @@ Public Class iDropEvent
 					cpOptions.SetDuplicateTypeNamesHandler(New copypasteHandler())
 
 					Dim t As Transaction = New Transaction(document.Document, "Copy Paste")
-					t.Start()
-					ElementTransformUtils.CopyElements(importDOc, elementsIdsToCopy, document.Document, Nothing, cpOptions)
-					t.Commit()
-					' The source project is closed without saving once the copy is committed.
-					importDOc.Close(False)
+					Try
+						t.Start()
+						ElementTransformUtils.CopyElements(importDOc, elementsIdsToCopy, document.Document, Nothing, cpOptions)
+						t.Commit()
+					Finally
+						If t.GetStatus() = TransactionStatus.Started Then t.RollBack()
+						' The source project is closed without saving once the copy has finished.
+						importDOc.Close(False)
+					End Try
 
 					' Looks the type up again by name now that the copy has brought it into the
 					' document.
@@ -301,6 +305,7 @@ Public Class iDropEvent
 					End If
 				End If
 			Catch ex As Exception
+				If Tx.GetStatus() = TransactionStatus.Started Then Tx.RollBack()
 				SharedCode.Logger("1" & ex.Message.ToString & vbCrLf & ex.StackTrace.ToString & vbCrLf & " load Revit family" & vbCrLf & "Family Path Name -> " & tempFamily.FamilyPathName & vbCrLf & "Family Type Name -> " & typeName, True, True)
 			End Try
 
@@ -616,8 +621,8 @@ endLine:
 				viewDelete.Name &= "-tmp"
 				t.Commit()
 				Dim newtempcollectView As FilteredElementCollector = New FilteredElementCollector(doc).OfClass(GetType(Autodesk.Revit.DB.View))
-				' The last view the collector returns is the one given the original name.
-				Dim newviewDelete As Autodesk.Revit.DB.View = TryCast(newtempcollectView.Last, Autodesk.Revit.DB.View)
+				' The copied view is given the original name back.
+				Dim newviewDelete As Autodesk.Revit.DB.View = viewDelete
 
 				'rename view
 				t.Start()
@@ -627,9 +632,10 @@ endLine:
 
 
 			tempalteDOc.Close(False)
+			tempalteDOc = Nothing
 			MsgBox("Your selected View " & viewName & " has been imported sucessfully.")
 
-			If viewType <> "Schedule" Then
+			If viewType <> "Schedule" AndAlso viewDelete.Name.EndsWith("-tmp") Then
 				t.Start()
 				' Removes the "-tmp" view once the import is done.
 				doc.Delete(viewDelete.Id)
@@ -637,6 +643,10 @@ endLine:
 			End If
 
 		Catch ex As Exception
+			If tempalteDOc IsNot Nothing Then
+				tempalteDOc.Close(False)
+				tempalteDOc = Nothing
+			End If
 			MsgBox(ex.Message.ToString)
 			MsgBox(ex.StackTrace.ToString)
 		End Try
