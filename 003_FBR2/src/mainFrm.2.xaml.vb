@@ -56,6 +56,7 @@ Partial Public Class mainFrm
             Else
                 Logger("Failed in getting favourites", True)
                 Logger(favResultString, True)
+                Exit Sub
             End If
         Else
             Dim sqlStr As String = ""
@@ -68,8 +69,8 @@ Partial Public Class mainFrm
             oCmd.Connection = sqlConnection1
             oCmd.ExecuteNonQuery()
         End If
-        ' The node leaves the tree on every path that reaches here, including when the service
-        ' call returns False.
+        ' The node leaves the tree on every path that reaches here; a service call that returns
+        ' False exits before this point.
         adtree.Nodes.Remove(selNode)
     End Sub
 
@@ -151,12 +152,13 @@ Partial Public Class mainFrm
     End Sub
 
     Private Sub refreshIcons(fi As IO.FileInfo, famGUID As String)
+        Dim sqlConnection11 As SQLiteConnection = Nothing
         Try
             Dim updateCmd As New SQLiteCommand
             Dim m_image As Drawing.Image = Nothing
-            ' EndsWith is case-sensitive here, so only a lowercase ".rfa" takes the thumbnail
+            ' The name is lowered first, so ".rfa" in any case takes the thumbnail
             ' path. Every other name falls through to a stock icon.
-            If fi.FullName.EndsWith(".rfa") = True Then
+            If fi.FullName.ToLower.EndsWith(".rfa") = True Then
                 ' FBTemp is wiped and recreated on each .rfa refresh, so nothing from an earlier
                 ' run survives in it.
                 If Directory.Exists(Path.GetTempPath() & "\FBTemp") = False Then
@@ -205,9 +207,8 @@ Partial Public Class mainFrm
                 Dim pdfenc As New JpegBitmapEncoder
                 pdfenc.Frames.Add(BitmapFrame.Create(ConvertBitmapToBitmapSource(m_origImage_2)))
                 pdfenc.QualityLevel = 100
-                ' This branch does not create FBTemp. The write needs the folder to exist already
-                ' from an earlier .rfa refresh; otherwise the FileStream throws and the catch only
-                ' logs.
+                ' FBTemp is created here if no earlier .rfa refresh has already made it.
+                Directory.CreateDirectory(Path.GetTempPath() & "\FBTemp")
                 Dim pdffs As New FileStream(Path.GetTempPath() & "\FBTemp\tmpjpg.jpg", FileMode.Create, FileAccess.ReadWrite)
                 pdfenc.Save(pdffs)
                 pdffs.Close()
@@ -226,7 +227,7 @@ Partial Public Class mainFrm
             ' such pair becomes four. A UNC DBLoc starting with \\ therefore starts with \\\\ in
             ' the Data Source, while paths with only single backslashes pass through unchanged.
             sqlStr = sqlStr.Replace("\\", "\\\\")
-            Dim sqlConnection11 As New SQLiteConnection(sqlStr)
+            sqlConnection11 = New SQLiteConnection(sqlStr)
             sqlConnection11.Open()
             ''cache
             Dim updatesqlStr As String = "Update Family Set Image = (@0) WHERE FamilyID = @FamilyID"
@@ -248,18 +249,21 @@ Partial Public Class mainFrm
             sqlConnection11.Close()
         Catch ex As Exception
             Logger(ex.Message.ToString & vbNewLine & ex.StackTrace.ToString, True)
+            If sqlConnection11 IsNot Nothing Then sqlConnection11.Close()
         End Try
 
     End Sub
 
     Private Sub updateFamilyImage(FAMguid As String, fi As IO.FileInfo, node As DevComponents.AdvTree.Node)
+        Dim myconnection As SQLiteConnection = Nothing
+        Dim myfileStream As System.IO.FileStream = Nothing
         Try
             Dim sqlStr As String = "Data Source=" + DBLoc + "\FBDB" + revitVer + ".db"
             Logger("Screencapture sql Str = " & sqlStr, True)
             ' Same doubling of backslash pairs as in refreshIcons. The string logged above is the
             ' value before doubling.
             sqlStr = sqlStr.Replace("\\", "\\\\")
-            Dim myconnection As New SQLiteConnection(sqlStr)
+            myconnection = New SQLiteConnection(sqlStr)
             myconnection.Open()
             Logger("Screencapture connection Open", True)
             Dim strCmd As String = "Update Family SET Image = (@0) WHERE FamilyID = @FamilyID"
@@ -268,16 +272,16 @@ Partial Public Class mainFrm
 
             ' The file is read twice, once per database, each time into a fresh command. The cache
             ' database is written before the shared one.
-            Dim myfileStream As New System.IO.FileStream(fi.FullName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            myfileStream = New System.IO.FileStream(fi.FullName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
             m_image = System.Drawing.Image.FromStream(myfileStream)
             Dim updateparameter As New SQLiteParameter("@0", DbType.Binary)
             updateparameter.Value = ConvertImage(m_image)
             updateCmd.Parameters.Add(updateparameter)
             updateCmd.Parameters.AddWithValue("@FamilyID", FAMguid)
 
-            myfileStream.Close()
+            node.Image = New Drawing.Bitmap(m_image)
 
-            node.Image = m_image
+            myfileStream.Close()
 
             updateCmd.CommandText = strCmd
             updateCmd.CommandType = CommandType.Text
@@ -310,6 +314,8 @@ Partial Public Class mainFrm
 
         Catch ex As Exception
             Logger("Screencapture failed" + vbNewLine & ex.Message.ToString, True)
+            If myfileStream IsNot Nothing Then myfileStream.Close()
+            If myconnection IsNot Nothing Then myconnection.Close()
         End Try
 
     End Sub
@@ -386,6 +392,7 @@ Partial Public Class mainFrm
                             Exit Do
                         Loop
                     End If
+                    rdr.Close()
 
                     Logger("GroupID = " & groupID.ToString, True, False)
 
@@ -398,10 +405,10 @@ Partial Public Class mainFrm
 
                         Logger("rebuildTabs - > Tab Control number of Tabs = " & tabControl.Items.Count.ToString, True)
                         If tabControl.Items.Count > 2 Then
-                            ' If Col4 is "False", the fourth tab is opened. Otherwise this path
+                            ' If Col4 is "False" and a fourth tab exists, it is opened. Otherwise this path
                             ' opens the first tab, while the selected-group path below opens the
                             ' third.
-                            If getDefaultGlobalValue("Col4") = "False" Then
+                            If getDefaultGlobalValue("Col4") = "False" AndAlso tabControl.Items.Count > 3 Then
                                 Dim tabi As DevComponents.WpfEditors.SuperTabItem = tabControl.Items(3)
                                 tabControl.SelectedIndex = 3
                                 tabClick(tabi, Nothing)
@@ -449,6 +456,7 @@ Partial Public Class mainFrm
             Logger("Finished Rebuilding Tabs.", True)
 
         Catch ex As Exception
+            Logger("Error in rebuildTabs - >  " & ex.Message.ToString + vbNewLine + ex.StackTrace.ToString, True)
 
         End Try
 
@@ -467,13 +475,13 @@ Partial Public Class mainFrm
 
     Public Sub familyMouseNodeUp(sender As Object, e As DevComponents.AdvTree.TreeNodeMouseEventArgs)
 
-        ' Only the middle button opens the details dialog. .rvt is matched case-insensitively, but
-        ' .rfa only in lower case. Both dialogs are modal and share the panel's open connection.
+        ' Only the middle button opens the details dialog. .rvt and .rfa are matched
+        ' case-insensitively. Both dialogs are modal and share the panel's open connection.
         If e.Button = System.Windows.Forms.MouseButtons.Middle Then
             Dim node As DevComponents.AdvTree.Node = e.Node
             Dim clFam As cl_Family = node.Tag
 
-            If clFam.FamilyPath.EndsWith(".rfa") = True Or clFam.FamilyPath.ToLower.EndsWith(".rvt") = True Then
+            If clFam.FamilyPath.ToLower.EndsWith(".rfa") = True Or clFam.FamilyPath.ToLower.EndsWith(".rvt") = True Then
                 Dim famGUID As String = clFam.FamilyGUID
 
                 Dim mmbForm As New frm_mmbClick
