@@ -95,7 +95,7 @@ Partial Public Class mainFrm
                     Loop
                 End If
             Catch ex As Exception
-
+                Logger("Linked families query failed: " & ex.Message, True, True)
             End Try
             familyNodeLst = sortFamNodeList(familyNodeLst)
             ' The sorted list is also kept in currentTabfamNodeLst, so later code sees the same
@@ -128,6 +128,8 @@ Partial Public Class mainFrm
                         Exit Do
                     Loop
                 End If
+                sqlreader3.Close()
+                sqlcmd3.Dispose()
                 ' Scale factor for badge size and spacing. At 1 the badges keep their native size,
                 ' and their offsets use 16 and 18 pixel steps.
                 Dim aryicons As Integer = 1
@@ -150,8 +152,9 @@ Partial Public Class mainFrm
                     ' icoPosy = 64 - 16 = 48.
                     Dim icoPosy As Integer = img.Height - ((16 * aryicons))
                     Dim bmpFam As New System.Drawing.Bitmap(img)
+                    img.Dispose()
                     ' Badges go only on families whose path ends in ".rfa".
-                    If fam.FamilyPathName.EndsWith(".rfa") Then
+                    If fam.FamilyPathName.ToLower.EndsWith(".rfa") Then
                         Dim bmpGraphic As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bmpFam)
                         If revverico = "True" Then
                             Dim bmpRVico As New Bitmap(My.Resources.RFAIcon)
@@ -174,7 +177,9 @@ Partial Public Class mainFrm
                             End If
                             bmpRVico = bitmapScaleByWidth(bmpRVico, bmpRVico.Width * aryicons)
                             bmpGraphic.DrawImage(bmpRVico, icoPosx, icoPosy)
+                            bmpRVico.Dispose()
                         End If
+                        bmpGraphic.Dispose()
                         If liveico = "True" Then
                             If fam.FamilyIsLive = True Then
                                 ' The live badge is drawn 16 pixels in, to the right of the
@@ -182,12 +187,16 @@ Partial Public Class mainFrm
                                 icoPosx = 16 * aryicons
                                 ' The new bitmap is copied from the old one, so badges already
                                 ' drawn are carried over.
+                                Dim bmpLivePrev As System.Drawing.Bitmap = bmpFam
                                 bmpFam = New Bitmap(bmpFam)
+                                bmpLivePrev.Dispose()
                                 Dim bmpLiveGraphic As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bmpFam)
                                 Dim bmpLiveico As New Bitmap(My.Resources.power_lightning)
 
                                 bmpLiveico = bitmapScaleByWidth(bmpLiveico, bmpLiveico.Width * aryicons)
                                 bmpLiveGraphic.DrawImage(bmpLiveico, icoPosx, icoPosy)
+                                bmpLiveGraphic.Dispose()
+                                bmpLiveico.Dispose()
                             End If
 
 
@@ -198,12 +207,16 @@ Partial Public Class mainFrm
                                 ' The offset builds on the current x. It ends up at 34 when the
                                 ' live badge was drawn and at 18 when it was not.
                                 icoPosx = icoPosx + (18 * aryicons)
+                                Dim bmpSyncPrev As System.Drawing.Bitmap = bmpFam
                                 bmpFam = New Bitmap(bmpFam)
+                                bmpSyncPrev.Dispose()
                                 Dim bmpsyncGraphic As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bmpFam)
                                 Dim bmpsyncico As New Bitmap(My.Resources._061_sync)
 
                                 bmpsyncico = bitmapScaleByWidth(bmpsyncico, bmpsyncico.Width * aryicons)
                                 bmpsyncGraphic.DrawImage(bmpsyncico, icoPosx, icoPosy)
+                                bmpsyncGraphic.Dispose()
+                                bmpsyncico.Dispose()
                             End If
                         End If
                     End If
@@ -213,6 +226,8 @@ Partial Public Class mainFrm
                     ' node has no image.
                     famNode.Image = bmpFam
                 Loop
+                sqlreader2.Close()
+                sqlcmd2.Dispose()
 
                 ' Only plain families get type child nodes. Other object types are handled in the
                 ' Else branch.
@@ -233,28 +248,29 @@ Partial Public Class mainFrm
                     If System.IO.File.Exists(fam.FamilyCatalogPathName) = True Then
                         Try
                             If File.Exists(fam.FamilyCatalogPathName) = True Then
-                                Dim sReader As New System.IO.StreamReader(fam.FamilyCatalogPathName)
-                                Dim counter As Integer = 0
-                                Do While sReader.Peek <> -1
+                                Using sReader As New System.IO.StreamReader(fam.FamilyCatalogPathName)
+                                    Dim counter As Integer = 0
+                                    Do While sReader.Peek <> -1
 
-                                    Dim row As String = sReader.ReadLine()
-                                    ' The first catalog line is a header and is skipped. The type
-                                    ' name is taken from the first comma-separated column.
-                                    If counter = 0 Then
-                                        counter = counter + 1
-                                    Else
-                                        Dim rowary() As String
-                                        rowary = Split(row, ",")
-                                        rowCounter = rowCounter + 1
-                                        Dim famTypeNode As New DevComponents.AdvTree.Node
-                                        Dim aFam As cl_Family = fam
-                                        famTypeNode.Text = removeDoubleDoubleQuotesinTypeName(rowary(0))
-                                        aFam.FamilyHasMultipleTypes = True
-                                        aFam.ObjectType = "FamilyType"
-                                        famTypeNode.Tag = aFam
-                                        famNode.Nodes.Add(famTypeNode)
-                                    End If
-                                Loop
+                                        Dim row As String = sReader.ReadLine()
+                                        ' The first catalog line is a header and is skipped. The type
+                                        ' name is taken from the first comma-separated column.
+                                        If counter = 0 Then
+                                            counter = counter + 1
+                                        Else
+                                            Dim rowary() As String
+                                            rowary = Split(row, ",")
+                                            rowCounter = rowCounter + 1
+                                            Dim famTypeNode As New DevComponents.AdvTree.Node
+                                            Dim aFam As cl_Family = fam
+                                            famTypeNode.Text = removeDoubleDoubleQuotesinTypeName(rowary(0))
+                                            aFam.FamilyHasMultipleTypes = True
+                                            aFam.ObjectType = "FamilyType"
+                                            famTypeNode.Tag = aFam
+                                            famNode.Nodes.Add(famTypeNode)
+                                        End If
+                                    Loop
+                                End Using
                             End If
                         Catch ex As Exception
 
@@ -315,6 +331,8 @@ Partial Public Class mainFrm
                             End Try
                         End If
                     End If
+                    sqlreader4.Close()
+                    sqlcmd4.Dispose()
                     ' A family with fewer than two types is shown as a leaf with no type children.
                     If rowCounter < 2 Then
                         CType(famNode.Nodes, CollectionBase).Clear()
