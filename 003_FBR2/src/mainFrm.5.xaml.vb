@@ -76,7 +76,6 @@ Partial Public Class mainFrm
                 Dim param0 As New SQLiteParameter("@0", DbType.Binary)
                 param0.Value = ConvertImage(im)
                 cmd.Parameters.Add(param0)
-                b.Close()
 
                 ' Saving the thumbnail into the Images folder lets the next indexing of this file
                 ' take the File.Exists branch. Failures there are ignored.
@@ -92,6 +91,7 @@ Partial Public Class mainFrm
                     End Try
 
                 End If
+                b.Close()
 
             Catch ex As Exception
             End Try
@@ -135,7 +135,7 @@ Partial Public Class mainFrm
                 ' "%userprofile%" in an alternate root is expanded to the current user's profile
                 ' folder. Assigning to the loop variable leaves altLibPaths unchanged.
                 If altPath.ToLower.Contains("%userprofile%") Then
-                    altPath = altPath.Replace("%userprofile%", Environment.GetFolderPath(Environment.SpecialFolder.UserProfile))
+                    altPath = Microsoft.VisualBasic.Strings.Replace(altPath, "%userprofile%", Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), 1, -1, CompareMethod.Text)
                 End If
 
                 Logger("replacing rootlibPath from -> " & rootLibPath.ToLower & " to -> " & altPath.ToLower, True, True)
@@ -387,6 +387,7 @@ Partial Public Class mainFrm
                 End If
             End While
         End If
+        r.Close()
 
         Return famList
     End Function
@@ -445,6 +446,7 @@ Partial Public Class mainFrm
             End While
 
         End If
+        r.Close()
 
         Try
             Logger("PopulateTabsFromSelectedGroup Tabs Added", True, True)
@@ -499,13 +501,16 @@ Partial Public Class mainFrm
         AnalyticsSent = True
     End Sub
 
+    Private bkWkerStarted As Boolean = False
+
     Private Sub tabMousedownFB(sender As Object, e As MouseButtonEventArgs)
         Try
 
             If e.LeftButton = MouseButtonState.Pressed Then
-                ' The flag is set only when the worker finishes, so clicks before then can each
-                ' start another worker.
-                If AnalyticsSent = False Then
+                ' AnalyticsSent is set only when the worker finishes, so bkWkerStarted keeps clicks
+                ' before then from starting another worker.
+                If AnalyticsSent = False AndAlso Not bkWkerStarted Then
+                    bkWkerStarted = True
                     Dim bkWker As New BackgroundWorker
                     AddHandler bkWker.DoWork, AddressOf bkWker_DoWork
                     AddHandler bkWker.RunWorkerCompleted, AddressOf bkWker_Complete
@@ -576,7 +581,7 @@ Partial Public Class mainFrm
                 If browser_org.AreFiltersSatisfied(e.Id) Then
                     Dim folder_items As IList(Of FolderItemInfo)
                     folder_items = browser_org.GetFolderItems(e.Id)
-                    Dim name As String = folder_items(0).Name
+                    Dim name As String = If(folder_items.Count > 0, folder_items(0).Name, "")
 
                     ' Views whose first browser folder is named "???" are left out.
                     If name = "???" Then
