@@ -49,6 +49,7 @@ Partial Public Class mainFrm
                 ' A Windows Forms timer raises Tick on the UI thread. It is only configured here,
                 ' not started.
                 Tmr_FamdroppedWorkaround.Interval = 10
+                RemoveHandler Tmr_FamdroppedWorkaround.Tick, AddressOf Tmr_FamdroppedWorkaround_Tick
                 AddHandler Tmr_FamdroppedWorkaround.Tick, AddressOf Tmr_FamdroppedWorkaround_Tick
                 '2017.1.131.2335
                 Try
@@ -92,6 +93,8 @@ Partial Public Class mainFrm
                 populateSearchTokensNew()
                 ' The handlers are attached after populateSearchTokensNew, so token changes made
                 ' while populating do not start a search from here.
+                RemoveHandler SearchTxtBxNew.ValidateToken, New DevComponents.DotNetBar.Controls.ValidateTokenEventHandler(AddressOf TokenEditor1_ValidateToken)
+                RemoveHandler SearchTxtBxNew.SelectedTokensChanged, AddressOf TokenEditor1_SelectedTokensChanged
                 AddHandler SearchTxtBxNew.ValidateToken, New DevComponents.DotNetBar.Controls.ValidateTokenEventHandler(AddressOf TokenEditor1_ValidateToken)
                 AddHandler SearchTxtBxNew.SelectedTokensChanged, AddressOf TokenEditor1_SelectedTokensChanged
                 SearchTxtBxNew.Focus()
@@ -108,31 +111,36 @@ Partial Public Class mainFrm
 
                 ' From here on, both names refer to the same control.
                 sharedTopCBbutton = TopSelectorCBTree 'Not really passing it makes it easier to see this code
+                RemoveHandler sharedTopCBbutton.SelectedIndexChanged, AddressOf quickSelectorChanged
                 AddHandler sharedTopCBbutton.SelectedIndexChanged, AddressOf quickSelectorChanged
                 rebuilduserGroupSelctor(TopSelectorCBTree, False)
+                RemoveHandler sharedTopCBbutton.PopupOpen, AddressOf popUpOpening
                 AddHandler sharedTopCBbutton.PopupOpen, AddressOf popUpOpening
                 ' settings.ini lines look like "popupSize=400,350", giving width 400 and height
                 ' 350. If several such lines exist, the last one wins. Both values must convert to
                 ' Integer; otherwise the outer Catch reports the error and setup stays unfinished.
                 If IO.File.Exists(DLLrunningPath & "\settings.ini") Then
-                    Dim settingsFile As System.IO.StreamReader = New System.IO.StreamReader(DLLrunningPath & "\settings.ini")
-                    While settingsFile.Peek <> -1
-                        Dim txtLine As String = settingsFile.ReadLine
-                        If txtLine.StartsWith("popupSize=") Then
-                            txtLine = txtLine.Replace("popupSize=", "")
-                            Dim values As String() = Split(txtLine, ",")
-                            TopSelectorCBTree.DropDownWidth = values(0)
-                            TopSelectorCBTree.DropDownHeight = values(1)
-                            sharedTopCBbutton.DropDownWidth = values(0)
-                            sharedTopCBbutton.DropDownHeight = values(1)
-                        End If
-                    End While
-                    settingsFile.Close()
+                    Using settingsFile As System.IO.StreamReader = New System.IO.StreamReader(DLLrunningPath & "\settings.ini")
+                        While settingsFile.Peek <> -1
+                            Dim txtLine As String = settingsFile.ReadLine
+                            If txtLine.StartsWith("popupSize=") Then
+                                txtLine = txtLine.Replace("popupSize=", "")
+                                Dim values As String() = Split(txtLine, ",")
+                                TopSelectorCBTree.DropDownWidth = values(0)
+                                TopSelectorCBTree.DropDownHeight = values(1)
+                                sharedTopCBbutton.DropDownWidth = values(0)
+                                sharedTopCBbutton.DropDownHeight = values(1)
+                            End If
+                        End While
+                        settingsFile.Close()
+                    End Using
                 End If
 
                 'Setting up variables for pulldown end
 
                 'All other tabs
+                RemoveHandler searchTab.PreviewMouseLeftButtonDown, AddressOf tabMousedown
+                RemoveHandler searchTab.Closed, New RoutedEventHandler(AddressOf searchTabClosed)
                 AddHandler searchTab.PreviewMouseLeftButtonDown, AddressOf tabMousedown
                 AddHandler searchTab.Closed, New RoutedEventHandler(AddressOf searchTabClosed)
                 ' The search tab stays hidden until searchHasChanged finds at least one token.
@@ -154,8 +162,12 @@ Partial Public Class mainFrm
                 AddHandler Fav_CMS_AddToItem.Click, AddressOf CMS_AddToMyFav
                 Fav_CMS_AddToItem.IsEnabled = True
 
+                For Each oldItem As MenuItem In CMS_Favorites.Items.OfType(Of MenuItem)().Where(Function(m) m.Name = "tesst").ToList()
+                    CMS_Favorites.Items.Remove(oldItem)
+                Next
                 CMS_Favorites.Items.Add(Fav_CMS_AddToItem)
 
+                RemoveHandler favTab.PreviewMouseLeftButtonDown, AddressOf tabMousedown
                 AddHandler favTab.PreviewMouseLeftButtonDown, AddressOf tabMousedown
                 Dim FavTabCMS As New MenuItem
 
@@ -171,11 +183,13 @@ Partial Public Class mainFrm
                 favTab.AllowDrop = True
                 favTab.ContextMenu = cms
                 '2020.4.27.0515
+                RemoveHandler favTab.PreviewDrop, AddressOf favTabDropped
                 AddHandler favTab.PreviewDrop, AddressOf favTabDropped
 
                 'end favourites   
 
                 'dock size changed event
+                RemoveHandler sharedVars.sharedDataFramework.FrameworkElement.SizeChanged, AddressOf DockSizeChanged
                 AddHandler sharedVars.sharedDataFramework.FrameworkElement.SizeChanged, AddressOf DockSizeChanged
                 'end dock
 
@@ -231,7 +245,7 @@ Partial Public Class mainFrm
     ''' <summary>
     ''' Lists the top-level folders of selectedTabID, whose ParantID is 'root'. Each gets an empty
     ''' child node so the tree shows an expander before its real children are added. A NULL in any
-    ''' column makes GetString throw. The empty Catch then stops the listing, keeping the nodes
+    ''' column makes GetString throw. The Catch then logs it and stops the listing, keeping the nodes
     ''' added so far.
     ''' </summary>
     Private Sub getSubFoldersforRootTab(tree As AdvTree)
@@ -242,21 +256,23 @@ Partial Public Class mainFrm
             sqlComm.CommandType = CommandType.Text
             sqlComm.Connection = sqlConnection1
             sqlComm.Parameters.AddWithValue("@TabID", selectedTabID)
-            Dim reader As SQLiteDataReader = sqlComm.ExecuteReader()
             Dim sqlFavs As String = ""
             Dim sflist As New List(Of cl_SubFolder)
-            If reader.HasRows Then
-                While reader.Read()
-                    Dim subFtemp As New cl_SubFolder
-                    subFtemp.Name = reader.GetString(4)
-                    subFtemp.Path = reader.GetString(3)
-                    subFtemp.SubFolderID = reader.GetString(0)
-                    subFtemp.TabID = reader.GetString(1)
-                    subFtemp.ParantID = reader.GetString(2)
-                    subFtemp.Live = reader.GetString(5)
-                    sflist.Add(subFtemp)
-                End While
-            End If
+            Using reader As SQLiteDataReader = sqlComm.ExecuteReader()
+                If reader.HasRows Then
+                    While reader.Read()
+                        Dim subFtemp As New cl_SubFolder
+                        subFtemp.Name = reader.GetString(4)
+                        subFtemp.Path = reader.GetString(3)
+                        subFtemp.SubFolderID = reader.GetString(0)
+                        subFtemp.TabID = reader.GetString(1)
+                        subFtemp.ParantID = reader.GetString(2)
+                        subFtemp.Live = reader.GetString(5)
+                        sflist.Add(subFtemp)
+                    End While
+                End If
+            End Using
+            sqlComm.Dispose()
             ' The final order is whatever sortSubFolderNodeList returns, not the SQL ORDER BY.
             sflist = sortSubFolderNodeList(sflist)
 
@@ -273,6 +289,7 @@ Partial Public Class mainFrm
                 sfNode.Expanded = False
             Next
         Catch ex As Exception
+            Logger(ex.Message.ToString & vbNewLine & ex.StackTrace.ToString, True, True)
         End Try
 
     End Sub
@@ -289,21 +306,23 @@ Partial Public Class mainFrm
             sqlComm.CommandType = CommandType.Text
             sqlComm.Connection = sqlConnection1
             sqlComm.Parameters.AddWithValue("@ParantID", ParantSf.SubFolderID)
-            Dim reader As SQLiteDataReader = sqlComm.ExecuteReader()
             Dim sqlFavs As String = ""
             Dim sflist As New List(Of cl_SubFolder)
-            If reader.HasRows Then
-                While reader.Read()
-                    Dim subFtemp As New cl_SubFolder
-                    subFtemp.Name = reader.GetString(4)
-                    subFtemp.Path = reader.GetString(3)
-                    subFtemp.SubFolderID = reader.GetString(0)
-                    subFtemp.TabID = reader.GetString(1)
-                    subFtemp.ParantID = reader.GetString(2)
-                    subFtemp.Live = reader.GetString(5)
-                    sflist.Add(subFtemp)
-                End While
-            End If
+            Using reader As SQLiteDataReader = sqlComm.ExecuteReader()
+                If reader.HasRows Then
+                    While reader.Read()
+                        Dim subFtemp As New cl_SubFolder
+                        subFtemp.Name = reader.GetString(4)
+                        subFtemp.Path = reader.GetString(3)
+                        subFtemp.SubFolderID = reader.GetString(0)
+                        subFtemp.TabID = reader.GetString(1)
+                        subFtemp.ParantID = reader.GetString(2)
+                        subFtemp.Live = reader.GetString(5)
+                        sflist.Add(subFtemp)
+                    End While
+                End If
+            End Using
+            sqlComm.Dispose()
             sflist = sortSubFolderNodeList(sflist)
             For Each sf As cl_SubFolder In sflist
                 Dim sfNode As DevComponents.AdvTree.Node = New DevComponents.AdvTree.Node(sf.Name)
@@ -319,6 +338,7 @@ Partial Public Class mainFrm
                 sfNode.Expanded = False
             Next
         Catch ex As Exception
+            Logger(ex.Message.ToString & vbNewLine & ex.StackTrace.ToString, True, True)
         End Try
 
     End Sub
@@ -578,12 +598,14 @@ Partial Public Class mainFrm
             ' The value is wrapped in % so it matches anywhere in the name: "door" matches "Single
             ' Door". SQLite LIKE ignores ASCII case.
             sqlComm2.Parameters.AddWithValue("@SearchStr", "%" & SearchStr & "%")
-            Dim reader As SQLiteDataReader = sqlComm2.ExecuteReader()
-            If reader.HasRows Then
-                While reader.Read()
-                    famTable.Add(reader.GetValue(0))
-                End While
-            End If
+            Using reader As SQLiteDataReader = sqlComm2.ExecuteReader()
+                If reader.HasRows Then
+                    While reader.Read()
+                        famTable.Add(reader.GetValue(0))
+                    End While
+                End If
+            End Using
+            sqlComm2.Dispose()
         End If
 
         ' Only the exact tokens "1*" to "5*" search ratings. Other tokens with a star, such as
@@ -612,12 +634,14 @@ Partial Public Class mainFrm
                 sqlComm2.CommandText = sQltext
                 sqlComm2.CommandType = CommandType.Text
                 sqlComm2.Connection = sqlConnection1
-                Dim reader As SQLiteDataReader = sqlComm2.ExecuteReader()
-                If reader.HasRows Then
-                    While reader.Read()
-                        famTable.Add(reader.GetValue(0))
-                    End While
-                End If
+                Using reader As SQLiteDataReader = sqlComm2.ExecuteReader()
+                    If reader.HasRows Then
+                        While reader.Read()
+                            famTable.Add(reader.GetValue(0))
+                        End While
+                    End If
+                End Using
+                sqlComm2.Dispose()
             End If
         End If
 
@@ -628,12 +652,14 @@ Partial Public Class mainFrm
             sqlComm2.CommandType = CommandType.Text
             sqlComm2.Connection = sqlConnection1
             sqlComm2.Parameters.AddWithValue("@SearchStr", "%" & SearchStr & "%")
-            Dim reader As SQLiteDataReader = sqlComm2.ExecuteReader()
-            If reader.HasRows Then
-                While reader.Read()
-                    famTable.Add(reader.GetValue(0))
-                End While
-            End If
+            Using reader As SQLiteDataReader = sqlComm2.ExecuteReader()
+                If reader.HasRows Then
+                    While reader.Read()
+                        famTable.Add(reader.GetValue(0))
+                    End While
+                End If
+            End Using
+            sqlComm2.Dispose()
         End If
         ' This runs for every token whatever the filter settings, so "2019" matches any family
         ' whose Version contains 2019.
@@ -643,13 +669,15 @@ Partial Public Class mainFrm
         sqlComm2.CommandType = CommandType.Text
         sqlComm2.Connection = sqlConnection1
         sqlComm2.Parameters.AddWithValue("@SearchStr", "%" & SearchStr & "%")
-        Dim reader2 As SQLiteDataReader = sqlComm2.ExecuteReader()
-        If reader2.HasRows Then
-            While reader2.Read()
-                famTable.Add(reader2.GetValue(0))
+        Using reader2 As SQLiteDataReader = sqlComm2.ExecuteReader()
+            If reader2.HasRows Then
+                While reader2.Read()
+                    famTable.Add(reader2.GetValue(0))
 
-            End While
-        End If
+                End While
+            End If
+        End Using
+        sqlComm2.Dispose()
         If filterOn = False Or My.Settings.bSearchFamTypeName = True Then
             sQltext = "SELECT FamilyID, TypeName FROM FamilyTypes WHERE TypeName LIKE @SearchStr"
             sqlComm2 = New SQLiteCommand
@@ -657,12 +685,14 @@ Partial Public Class mainFrm
             sqlComm2.CommandType = CommandType.Text
             sqlComm2.Connection = sqlConnection1
             sqlComm2.Parameters.AddWithValue("@SearchStr", "%" & SearchStr & "%")
-            Dim reader4 As SQLiteDataReader = sqlComm2.ExecuteReader()
-            If reader4.HasRows Then
-                While reader4.Read()
-                    famTable.Add(reader4.GetValue(0))
-                End While
-            End If
+            Using reader4 As SQLiteDataReader = sqlComm2.ExecuteReader()
+                If reader4.HasRows Then
+                    While reader4.Read()
+                        famTable.Add(reader4.GetValue(0))
+                    End While
+                End If
+            End Using
+            sqlComm2.Dispose()
         End If
         If filterOn = False Or My.Settings.bSearchparm = True Then
             sQltext = "SELECT FamilyID, parmValue FROM Parameters WHERE parmValue LIKE @SearchStr"
@@ -671,13 +701,15 @@ Partial Public Class mainFrm
             sqlComm2.CommandType = CommandType.Text
             sqlComm2.Connection = sqlConnection1
             sqlComm2.Parameters.AddWithValue("@SearchStr", "%" & SearchStr & "%")
-            Dim reader3 As SQLiteDataReader = sqlComm2.ExecuteReader()
-            If reader3.HasRows Then
-                While reader3.Read()
-                    famTable.Add(reader3.GetValue(0))
+            Using reader3 As SQLiteDataReader = sqlComm2.ExecuteReader()
+                If reader3.HasRows Then
+                    While reader3.Read()
+                        famTable.Add(reader3.GetValue(0))
 
-                End While
-            End If
+                    End While
+                End If
+            End Using
+            sqlComm2.Dispose()
         End If
 
         If filterOn = False Or My.Settings.bSearchTags = True Then
@@ -688,17 +720,19 @@ Partial Public Class mainFrm
             sqlComm2.Connection = sqlConnection1
             sqlComm2.Parameters.AddWithValue("@SearchStr", "%" & SearchStr & "%")
 
-            Dim reader4 As SQLiteDataReader = sqlComm2.ExecuteReader()
-            If reader4.HasRows Then
-                While reader4.Read()
-                    ' A tag counts only if it was added by "Admin" or by the current Windows user.
-                    ' Tags from other users never match.
-                    If reader4.GetValue(2) = "Admin" Or reader4.GetValue(2) = Environment.UserName Then
-                        famTable.Add(reader4.GetValue(0))
-                    End If
+            Using reader4 As SQLiteDataReader = sqlComm2.ExecuteReader()
+                If reader4.HasRows Then
+                    While reader4.Read()
+                        ' A tag counts only if it was added by "Admin" or by the current Windows user.
+                        ' Tags from other users never match.
+                        If reader4.GetValue(2) = "Admin" Or reader4.GetValue(2) = Environment.UserName Then
+                            famTable.Add(reader4.GetValue(0))
+                        End If
 
-                End While
-            End If
+                    End While
+                End If
+            End Using
+            sqlComm2.Dispose()
         End If
 
         ' A family found by several sources, or by several type, parameter or tag rows, appears
