@@ -34,6 +34,8 @@ Partial Public Class mainFrm
 
                 End While
             End If
+            reader.Close()
+            cmd.Dispose()
         Next
 
         For Each ss As String In gathFamList
@@ -90,8 +92,12 @@ Partial Public Class mainFrm
 
             If reader.HasRows = True Then
 
+                reader.Close()
+                cmd.Dispose()
                 Return True
             End If
+            reader.Close()
+            cmd.Dispose()
         End If
 
         If Not isFilterOn Or My.Settings.bSearchCat Then
@@ -108,8 +114,12 @@ Partial Public Class mainFrm
 
             If reader.HasRows = True Then
 
+                reader.Close()
+                cmd.Dispose()
                 Return True
             End If
+            reader.Close()
+            cmd.Dispose()
         End If
 
         If Not isFilterOn Or My.Settings.bSearchFamTypeName Then
@@ -126,8 +136,12 @@ Partial Public Class mainFrm
 
             If reader.HasRows = True Then
 
+                reader.Close()
+                cmd.Dispose()
                 Return True
             End If
+            reader.Close()
+            cmd.Dispose()
         End If
 
         If Not isFilterOn Or My.Settings.bSearchparm Then
@@ -144,8 +158,12 @@ Partial Public Class mainFrm
 
             If reader.HasRows = True Then
 
+                reader.Close()
+                cmd.Dispose()
                 Return True
             End If
+            reader.Close()
+            cmd.Dispose()
         End If
 
         If Not isFilterOn Or My.Settings.bSearchTags Then
@@ -161,8 +179,12 @@ Partial Public Class mainFrm
 
             If reader.HasRows = True Then
 
+                reader.Close()
+                cmd.Dispose()
                 Return True
             End If
+            reader.Close()
+            cmd.Dispose()
         End If
 
         Return False
@@ -190,6 +212,8 @@ Partial Public Class mainFrm
                 SearchTxtBxNew.Tokens.Add(New EditToken(reader.GetValue(0)))
             End While
         End If
+        reader.Close()
+        cmd.Dispose()
     End Sub
 
     Private Sub populateSearchTokensNew()
@@ -211,6 +235,8 @@ Partial Public Class mainFrm
                 SearchTxtBxNew.Tokens.Add(New EditToken(reader.GetValue(0)))
             End While
         End If
+        reader.Close()
+        cmd.Dispose()
     End Sub
 
     ''' <summary>
