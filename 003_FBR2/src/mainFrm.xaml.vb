@@ -187,6 +187,7 @@ Partial Public Class mainFrm
             While userGroupIDreader.Read
                 allMyGroups.Add(userGroupIDreader.GetString(0))
             End While
+            userGroupIDreader.Close()
             Logger("User has " & allMyGroups.Count.ToString & " Groups", True, True)
 
             boCMD = "SELECT UserGroupID FROM UserGroups ORDER BY UserGroupOrder"
@@ -206,6 +207,7 @@ Partial Public Class mainFrm
                     End If
                 Next
             End While
+            groupIDreader.Close()
         Catch ex As Exception
             MsgBox(ex.StackTrace.ToString)
         End Try
@@ -250,6 +252,7 @@ Partial Public Class mainFrm
                 Logger("Added Group to Selector => " & boNode1.Text, True, True)
                 buildCT_GroupSlectorSubNodes(dr.GetString(0), boNode1)
             End While
+            dr.Close()
         Catch ex As Exception
             MsgBox(ex.StackTrace.ToString)
         End Try
@@ -287,6 +290,7 @@ Partial Public Class mainFrm
                     buildCT_GroupSlectorSubNodes(dr.GetString(0), boNode1)
                 End While
             End If
+            dr.Close()
         Catch ex As Exception
             MsgBox(ex.StackTrace.ToString)
         End Try
@@ -360,7 +364,7 @@ Partial Public Class mainFrm
                 AddHandler addIconFromScreenSHot.Click, AddressOf cms_captureIcon
                 boCMS.MenuItems.Add(addIconFromScreenSHot)
 
-                If Not currentFamily.FamilyPathName.EndsWith("rvt") Then
+                If Not currentFamily.FamilyPathName.ToLower.EndsWith(".rvt") Then
 
                     Dim refreshImage As New System.Windows.Forms.MenuItem
                     refreshImage.Text = "Refresh Family Icon"
@@ -510,6 +514,8 @@ Partial Public Class mainFrm
             Else
                 Logger("Failed in getting favourites", True, True)
                 Logger(message, True, True)
+                MsgBox(currentFamily.FamilyName & " could not be added to your Favourites.")
+                Return
             End If
 
 
@@ -527,7 +533,7 @@ Partial Public Class mainFrm
             cmd.ExecuteNonQuery()
 
         End If
-        ' Shown on both paths, including when the service call reported failure.
+        ' Shown on both paths once the family has been stored.
         MsgBox(currentFamily.FamilyName & " has been added to your Favourites.")
     End Sub
 
