@@ -189,6 +189,8 @@ Partial Public Class mainFrm
                     favList.Add(sqlreader.GetString(0))
                 End While
             End If
+            sqlreader.Close()
+            sqlCommand1.Dispose()
         End If
 
         ' Runs even when nothing was found, so the tab is rebuilt from an empty list.
@@ -502,7 +504,7 @@ Partial Public Class mainFrm
                 tabClick(tabItem, Nothing, 0)
             End If
         Catch ex As Exception
-
+            Logger(ex.Message & vbNewLine & ex.StackTrace.ToString, True, True)
         End Try
 
     End Sub
