@@ -683,7 +683,9 @@ Module sharedVars
         cmds.Connection = sqlConnection1
         cmds.Parameters.AddWithValue("@userID", userID)
         Dim reader = cmds.ExecuteReader()
-        If Not reader.HasRows Then
+        Dim settingsFound As Boolean = reader.HasRows
+        reader.Close()
+        If Not settingsFound Then
             ''Add user settings for this user.
             Dim _insertstartstr As String = "INSERT INTO [userSettings] ([userID],[tabOrentation],[TabSelColour],[txtColour],[iconSize],[ShowFavTab]) VALUES(@userID,'Right', 'default','default','default','True')"
             cmds = New SQLiteCommand
@@ -819,7 +821,7 @@ Module sharedVars
     ''' </summary>
     Function doesUserExistInDB(name As String, ByRef userID As String, ByRef userAdmin As String) As Boolean
 
-        Dim fndItem As String = "SELECT UserName, UserID, UserType FROM Users WHERE UPPER(UserName) LIKE UPPER(@name)"
+        Dim fndItem As String = "SELECT UserName, UserID, UserType FROM Users WHERE UPPER(UserName) = UPPER(@name)"
 
         Dim cmds As New SQLiteCommand
         cmds.CommandText = fndItem
@@ -828,29 +830,35 @@ Module sharedVars
         cmds.Parameters.AddWithValue("@name", name.ToUpper)
         Dim reader = cmds.ExecuteReader()
         Dim lst As New List(Of String)
+        Dim keptName As String = Nothing
         SharedCode.Logger("User => " & fndItem & vbCrLf & sqlConnection1.ConnectionString, True, True)
         If reader.HasRows Then
             While reader.Read
                 If userID = "" Then
                     userID = reader.GetString(1)
                     userAdmin = reader.GetString(2)
+                    keptName = reader.GetString(0)
                 Else
 
                     ' Tables keyed by user ID are purged with column 1 (UserID), and the others
-                    ' with column 0 (UserName).
+                    ' with column 0 (UserName) when it differs from the kept row's name.
                     removeUserInfo("DELETE FROM [Users] WHERE UserID = @id", reader.GetString(1))
                     removeUserInfo("DELETE FROM [Activity] WHERE UserID = @id", reader.GetString(1))
-                    removeUserInfo("DELETE FROM [Favourites] WHERE UserName = @id", reader.GetString(0))
-                    removeUserInfo("DELETE FROM [Rating] WHERE UserName = @id", reader.GetString(0))
-                    removeUserInfo("DELETE FROM [SearchData] WHERE UserName = @id", reader.GetString(0))
-                    removeUserInfo("DELETE FROM [Tags] WHERE UserName = @id", reader.GetString(0))
+                    If reader.GetString(0) <> keptName Then
+                        removeUserInfo("DELETE FROM [Favourites] WHERE UserName = @id", reader.GetString(0))
+                        removeUserInfo("DELETE FROM [Rating] WHERE UserName = @id", reader.GetString(0))
+                        removeUserInfo("DELETE FROM [SearchData] WHERE UserName = @id", reader.GetString(0))
+                        removeUserInfo("DELETE FROM [Tags] WHERE UserName = @id", reader.GetString(0))
+                    End If
                     removeUserInfo("DELETE FROM [UserGroupItems] WHERE UserID = @id", reader.GetString(1))
                     removeUserInfo("DELETE FROM [userSettings] WHERE UserID = @id", reader.GetString(1))
                 End If
             End While
+            reader.Close()
 
             Return True
         Else
+            reader.Close()
             Return False
         End If
 
@@ -969,6 +977,7 @@ Module sharedVars
                 End Try
 
             End While
+            reader.Close()
 
         Catch ex As Exception
             SharedCode.Logger("Line 1431 -> " & ex.Message.ToString, True, True)
