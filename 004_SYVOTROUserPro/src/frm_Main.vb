@@ -85,8 +85,8 @@ Public Class frm_Main
     End Sub
 
     ''' <summary>
-    ''' Reconnects and rebuilds the Users grid. It runs on BackgroundWorker1 and also straight after
-    ''' the add-users dialog. Any exception is swallowed, which can leave the grid partly filled.
+    ''' Reconnects and rebuilds the Users grid. It is started by BackgroundWorker1 and also runs straight after
+    ''' the add-users dialog. Any exception is shown in a message box, and can leave the grid partly filled.
     ''' </summary>
     Private Sub iniTable()
 
@@ -126,6 +126,8 @@ Public Class frm_Main
                 End While
 
             End If
+            _FBdata.Close()
+            sqlCE2.Dispose()
             Dim sqlComboBox = myGrid.Columns("User Type")
 
             ' TrueFalseComboBox is given the Admin/User list here, so this column offers only
@@ -133,7 +135,7 @@ Public Class frm_Main
             sqlComboBox.EditorType = GetType(TrueFalseComboBox)
             sqlComboBox.EditorParams = New Object() {adminUserArray}
         Catch ex As Exception
-
+            MsgBox(ex.Message.ToString)
         End Try
 
     End Sub
@@ -150,6 +152,8 @@ Public Class frm_Main
         Dim bm2 As New Bitmap(CInt(bm1.Width * ratio), CInt(bm1.Height * ratio))
         Dim g As Graphics = Graphics.FromImage(bm2)
         g.DrawImage(bm1, 0, 0, bm2.Width + 1, bm2.Height + 1)
+        g.Dispose()
+        bm1.Dispose()
         Return bm2
     End Function
 
@@ -238,7 +242,7 @@ Public Class frm_Main
 
 
         ' An empty sql means there is nothing to write, for example an unknown panel or the user's
-        ' own row. A failed write is not reported, and the cell keeps its new value.
+        ' own row. A failed write is reported in a message box, and the cell keeps its new value.
         Try
             If sql <> "" Then
 
@@ -250,14 +254,14 @@ Public Class frm_Main
                 cmd.ExecuteNonQuery()
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message.ToString)
         End Try
 
     End Sub
 
     Private Sub BackgroundWorker1_DoWork(sender As Object, e As DoWorkEventArgs) Handles BackgroundWorker1.DoWork
 
-        iniTable()
+        Me.Invoke(New MethodInvoker(AddressOf iniTable))
     End Sub
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(sender As Object, e As ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
@@ -388,6 +392,8 @@ Public Class frm_Main
 
             rowPanel.Rows.Add(Parent1)
         End If
+        _FBdata.Close()
+        sqlCE2.Dispose()
 
         'Second Table
         Dim userSettingsQuerySQLQuery As String = "SELECT UserGroupID, UserGroupName FROM UserGroups"
@@ -440,6 +446,8 @@ Public Class frm_Main
                     'not checked
                     settings.Add("False")
                 End If
+                _FBDataUG.Close()
+                sqlCE2user.Dispose()
 
             End While
             rowPanel.Rows.Add(group1)
@@ -449,6 +457,8 @@ Public Class frm_Main
             row1.Tag = userguid
 
         End If
+        _FBdata.Close()
+        sqlCE2.Dispose()
 
     End Sub
 
@@ -479,6 +489,10 @@ Public Class frm_Main
     ''' removing it from the grid.
     ''' </summary>
     Private Sub BackgroundWorker2_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker2.DoWork
+        If Me.InvokeRequired Then
+            Me.Invoke(New MethodInvoker(Sub() BackgroundWorker2_DoWork(sender, e)))
+            Exit Sub
+        End If
         If SuperGridControl1.GetSelectedRows.Count > 0 Then
             Dim total = SuperGridControl1.GetSelectedRows.Count
             Dim Current = 0
@@ -508,6 +522,8 @@ Public Class frm_Main
                                 userName = _FBDataUG.GetString(0)
                             End While
                         End If
+                        _FBDataUG.Close()
+                        sqlCE2user.Dispose()
 
                         ' Each delete commits on its own. If one throws, the deletes before it
                         ' stay done and the row is still hidden by the Catch.
@@ -625,8 +641,10 @@ Public Class frm_Main
             While _FBData.Read
                 userID = _FBData.GetString(1)
             End While
+            _FBData.Close()
             Return True
         Else
+            _FBData.Close()
             Return False
         End If
 
