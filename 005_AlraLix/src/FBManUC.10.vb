@@ -51,8 +51,11 @@ Partial Public Class FBManUC
                                     insCmd.ExecuteNonQuery()
 
                                 End With
+                                insCmd.Dispose()
                             End If
+                            reader1.Close()
                         End With
+                        cmd.Dispose()
 
 
                     Else
@@ -320,6 +323,9 @@ Partial Public Class FBManUC
                 End If
             End If
         Next
+        DVNode.Sort()
+        legNode.Sort()
+        schNode.Sort()
         mgNode = Me.FolderView1.AddCustomNode(pNode, LogicNP.FolderViewControl.NodeAddRelationTypes.AddAsFirstNode, "Groups", Me.drftingViewIcon, Me.drftingViewIcon)
 
         ' DVNode and mNode are reused here as the Detail and Model folders under Groups.
@@ -334,6 +340,8 @@ Partial Public Class FBManUC
                     gNode = Me.FolderView1.AddCustomNode(DVNode, LogicNP.FolderViewControl.NodeAddRelationTypes.AddAsFirstNode, grp.Name.Replace("""", "''"), 0, 0)
                 Case BuiltInCategory.OST_IOSModelGroups
                     gNode = Me.FolderView1.AddCustomNode(mNode, LogicNP.FolderViewControl.NodeAddRelationTypes.AddAsFirstNode, grp.Name.Replace("""", "''"), 0, 0)
+                Case Else
+                    Continue For
             End Select
 
             Dim sysimg As Image = Nothing
@@ -453,10 +461,12 @@ Partial Public Class FBManUC
             ' This is the first child, the one added in NodeAdd. It is removed only after
             ' LoadRevitFile returns.
             Dim n As LogicNP.FolderViewControl.FOVTreeNode = e.Node.GetChild(False)
-            n.Text = "Opening Revit Project"
-            Dim f As New FileInfo(e.Node.Path)
-            LoadRevitFile(e.Node, f)
-            n.Delete()
+            If n IsNot Nothing AndAlso n.DisplayName = "Test Sub Node" Then
+                n.Text = "Opening Revit Project"
+                Dim f As New FileInfo(e.Node.Path)
+                LoadRevitFile(e.Node, f)
+                n.Delete()
+            End If
         End If
         ' This runs on every expand, not only for .rvt nodes.
         Me.checkFileBrowserCheckedStatus(Me.currentTabfamNodeLst)
