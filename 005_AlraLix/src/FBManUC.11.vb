@@ -177,7 +177,7 @@ Partial Public Class FBManUC
                             MsgBox("This is a live File.")
                             Exit Sub
                         Else
-                            MsgBox("got to here")
+                            Logger("FolderView1_BeforeCheck -> live file, folder not linked in this tab")
                         End If
                     End If
 
@@ -477,6 +477,7 @@ Partial Public Class FBManUC
                 Loop
             End If
 
+            sqlReader.Close()
             searchString = "SELECT FamilyID FROM Family WHERE FamilyCat LIKE '%' || @searchValue || '%'"
             sqlCmd1 = New SQLiteCommand
             sqlCmd1.CommandText = searchString
@@ -490,6 +491,7 @@ Partial Public Class FBManUC
                 Loop
             End If
 
+            sqlReader.Close()
             searchString = "SELECT FamilyID FROM Family WHERE Version LIKE '%' || @searchValue || '%'"
             sqlCmd1 = New SQLiteCommand
             sqlCmd1.CommandText = searchString
@@ -503,6 +505,7 @@ Partial Public Class FBManUC
                 Loop
             End If
 
+            sqlReader.Close()
             searchString = "SELECT FamilyID, TypeName FROM FamilyTypes WHERE TypeName LIKE '%' || @searchValue || '%'"
             sqlCmd1 = New SQLiteCommand
             sqlCmd1.CommandText = searchString
@@ -516,6 +519,7 @@ Partial Public Class FBManUC
                 Loop
             End If
 
+            sqlReader.Close()
             searchString = "SELECT FamilyID, parmValue FROM Parameters WHERE parmValue LIKE '%' || @searchValue || '%'"
             sqlCmd1 = New SQLiteCommand
             sqlCmd1.CommandText = searchString
@@ -529,6 +533,7 @@ Partial Public Class FBManUC
                 Loop
             End If
 
+            sqlReader.Close()
             searchString = "SELECT FamilyID, Tag FROM Tags WHERE Tag LIKE '%' || @searchValue || '%'"
             sqlCmd1 = New SQLiteCommand
             sqlCmd1.CommandText = searchString
@@ -542,6 +547,7 @@ Partial Public Class FBManUC
                 Loop
             End If
 
+            sqlReader.Close()
             ' A family that matches in several tables appears once per match until this Distinct.
             newlist = newlist.Distinct.ToList
 
@@ -612,8 +618,8 @@ Partial Public Class FBManUC
 
     End Function
     ''' <summary>
-    ''' Returns True at the first table that matches the given family. Unlike the first token's
-    ''' search, Version is not checked here.
+    ''' Returns True at the first table that matches the given family. As in the first token's
+    ''' search, Version is checked as well.
     ''' </summary>
     Private Function getSecondarySearch(ByVal famGUID As String, ByVal searchSTR As String) As Boolean
         Dim sqlQuery As String = "SELECT FamilyID, FamilyName FROM Family WHERE FamilyName LIKE '%' || @searchValue || '%' AND FamilyID = @familyID"
@@ -624,10 +630,10 @@ Partial Public Class FBManUC
         sqlCmd1.Parameters.AddWithValue("@searchValue", searchSTR)
         sqlCmd1.Parameters.AddWithValue("@familyID", famGUID)
         Dim sqlReader As SQLiteDataReader = sqlCmd1.ExecuteReader()
-        If sqlReader.HasRows Then
+        If readerHasRows(sqlReader) Then
             Return True
         Else
-            sqlQuery = "SELECT FamilyID FROM Family WHERE FamilyCat LIKE '%' || @searchValue || '%' AND FamilyID = @familyID"
+            sqlQuery = "SELECT FamilyID FROM Family WHERE (FamilyCat LIKE '%' || @searchValue || '%' OR Version LIKE '%' || @searchValue || '%') AND FamilyID = @familyID"
             sqlCmd1 = New SQLiteCommand
             sqlCmd1.CommandText = sqlQuery
             sqlCmd1.CommandType = CommandType.Text
@@ -635,7 +641,7 @@ Partial Public Class FBManUC
             sqlCmd1.Parameters.AddWithValue("@searchValue", searchSTR)
             sqlCmd1.Parameters.AddWithValue("@familyID", famGUID)
             sqlReader = sqlCmd1.ExecuteReader()
-            If sqlReader.HasRows Then
+            If readerHasRows(sqlReader) Then
                 Return True
             Else
                 sqlQuery = "SELECT FamilyID, TypeName FROM FamilyTypes WHERE TypeName LIKE '%' || @searchValue || '%' AND FamilyID = @familyID"
@@ -646,7 +652,7 @@ Partial Public Class FBManUC
                 sqlCmd1.Parameters.AddWithValue("@searchValue", searchSTR)
                 sqlCmd1.Parameters.AddWithValue("@familyID", famGUID)
                 sqlReader = sqlCmd1.ExecuteReader()
-                If sqlReader.HasRows Then
+                If readerHasRows(sqlReader) Then
                     Return True
                 Else
 
@@ -658,7 +664,7 @@ Partial Public Class FBManUC
                     sqlCmd1.Parameters.AddWithValue("@searchValue", searchSTR)
                     sqlCmd1.Parameters.AddWithValue("@familyID", famGUID)
                     sqlReader = sqlCmd1.ExecuteReader()
-                    If sqlReader.HasRows Then
+                    If readerHasRows(sqlReader) Then
                         Return True
                     Else
                         sqlQuery = "SELECT FamilyID, Tag FROM Tags WHERE Tag LIKE '%' || @searchValue || '%' AND FamilyID = @familyID"
@@ -669,7 +675,7 @@ Partial Public Class FBManUC
                         sqlCmd1.Parameters.AddWithValue("@searchValue", searchSTR)
                         sqlCmd1.Parameters.AddWithValue("@familyID", famGUID)
                         sqlReader = sqlCmd1.ExecuteReader()
-                        If sqlReader.HasRows Then
+                        If readerHasRows(sqlReader) Then
                             Return True
                         Else
                             Return False
@@ -681,6 +687,12 @@ Partial Public Class FBManUC
         End If
 
 
+    End Function
+
+    Private Function readerHasRows(ByVal reader As SQLiteDataReader) As Boolean
+        Dim found As Boolean = reader.HasRows
+        reader.Close()
+        Return found
     End Function
 
     ''' <summary>
