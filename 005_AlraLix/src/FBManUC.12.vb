@@ -171,8 +171,8 @@ Partial Public Class FBManUC
         ' the conversion at run time.
         Dim selTree As AdvTree = TC_FamilyBrwoser.SelectedPanel.Controls.Item(0)
         Dim selnode As DevComponents.AdvTree.Node = selTree.SelectedNode
-        ' Only family nodes open the details form; other nodes are ignored.
-        If TypeOf selnode.Tag Is cl_Family Then
+        ' Only family nodes open the details form; other nodes, or no selection, are ignored.
+        If selnode IsNot Nothing AndAlso TypeOf selnode.Tag Is cl_Family Then
             Dim selfam As cl_Family = selnode.Tag
             Dim famHexID As String = doesfamilyExitinDB(New FileInfo(selfam.FamilyPath), Nothing, Nothing, Nothing)
             Dim form As New frm_mmbClick
@@ -460,34 +460,35 @@ af:
             sqlCommand.CommandType = CommandType.Text
             sqlCommand.Connection = sqlConnection1
 
-            Dim reader1 As SQLiteDataReader = sqlCommand.ExecuteReader()
-            advTree_IndexedFamilies.Nodes.Clear()
-            advTree_IndexedFamilies.BeginUpdate()
-            If reader1.HasRows Then
-                While reader1.Read
-                    If BKWker_UpdateSearchCtrl.CancellationPending Then
-                        BKWker_UpdateSearchCtrl.CancelAsync()
-                        BKWker_UpdateSearchCtrl.ReportProgress(0)
-                    End If
-                    ' Only paths ending in lowercase .rfa are listed; the comparison is
-                    ' case-sensitive.
-                    If reader1.GetString(1).EndsWith(".rfa") Then
-                        Dim famID As String = reader1.GetString(0)
-                        Dim famPath As String = reader1.GetString(1)
-                        ' A NULL image cannot convert to a byte array; the exception ends the fill
-                        ' and goes to the message box.
-                        Dim inbyte() As Byte = reader1(3)
-                        Dim tempImage As Image = ByteToImage(inbyte)
-                        ' Thumbnails are scaled to 35 pixels wide for the tree.
-                        tempImage = bitmapScaleByWidth(tempImage, 35)
-                        Dim famImage As Image = tempImage
-                        ' Read by the progress handler to show which family is being listed.
-                        validatingFamFileName = famPath
-                        BKWker_UpdateSearchCtrl.ReportProgress(0)
-                        populateInSyncFamTree(famID, famPath, famImage)
-                    End If
-                End While
-            End If
+            Using reader1 As SQLiteDataReader = sqlCommand.ExecuteReader()
+                advTree_IndexedFamilies.Nodes.Clear()
+                advTree_IndexedFamilies.BeginUpdate()
+                If reader1.HasRows Then
+                    While reader1.Read
+                        If BKWker_UpdateSearchCtrl.CancellationPending Then
+                            BKWker_UpdateSearchCtrl.CancelAsync()
+                            BKWker_UpdateSearchCtrl.ReportProgress(0)
+                            Exit While
+                        End If
+                        ' Only paths ending in .rfa, in any case, are listed.
+                        If reader1.GetString(1).ToLower.EndsWith(".rfa") Then
+                            Dim famID As String = reader1.GetString(0)
+                            Dim famPath As String = reader1.GetString(1)
+                            ' A NULL image cannot convert to a byte array; the exception ends the fill
+                            ' and goes to the message box.
+                            Dim inbyte() As Byte = reader1(3)
+                            Dim tempImage As Image = ByteToImage(inbyte)
+                            ' Thumbnails are scaled to 35 pixels wide for the tree.
+                            tempImage = bitmapScaleByWidth(tempImage, 35)
+                            Dim famImage As Image = tempImage
+                            ' Read by the progress handler to show which family is being listed.
+                            validatingFamFileName = famPath
+                            BKWker_UpdateSearchCtrl.ReportProgress(0)
+                            populateInSyncFamTree(famID, famPath, famImage)
+                        End If
+                    End While
+                End If
+            End Using
             advTree_IndexedFamilies.EndUpdate()
         Catch ex As Exception
             MsgBox(ex.Message.ToString & vbNewLine & ex.StackTrace.ToString)
@@ -502,28 +503,30 @@ af:
             sqlCommand.CommandText = sqlReq
             sqlCommand.CommandType = CommandType.Text
             sqlCommand.Connection = sqlConnection1
-            Dim reader1 As SQLiteDataReader = sqlCommand.ExecuteReader()
-            advTree_InvalidFamilies.BeginUpdate()
-            advTree_InvalidFamilies.Nodes.Clear()
-            If reader1.HasRows Then
-                While reader1.Read
-                    If BKWker_UpdateSearchCtrl.CancellationPending Then
-                        BKWker_UpdateSearchCtrl.CancelAsync()
-                        BKWker_UpdateSearchCtrl.ReportProgress(0)
-                    End If
-                    If reader1.GetString(1).EndsWith(".rfa") Then
-                        Dim famID As String = reader1.GetString(0)
-                        Dim famPath As String = reader1.GetString(1)
-                        Dim inbyte() As Byte = reader1(3)
-                        Dim tempImage As Image = ByteToImage(inbyte)
-                        tempImage = bitmapScaleByWidth(tempImage, 35)
-                        Dim famImage As Image = tempImage
-                        validatingFamFileName = famPath
-                        BKWker_UpdateSearchCtrl.ReportProgress(0)
-                        populateOutSyncFamTree(famID, famPath, famImage)
-                    End If
-                End While
-            End If
+            Using reader1 As SQLiteDataReader = sqlCommand.ExecuteReader()
+                advTree_InvalidFamilies.BeginUpdate()
+                advTree_InvalidFamilies.Nodes.Clear()
+                If reader1.HasRows Then
+                    While reader1.Read
+                        If BKWker_UpdateSearchCtrl.CancellationPending Then
+                            BKWker_UpdateSearchCtrl.CancelAsync()
+                            BKWker_UpdateSearchCtrl.ReportProgress(0)
+                            Exit While
+                        End If
+                        If reader1.GetString(1).ToLower.EndsWith(".rfa") Then
+                            Dim famID As String = reader1.GetString(0)
+                            Dim famPath As String = reader1.GetString(1)
+                            Dim inbyte() As Byte = reader1(3)
+                            Dim tempImage As Image = ByteToImage(inbyte)
+                            tempImage = bitmapScaleByWidth(tempImage, 35)
+                            Dim famImage As Image = tempImage
+                            validatingFamFileName = famPath
+                            BKWker_UpdateSearchCtrl.ReportProgress(0)
+                            populateOutSyncFamTree(famID, famPath, famImage)
+                        End If
+                    End While
+                End If
+            End Using
             advTree_InvalidFamilies.EndUpdate()
         Catch ex As Exception
             MsgBox(ex.Message.ToString & vbNewLine & ex.StackTrace.ToString)
@@ -540,28 +543,30 @@ af:
             sqlCommand.CommandType = CommandType.Text
             sqlCommand.Connection = sqlConnection1
 
-            Dim reader1 As SQLiteDataReader = sqlCommand.ExecuteReader()
-            advTree_InIndexedFamilies.Nodes.Clear()
-            advTree_InIndexedFamilies.BeginUpdate()
-            If reader1.HasRows Then
-                While reader1.Read
-                    If BKWker_UpdateSearchCtrl.CancellationPending Then
-                        BKWker_UpdateSearchCtrl.CancelAsync()
-                        BKWker_UpdateSearchCtrl.ReportProgress(0)
-                    End If
-                    If reader1.GetString(1).EndsWith(".rfa") Then
-                        Dim famID As String = reader1.GetString(0)
-                        Dim famPath As String = reader1.GetString(1)
-                        Dim inbyte() As Byte = reader1(3)
-                        Dim tempImage As Image = ByteToImage(inbyte)
-                        tempImage = bitmapScaleByWidth(tempImage, 35)
-                        Dim famImage As Image = tempImage
-                        validatingFamFileName = famPath
-                        BKWker_UpdateSearchCtrl.ReportProgress(0)
-                        populateUnIndexedFamTree(famID, famPath, famImage)
-                    End If
-                End While
-            End If
+            Using reader1 As SQLiteDataReader = sqlCommand.ExecuteReader()
+                advTree_InIndexedFamilies.Nodes.Clear()
+                advTree_InIndexedFamilies.BeginUpdate()
+                If reader1.HasRows Then
+                    While reader1.Read
+                        If BKWker_UpdateSearchCtrl.CancellationPending Then
+                            BKWker_UpdateSearchCtrl.CancelAsync()
+                            BKWker_UpdateSearchCtrl.ReportProgress(0)
+                            Exit While
+                        End If
+                        If reader1.GetString(1).ToLower.EndsWith(".rfa") Then
+                            Dim famID As String = reader1.GetString(0)
+                            Dim famPath As String = reader1.GetString(1)
+                            Dim inbyte() As Byte = reader1(3)
+                            Dim tempImage As Image = ByteToImage(inbyte)
+                            tempImage = bitmapScaleByWidth(tempImage, 35)
+                            Dim famImage As Image = tempImage
+                            validatingFamFileName = famPath
+                            BKWker_UpdateSearchCtrl.ReportProgress(0)
+                            populateUnIndexedFamTree(famID, famPath, famImage)
+                        End If
+                    End While
+                End If
+            End Using
             advTree_InIndexedFamilies.EndUpdate()
         Catch ex As Exception
             MsgBox(ex.Message.ToString & vbNewLine & ex.StackTrace.ToString)
