@@ -31,15 +31,19 @@ Partial Public Class FBManUC
         ' Opening the file throws if the image does not exist. Nothing in this method checks for
         ' that first.
         Dim fs As New FileStream(imgPath, FileMode.Open, FileAccess.Read)
-        img = Image.FromStream(fs)
-        Dim bits As New SQLiteParameter("@0", DbType.Binary) With {
-                .Value = ConvertImage(img)
-            }
-        sqlLitecmd.Parameters.Add(bits)
-        sqlLitecmd.Parameters.AddWithValue("@1", FAMguid)
-        ' The stream is closed only after ConvertImage has produced the bytes, because an Image
-        ' loaded with FromStream reads from its stream.
-        fs.Close()
+        Try
+            img = Image.FromStream(fs)
+            Dim bits As New SQLiteParameter("@0", DbType.Binary) With {
+                    .Value = ConvertImage(img)
+                }
+            sqlLitecmd.Parameters.Add(bits)
+            sqlLitecmd.Parameters.AddWithValue("@1", FAMguid)
+        Finally
+            ' The stream is closed only after ConvertImage has produced the bytes, because an Image
+            ' loaded with FromStream reads from its stream.
+            If img IsNot Nothing Then img.Dispose()
+            fs.Close()
+        End Try
 
         sqlLitecmd.CommandText = qrystring
         sqlLitecmd.CommandType = CommandType.Text
@@ -67,7 +71,7 @@ Partial Public Class FBManUC
     Private Sub BKWker_CheckFamStatus_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BKWker_CheckFamStatus.DoWork
         Try
             Dim qrystring As String = ""
-            qrystring = "SELECT FamilyID, FamilyPath, FamilyDate, Image, ImageDate FROM Family WHERE Status IS NOT NULL OR Status <> 'Invalid'"
+            qrystring = "SELECT FamilyID, FamilyPath, FamilyDate, Image, ImageDate FROM Family WHERE Status IS NOT NULL AND Status <> 'Invalid'"
 
             Dim sqlLitecmd As SQLiteCommand
             sqlLitecmd = New SQLiteCommand
@@ -75,57 +79,58 @@ Partial Public Class FBManUC
             sqlLitecmd.CommandText = qrystring
             sqlLitecmd.CommandType = CommandType.Text
             sqlLitecmd.Connection = sqlConnection1
-            Dim SqlReader As SQLiteDataReader = sqlLitecmd.ExecuteReader
+            Using SqlReader As SQLiteDataReader = sqlLitecmd.ExecuteReader
 
-            If SqlReader.HasRows = True Then
-                While SqlReader.Read()
-                    ' Cancellation is checked once per row, so a stop request takes effect before
-                    ' the next family.
-                    If Me.BKWker_CheckFamStatus.CancellationPending Then
-                        e.Cancel = True
-                        Exit While
-                    End If
+                If SqlReader.HasRows = True Then
+                    While SqlReader.Read()
+                        ' Cancellation is checked once per row, so a stop request takes effect before
+                        ' the next family.
+                        If Me.BKWker_CheckFamStatus.CancellationPending Then
+                            e.Cancel = True
+                            Exit While
+                        End If
 
-                    ' Only paths ending in .rfa are checked. Other rows are skipped without a
-                    ' report.
-                    If SqlReader.GetString(1).EndsWith(".rfa") Then
-                        Dim fi As New FileInfo(SqlReader.GetString(1))
+                        ' Only paths ending in .rfa are checked. Other rows are skipped without a
+                        ' report.
+                        If SqlReader.GetString(1).ToLower.EndsWith(".rfa") Then
+                            Dim fi As New FileInfo(SqlReader.GetString(1))
 
-                        ' The label reads this field later on the UI thread, so it shows whichever
-                        ' name is current at that moment.
-                        validatingFamFileName = fi.Name
-                        ' The progress value is a message code, not a percentage. 0 means
-                        ' validating and 1 means image update, as read in ProgressChanged.
-                        BKWker_CheckFamStatus.ReportProgress(0)
-                        Try
+                            ' The label reads this field later on the UI thread, so it shows whichever
+                            ' name is current at that moment.
+                            validatingFamFileName = fi.Name
+                            ' The progress value is a message code, not a percentage. 0 means
+                            ' validating and 1 means image update, as read in ProgressChanged.
+                            BKWker_CheckFamStatus.ReportProgress(0)
+                            Try
 
-                            ' Both sides are date strings in the current culture's format. A
-                            ' stored FamilyDate written under another format never matches, so the
-                            ' family is marked invalid.
-                            If fi.LastWriteTime.ToString <> SqlReader.GetString(2) Then
-                                markIndexedFamInvalid(SqlReader.GetString(0))
+                                ' Both sides are date strings in the current culture's format. A
+                                ' stored FamilyDate written under another format never matches, so the
+                                ' family is marked invalid.
+                                If fi.LastWriteTime.ToString <> SqlReader.GetString(2) Then
+                                    markIndexedFamInvalid(SqlReader.GetString(0))
+                                End If
+
+                            Catch ex As Exception
+
+                            End Try
+
+                            If File.Exists(fi.DirectoryName & "\Images\" & fi.Name.Replace(".rfa", ".jpg")) Then
+                                Dim FamImg As New FileInfo(fi.DirectoryName & "\Images\" & fi.Name.Replace(".rfa", ".jpg"))
+                                If FamImg.LastWriteTime.ToString <> SqlReader.GetValue(4).ToString Then
+                                    validatingFamFileName = fi.Name
+                                    ' This only reports the mismatch. The loop writes nothing to the
+                                    ' image columns.
+                                    BKWker_CheckFamStatus.ReportProgress(1)
+                                End If
+
                             End If
 
-                        Catch ex As Exception
-
-                        End Try
-
-                        If File.Exists(fi.DirectoryName & "\Images\" & fi.Name.Replace(".rfa", ".jpg")) Then
-                            Dim FamImg As New FileInfo(fi.DirectoryName & "\Images\" & fi.Name.Replace(".rfa", ".jpg"))
-                            If FamImg.LastWriteTime.ToString <> SqlReader.GetValue(4).ToString Then
-                                validatingFamFileName = fi.Name
-                                ' This only reports the mismatch. The loop writes nothing to the
-                                ' image columns.
-                                BKWker_CheckFamStatus.ReportProgress(1)
-                            End If
 
                         End If
 
-
-                    End If
-
-                End While
-            End If
+                    End While
+                End If
+            End Using
 
 
         Catch ex As Exception
@@ -536,9 +541,9 @@ Partial Public Class FBManUC
     Private Sub superGridControl1_BeforeExpand_1(sender As Object, e As GridBeforeExpandEventArgs) Handles superGridControl1.BeforeExpand
         Try
             Dim crow As GridRow = TryCast(e.GridContainer, GridRow)
-            ' Child rows are rebuilt on every expand, so they reflect the database at that moment.
-            crow.Rows.Clear()
             If crow IsNot Nothing Then
+                ' Child rows are rebuilt on every expand, so they reflect the database at that moment.
+                crow.Rows.Clear()
                 Dim parentPanel As GridPanel = crow.GridPanel
                 If CType(parentPanel.Caption, GridTextRow).Text.StartsWith("Type Names") Then
                     Dim subPanel As New GridPanel()
