@@ -183,6 +183,8 @@ Partial Public Class FBManUC
                 searchForSubfoldersinDB(sqlReader.GetValue(0))
             End While
         End If
+        sqlReader.Close()
+        cmd2.Dispose()
     End Sub
 
     ''' <summary>
@@ -281,6 +283,8 @@ Partial Public Class FBManUC
                             userName = sqlReader.GetString(0)
                         End While
                     End If
+                    sqlReader.Close()
+                    cmd2.Dispose()
                     'remove from users
                     removeUserInfo("DELETE FROM [Users] WHERE UserID = @value", dRow.Tag.ToString)
                     removeUserInfo("DELETE FROM [Activity] WHERE UserID = @value", dRow.Tag.ToString)
