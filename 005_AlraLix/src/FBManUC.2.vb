@@ -46,7 +46,7 @@ Partial Public Class FBManUC
     Public Function getDBLocation() As String
 
         ' First run on this machine: creates pointer files and seeded databases for 2015–2017
-        ' together, then returns the default folder for the running version.
+        ' together, then returns the default folder for the running version when it has a pointer file.
         If System.IO.Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2") = False Then
             System.IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2")
             System.IO.Directory.CreateDirectory(System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2015")
@@ -66,12 +66,12 @@ Partial Public Class FBManUC
             Catch ex As Exception
 
             End Try
-            ' Overwrite is True, so on this first-run path any database already in these folders
-            ' is replaced by the template.
-            System.IO.File.Copy(DLLrunningPath & "\FBDB.db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2015" & "\FBDB2015.db", True)
-            System.IO.File.Copy(DLLrunningPath & "\FBDB.db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2016" & "\FBDB2016.db", True)
-            System.IO.File.Copy(DLLrunningPath & "\FBDB.db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2017" & "\FBDB2017.db", True)
-            Return Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & revitVer
+            ' On this first-run path the template is copied only where no database exists yet,
+            ' so any database already in these folders is kept.
+            If Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2015" & "\FBDB2015.db") Then System.IO.File.Copy(DLLrunningPath & "\FBDB.db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2015" & "\FBDB2015.db", True)
+            If Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2016" & "\FBDB2016.db") Then System.IO.File.Copy(DLLrunningPath & "\FBDB.db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2016" & "\FBDB2016.db", True)
+            If Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2017" & "\FBDB2017.db") Then System.IO.File.Copy(DLLrunningPath & "\FBDB.db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2017" & "\FBDB2017.db", True)
+            If File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt") Then Return Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & revitVer
         End If
         ' A version with no pointer file, such as one newer than 2017, gets one written pointing
         ' at the default per-user folder.
@@ -135,7 +135,7 @@ Partial Public Class FBManUC
             '2. Get Current Revit Version and fill global variable
             currentApp = formapp
 
-            If formapp.ActiveUIDocument.Document.DisplayUnitSystem = 0 Then
+            If formapp.ActiveUIDocument.Document.DisplayUnitSystem = DisplayUnit.METRIC Then
                 isDocMetric = True
             Else
                 isDocMetric = False
@@ -212,6 +212,8 @@ Partial Public Class FBManUC
                 TokenEditor1.Tokens.Add(New EditToken(dbReader.GetValue(0)))
             End While
         End If
+        dbReader.Close()
+        command.Dispose()
     End Sub
 
     ''' <summary>
@@ -271,7 +273,7 @@ Partial Public Class FBManUC
         For Each fInfo As FileInfo In fileInfos
             ' Extension includes the dot. Contains also matches longer extensions that contain
             ' these letters.
-            If fInfo.Extension.Contains("rfa") Or fInfo.Extension.Contains("rvt") Then
+            If fInfo.Extension.ToLower().Contains("rfa") Or fInfo.Extension.ToLower().Contains("rvt") Then
                 Dim count As String() = Split(fInfo.Name, ".")
                 ' Names with more than one dot are skipped. "Door.0001.rfa" splits into 3 parts
                 ' and is left out, as is "My.Door.rfa".
@@ -295,7 +297,7 @@ Partial Public Class FBManUC
                     rfaFileNode.Tag = fInfo
                     ' Family files can be checked. Project files cannot, and show an expander
                     ' instead.
-                    If fInfo.Extension.Contains("rfa") Then
+                    If fInfo.Extension.ToLower().Contains("rfa") Then
                         rfaFileNode.Image = My.Resources.RFAIcon
                         rfaFileNode.CheckBoxVisible = True
                     Else
