@@ -15,8 +15,8 @@ Partial Public Class FBManUC
                                 "(objectClass=User)" & _
                                 "(objectCategory=Person))"
                     ds.PropertiesToLoad.Add("memberOf")
-                    ds.ClientTimeout.Add(New TimeSpan(0, 20, 0))
-                    ds.ServerTimeLimit.Add(New TimeSpan(0, 20, 0))
+                    ds.ClientTimeout = New TimeSpan(0, 20, 0)
+                    ds.ServerTimeLimit = New TimeSpan(0, 20, 0)
                     sr = ds.FindOne()
                     If sr Is Nothing Then
                         Throw New ApplicationException("No user with username " & sAMAccountName & " could be found in the domain")
@@ -50,6 +50,8 @@ Partial Public Class FBManUC
                             ' are still collected.
                             Console.WriteLine("Error while binding to path : " & collect.ToString)
                             Console.WriteLine(exp.Message.ToString())
+                        Finally
+                            grpDe.Dispose()
                         End Try
 
                     Next
@@ -71,13 +73,13 @@ Partial Public Class FBManUC
     ''' </summary>
     Public Sub RecursivelyGetGroups(ByVal dSearcher As DirectoryServices.DirectorySearcher, ByVal lGroups As System.Collections.Generic.List(Of String), ByVal sGrpName As String, ByVal SID As String)
 
-        If Not lGroups.Contains(sGrpName) Then
+        If Not lGroups.Contains(sGrpName & " : " & SID) Then
             lGroups.Add(sGrpName & " : " & SID)
             ' Reuses the caller's searcher, so after this call its filter no longer holds the user
             ' query.
-            dSearcher.Filter = "(&(objectClass=grp)(CN=" & sGrpName & "))".Replace("\", "\\")
-            dSearcher.ClientTimeout.Add(New TimeSpan(0, 2, 0))
-            dSearcher.ServerTimeLimit.Add(New TimeSpan(0, 2, 0))
+            dSearcher.Filter = "(&(objectClass=group)(CN=" & sGrpName & "))".Replace("\", "\\")
+            dSearcher.ClientTimeout = New TimeSpan(0, 2, 0)
+            dSearcher.ServerTimeLimit = New TimeSpan(0, 2, 0)
             Dim sr As DirectoryServices.SearchResult = dSearcher.FindOne()
             ' A group not found by name adds no parent groups, but it stays in the list.
             If Not sr Is Nothing Then
@@ -96,6 +98,8 @@ Partial Public Class FBManUC
                     Catch exp As Exception
                         Console.WriteLine("Error while binding to path : " & collect.ToString)
                         Console.WriteLine(exp.Message.ToString())
+                    Finally
+                        grpDe.Dispose()
                     End Try
                 Next
 
@@ -145,6 +149,7 @@ Partial Public Class FBManUC
                 CT_User.AdvTree.Nodes.Add(n)
             End While
         End If
+        objectReader.Close()
 
         Dim setUserNode As Boolean = False
         For Each ctn As DevComponents.AdvTree.Node In CT_User.AdvTree.Nodes
@@ -203,6 +208,7 @@ Partial Public Class FBManUC
 
                 End While
             End If
+            objectReader.Close()
             Logger("Users added to CT_User Tree")
             Dim setUserNode As Boolean = False
             For Each ctn As DevComponents.AdvTree.Node In CT_User.AdvTree.Nodes
@@ -234,31 +240,31 @@ Partial Public Class FBManUC
     End Sub
 
     ''' <summary>
-    ''' Returns True if any user name contains the given name, ignoring case. userID gets the ID of
+    ''' Returns True if a user name equals the given name, ignoring case. userID gets the ID of
     ''' the last matching row.
     ''' </summary>
     Public Function doesUserExistInDB(ByVal name As String, ByRef userID As String) As Boolean
 
-        Dim sql As String = "SELECT UserName, UserID FROM Users WHERE UPPER(UserName) LIKE UPPER(@UserName)"
+        Dim sql As String = "SELECT UserName, UserID FROM Users WHERE UPPER(UserName) = UPPER(@UserName)"
         Logger("Sql String -> " & sql & " SQl COnenctions String -> " & sqlConnection1.ConnectionString)
         Dim command As New SQLiteCommand
         command.CommandText = sql
         command.CommandType = CommandType.Text
         command.Connection = sqlConnection1
-        ' The % wildcards make this a substring match, so "ann" also matches "Joanne". An empty
-        ' name matches every row.
-        command.Parameters.AddWithValue("@UserName", "%" & name & "%")
-        Dim objectReader As SQLiteDataReader = command.ExecuteReader
-        If objectReader.HasRows Then
+        ' The whole name must match, ignoring case.
+        command.Parameters.AddWithValue("@UserName", name)
+        Using objectReader As SQLiteDataReader = command.ExecuteReader
+            If objectReader.HasRows Then
 
-            While objectReader.Read
-                userID = objectReader.GetString(1)
-            End While
-            Return True
-        Else
-            Return False
+                While objectReader.Read
+                    userID = objectReader.GetString(1)
+                End While
+                Return True
+            Else
+                Return False
 
-        End If
+            End If
+        End Using
 
     End Function
 
@@ -281,7 +287,8 @@ Partial Public Class FBManUC
             command.Connection = sqlConnection1
             command.Parameters.AddWithValue("@UserID", UserID)
             command.Parameters.AddWithValue("@UserName", name)
-            Dim objectReader As SQLiteDataReader = command.ExecuteReader
+            command.ExecuteNonQuery()
+            Dim objectReader As SQLiteDataReader
 
             sql = "SELECT UserGroupID FROM UserGroups"
 
@@ -308,6 +315,7 @@ Partial Public Class FBManUC
                 command.Parameters.AddWithValue("@UserGroupID", objectReader.GetString(0))
                 command.ExecuteNonQuery()
             End While
+            objectReader.Close()
         Catch ex As Exception
             MsgBox(ex.Message.ToString & vbCrLf & ex.StackTrace.ToString)
             MsgBox(ex.StackTrace.ToString)
@@ -350,6 +358,7 @@ Partial Public Class FBManUC
             End While
 
         End If
+        objectReader.Close()
 
         sql = "SELECT userID, UserName, UserType FROM Users ORDER BY UserName"
         command = New SQLiteCommand
@@ -386,6 +395,7 @@ Partial Public Class FBManUC
                         memberGroups.Add(tobjectReader.GetString(1))
                     End While
                 End If
+                tobjectReader.Close()
 
                 For Each ces As System.Object In esRow.Cells
 
@@ -418,6 +428,7 @@ Partial Public Class FBManUC
             End While
 
         End If
+        objectReader.Close()
 
     End Sub
 
@@ -464,9 +475,8 @@ Partial Public Class FBManUC
 
         AdvTree2.SelectedNode.Nodes.Add(n)
         Dim nodeIndex As Integer
-        ' GroupOrder is the number of top-level nodes minus one, not the new node's position among
-        ' its siblings. With three top-level nodes the order is 2.
-        nodeIndex = AdvTree2.Nodes.Count - 1
+        ' GroupOrder is the new node's position among its siblings under the chosen parent.
+        nodeIndex = AdvTree2.SelectedNode.Nodes.Count - 1
 
         ' Sets SelectedUserGroup to the user group at the root of the chosen parent.
         getuserGroupNode(AdvTree2.SelectedNode)
@@ -501,7 +511,11 @@ Partial Public Class FBManUC
             BuildGroupSelectorForUser()
             ' Selects the first child of the first node. Failures, such as a first node with no
             ' children, are ignored.
-            CT_GroupSelector.SelectedNode = CT_GroupSelector.Nodes.Item(0).Nodes.Item(0)
+            Try
+                CT_GroupSelector.SelectedNode = CT_GroupSelector.Nodes.Item(0).Nodes.Item(0)
+            Catch
+
+            End Try
             rebuilduserGroupSelctor()
         Catch
 
@@ -515,7 +529,9 @@ Partial Public Class FBManUC
             nodeUpdate(AdvTree2.SelectedNode, Nothing, False)
             rebuilduserGroupSelctor()
         Catch ex As Exception
-
+            MsgBox(ex.Message.ToString)
+            AdvTree2.Nodes.Clear()
+            LoadEXGroups2Tree(AdvTree2, Nothing, sqlConnection1, CMS_CollectionRMC)
         End Try
     End Sub
     Private Sub AdvTree2_AfterNodeDrop(sender As Object, e As DevComponents.AdvTree.TreeDragDropEventArgs) Handles AdvTree2.AfterNodeDrop
