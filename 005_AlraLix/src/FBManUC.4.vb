@@ -197,7 +197,7 @@ Partial Public Class FBManUC
             ' Tab Tag layout is id, name, group id; other handlers read the id as Tag(0).
             Dim tabDetails As New List(Of String)
             tabDetails.Add(tabId)
-            tabDetails.Add("New Tab")
+            tabDetails.Add(newName)
             ' selectedGroupID is set by the group selector, so a tab added before any group is
             ' chosen gets that field's current value as its group.
             tabDetails.Add(selectedGroupID)
@@ -317,16 +317,17 @@ Partial Public Class FBManUC
         sqlCnt.CommandType = CommandType.Text
         sqlCnt.Connection = sqlConnection1
         sqlCnt.Parameters.AddWithValue("@TabID", selectedTabId)
-        Dim myReader As SQLiteDataReader = sqlCnt.ExecuteReader()
-        If myReader.HasRows Then
-            While myReader.Read()
-                If myReader.GetString(0) = familyGUID Then
-                    Return True
-                End If
-            End While
-        Else
-            Return False
-        End If
+        Using myReader As SQLiteDataReader = sqlCnt.ExecuteReader()
+            If myReader.HasRows Then
+                While myReader.Read()
+                    If myReader.GetString(0) = familyGUID Then
+                        Return True
+                    End If
+                End While
+            Else
+                Return False
+            End If
+        End Using
         Return False
     End Function
     ''' <summary>
@@ -342,12 +343,13 @@ Partial Public Class FBManUC
         sqlCnt.Parameters.AddWithValue("@TabID", selectedTabId)
         sqlCnt.Parameters.AddWithValue("@FamilyID", familyGUID)
 
-        Dim myReader As SQLiteDataReader = sqlCnt.ExecuteReader()
-        If myReader.HasRows Then
-            Return True
-        Else
-            Return False
-        End If
+        Using myReader As SQLiteDataReader = sqlCnt.ExecuteReader()
+            If myReader.HasRows Then
+                Return True
+            Else
+                Return False
+            End If
+        End Using
     End Function
     Private Function checkIfFolderExistsInTabItems(selectedTabId As String, familyGUID As String) As Boolean
 
@@ -358,16 +360,17 @@ Partial Public Class FBManUC
         sqlCnt.CommandType = CommandType.Text
         sqlCnt.Connection = sqlConnection1
         sqlCnt.Parameters.AddWithValue("@TabID", selectedTabId)
-        Dim myReader As SQLiteDataReader = sqlCnt.ExecuteReader()
-        If myReader.HasRows Then
-            While myReader.Read()
-                If myReader.GetString(0) = familyGUID Then
-                    Return True
-                End If
-            End While
-        Else
-            Return False
-        End If
+        Using myReader As SQLiteDataReader = sqlCnt.ExecuteReader()
+            If myReader.HasRows Then
+                While myReader.Read()
+                    If myReader.GetString(0) = familyGUID Then
+                        Return True
+                    End If
+                End While
+            Else
+                Return False
+            End If
+        End Using
         Return False
     End Function
 
@@ -385,35 +388,36 @@ Partial Public Class FBManUC
             sqlCnt.CommandType = CommandType.Text
             sqlCnt.Connection = sqlConnection1
             sqlCnt.Parameters.AddWithValue("@FamilyPath", fi.FullName)
-            Dim myReader As SQLiteDataReader = sqlCnt.ExecuteReader()
-            If myReader.HasRows Then
-                While myReader.Read()
-                    ' A NULL or non-text column becomes "" instead of aborting the lookup.
-                    Try
-                        status = myReader.GetString(2)
-                    Catch ex As Exception
-                        status = ""
-                    End Try
+            Using myReader As SQLiteDataReader = sqlCnt.ExecuteReader()
+                If myReader.HasRows Then
+                    While myReader.Read()
+                        ' A NULL or non-text column becomes "" instead of aborting the lookup.
+                        Try
+                            status = myReader.GetString(2)
+                        Catch ex As Exception
+                            status = ""
+                        End Try
 
-                    Try
-                        famDate = myReader.GetString(1)
-                    Catch ex As Exception
-                        famDate = ""
-                    End Try
-                    Try
-                        ' GetValue with ToString accepts a version stored as a number as well as
-                        ' text.
-                        ver = myReader.GetValue(3).ToString()
-                    Catch ex As Exception
-                        ver = ""
-                    End Try
+                        Try
+                            famDate = myReader.GetString(1)
+                        Catch ex As Exception
+                            famDate = ""
+                        End Try
+                        Try
+                            ' GetValue with ToString accepts a version stored as a number as well as
+                            ' text.
+                            ver = myReader.GetValue(3).ToString()
+                        Catch ex As Exception
+                            ver = ""
+                        End Try
 
-                    Return myReader.GetString(0)
+                        Return myReader.GetString(0)
 
-                End While
-            Else
-                Return Nothing
-            End If
+                    End While
+                Else
+                    Return Nothing
+                End If
+            End Using
         Catch ex As Exception
         End Try
         Return Nothing
@@ -431,15 +435,16 @@ Partial Public Class FBManUC
         sqlCnt.CommandType = CommandType.Text
         sqlCnt.Connection = sqlConnection1
         sqlCnt.Parameters.AddWithValue("@FamilyPath", removeQuotes(di.FullName))
-        Dim myReader As SQLiteDataReader = sqlCnt.ExecuteReader()
-        If myReader.HasRows Then
-            While myReader.Read()
-                Return myReader.GetString(0)
+        Using myReader As SQLiteDataReader = sqlCnt.ExecuteReader()
+            If myReader.HasRows Then
+                While myReader.Read()
+                    Return myReader.GetString(0)
 
-            End While
-        Else
-            Return Nothing
-        End If
+                End While
+            Else
+                Return Nothing
+            End If
+        End Using
         Return Nothing
     End Function
 
@@ -458,15 +463,16 @@ Partial Public Class FBManUC
         sqlCnt.Parameters.AddWithValue("@SubFolderPath", removeQuotes(di.FullName))
         sqlCnt.Parameters.AddWithValue("@TabID", selectedTabID)
         sqlCnt.Parameters.AddWithValue("@ParantID", selectedSubFolderID)
-        Dim myReader As SQLiteDataReader = sqlCnt.ExecuteReader()
-        If myReader.HasRows Then
-            While myReader.Read()
-                Return myReader.GetString(0)
+        Using myReader As SQLiteDataReader = sqlCnt.ExecuteReader()
+            If myReader.HasRows Then
+                While myReader.Read()
+                    Return myReader.GetString(0)
 
-            End While
-        Else
-            Return Nothing
-        End If
+                End While
+            Else
+                Return Nothing
+            End If
+        End Using
         Return Nothing
     End Function
 
@@ -506,36 +512,38 @@ Partial Public Class FBManUC
             sqlCnt.CommandType = CommandType.Text
             sqlCnt.Connection = sqlConnection1
             sqlCnt.Parameters.AddWithValue("@TabID", selectedTabID)
-            Dim myReader As SQLiteDataReader = sqlCnt.ExecuteReader()
-            Dim parentNodeId As String = ""
+            Using myReader As SQLiteDataReader = sqlCnt.ExecuteReader()
+                Dim parentNodeId As String = ""
 
-            If myReader.HasRows Then
-                While myReader.Read()
-                    Dim sbF As New cl_SubFolder
-                    sbF.Name = myReader.GetString(4)
-                    sbF.Path = myReader.GetString(3)
-                    sbF.SubFolderID = myReader.GetString(0)
-                    sbF.TabID = myReader.GetString(1)
-                    sbF.ParantID = myReader.GetString(2)
-                    sbF.Live = myReader.GetString(5)
-                    Dim root_subFolderNode As New Node(myReader.GetString(4))
-                    root_subFolderNode.Tag = sbF
-                    root_subFolderNode.DragDropEnabled = True
-                    Dim folderIcon As Image = My.Resources.folder
-                    root_subFolderNode.ContextMenu = ContextMenuStrip2
-                    root_subFolderNode.Image = folderIcon
-                    root_subFolderNode.Style = boldNodeStyle()
-                    ' An empty child makes the node show an expander before its real children are
-                    ' loaded.
-                    Dim root_emptyChildNode As New Node
-                    root_subFolderNode.Nodes.Add(root_emptyChildNode)
-                    root_subFolderNode.Editable = True
-                    tree.Nodes.Add(root_subFolderNode)
-                    root_subFolderNode.Expanded = False
-                End While
+                If myReader.HasRows Then
+                    While myReader.Read()
+                        Dim sbF As New cl_SubFolder
+                        sbF.Name = myReader.GetString(4)
+                        sbF.Path = myReader.GetString(3)
+                        sbF.SubFolderID = myReader.GetString(0)
+                        sbF.TabID = myReader.GetString(1)
+                        sbF.ParantID = myReader.GetString(2)
+                        sbF.Live = myReader.GetString(5)
+                        Dim root_subFolderNode As New Node(myReader.GetString(4))
+                        root_subFolderNode.Tag = sbF
+                        root_subFolderNode.DragDropEnabled = True
+                        Dim folderIcon As Image = My.Resources.folder
+                        root_subFolderNode.ContextMenu = ContextMenuStrip2
+                        root_subFolderNode.Image = folderIcon
+                        root_subFolderNode.Style = boldNodeStyle()
+                        ' An empty child makes the node show an expander before its real children are
+                        ' loaded.
+                        Dim root_emptyChildNode As New Node
+                        root_subFolderNode.Nodes.Add(root_emptyChildNode)
+                        root_subFolderNode.Editable = True
+                        tree.Nodes.Add(root_subFolderNode)
+                        root_subFolderNode.Expanded = False
+                    End While
 
-            End If
+                End If
+            End Using
         Catch ex As Exception
+            MsgBox(ex.Message.ToString())
         End Try
     End Sub
 
@@ -553,35 +561,37 @@ Partial Public Class FBManUC
             sqlCnt.CommandType = CommandType.Text
             sqlCnt.Connection = sqlConnection1
             sqlCnt.Parameters.AddWithValue("@ParantID", cSbF.SubFolderID)
-            Dim myReader As SQLiteDataReader = sqlCnt.ExecuteReader()
-            Dim parentNodeId As String = ""
+            Using myReader As SQLiteDataReader = sqlCnt.ExecuteReader()
+                Dim parentNodeId As String = ""
 
-            If myReader.HasRows Then
-                While myReader.Read()
-                    Dim sbF As New cl_SubFolder
-                    sbF.Name = myReader.GetString(4)
-                    sbF.Path = myReader.GetString(3)
-                    sbF.SubFolderID = myReader.GetString(0)
-                    sbF.TabID = myReader.GetString(1)
-                    sbF.ParantID = myReader.GetString(2)
-                    sbF.Live = myReader.GetString(5)
-                    Dim root_subFolderNode As New Node(myReader.GetString(4))
-                    root_subFolderNode.Tag = sbF
-                    root_subFolderNode.DragDropEnabled = True
-                    Dim folderIcon As Image = My.Resources.folder
-                    root_subFolderNode.ContextMenu = ContextMenuStrip2
-                    root_subFolderNode.Image = folderIcon
-                    root_subFolderNode.Style = boldNodeStyle()
-                    ' Each child gets the same empty placeholder so it can be expanded in turn.
-                    Dim root_emptyChildNode As New Node
-                    root_subFolderNode.Nodes.Add(root_emptyChildNode)
-                    root_subFolderNode.Editable = True
-                    pNode.Nodes.Add(root_subFolderNode)
-                    root_subFolderNode.Expanded = False
-                End While
+                If myReader.HasRows Then
+                    While myReader.Read()
+                        Dim sbF As New cl_SubFolder
+                        sbF.Name = myReader.GetString(4)
+                        sbF.Path = myReader.GetString(3)
+                        sbF.SubFolderID = myReader.GetString(0)
+                        sbF.TabID = myReader.GetString(1)
+                        sbF.ParantID = myReader.GetString(2)
+                        sbF.Live = myReader.GetString(5)
+                        Dim root_subFolderNode As New Node(myReader.GetString(4))
+                        root_subFolderNode.Tag = sbF
+                        root_subFolderNode.DragDropEnabled = True
+                        Dim folderIcon As Image = My.Resources.folder
+                        root_subFolderNode.ContextMenu = ContextMenuStrip2
+                        root_subFolderNode.Image = folderIcon
+                        root_subFolderNode.Style = boldNodeStyle()
+                        ' Each child gets the same empty placeholder so it can be expanded in turn.
+                        Dim root_emptyChildNode As New Node
+                        root_subFolderNode.Nodes.Add(root_emptyChildNode)
+                        root_subFolderNode.Editable = True
+                        pNode.Nodes.Add(root_subFolderNode)
+                        root_subFolderNode.Expanded = False
+                    End While
 
-            End If
+                End If
+            End Using
         Catch ex As Exception
+            MsgBox(ex.Message.ToString())
         End Try
     End Sub
 End Class
