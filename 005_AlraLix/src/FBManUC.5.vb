@@ -99,8 +99,12 @@ Partial Public Class FBManUC
                             familyNodeLst.Add(ffam)
                         Loop
                     End If
+                    reader4.Close()
+                    cmd4.Dispose()
                 Loop
             End If
+            reader3.Close()
+            cmd3.Dispose()
 
             'sort family node list
             familyNodeLst = sortFamNodeList(familyNodeLst)
@@ -137,7 +141,9 @@ Partial Public Class FBManUC
                 imagePath = fam.FamilyPath.Replace(fam.FamilyName, "") + "\Images\" + fam.FamilyName.Replace(".rfa", ".jpg")
                 If System.IO.File.Exists(imagePath) Then
                     Dim inStream As New IO.FileStream(imagePath, IO.FileMode.Open, IO.FileAccess.Read)
-                    Dim JPGImage = System.Drawing.Image.FromStream(inStream)
+                    Dim streamImage As System.Drawing.Image = System.Drawing.Image.FromStream(inStream)
+                    Dim JPGImage As System.Drawing.Image = New System.Drawing.Bitmap(streamImage)
+                    streamImage.Dispose()
                     inStream.Close()
 
                     JPGImage = bitmapScaleByWidth(JPGImage, fbIconSize)
@@ -194,6 +200,7 @@ Partial Public Class FBManUC
                         FamIcongraphics.DrawImage(rftIcon, posX, posY)
                         famNode.Image = newFamIcon
                     End While
+                    reader.Close()
 
                 End If
 
@@ -280,7 +287,7 @@ Partial Public Class FBManUC
                             Dim Sfolder As cl_SubFolder
 
                             fam = loopnode.Tag
-                            Sfolder = e.OldParentNode.Tag
+                            Sfolder = loopnode.Parent.Tag
 
                             Dim command3 As String
                             command3 = "DELETE FROM [SubFolderItems] WHERE SubFolderID = @SubFolderID AND FamilyID = @FamilyID"
@@ -326,6 +333,11 @@ Partial Public Class FBManUC
                     Else
                         'If node is family
                         If TypeOf (loopnode.Tag) Is cl_Family Then
+                            If Not TypeOf (e.NewParentNode.Tag) Is cl_SubFolder Then
+                                MsgBox("Sorry you can not drop here")
+                                e.Cancel = True
+                                Exit For
+                            End If
                             'Get family GUID and subfolder
                             Dim fam As cl_Family = loopnode.Tag
                             Dim Sfolder As cl_SubFolder = e.NewParentNode.Tag
@@ -420,6 +432,7 @@ Partial Public Class FBManUC
 
         Catch ex As Exception
             MsgBox(ex.Message.ToString + vbCrLf + ex.StackTrace.ToString)
+            e.Cancel = True
         End Try
 
     End Sub
@@ -435,6 +448,9 @@ Partial Public Class FBManUC
 
         Dim loopParentNode As Node
         loopParentNode = e.Cell.Parent
+        If Not TypeOf (loopParentNode.Tag) Is cl_SubFolder Then
+            Exit Sub
+        End If
         Dim Sfolder As cl_SubFolder
         Sfolder = loopParentNode.Tag
 
@@ -560,6 +576,8 @@ Partial Public Class FBManUC
                     Next
                 End If
 
+                reader.Close()
+
                 'sort family node list
                 FamilyNodeLst = sortFamNodeList(FamilyNodeLst)
                 'remove duplicates
@@ -636,8 +654,10 @@ Partial Public Class FBManUC
                         Dim posY As Integer = newImageIcon.Height - (16 * fbImgSize) 'PNG RFA icon is 16px
 
                         Dim newFamIcon As New System.Drawing.Bitmap(newImageIcon)
+                        newImageIcon.Dispose()
                         Dim FamIcongraphics As Graphics = Graphics.FromImage(newFamIcon)
                         Dim rftIcon As New System.Drawing.Bitmap(My.Resources.RFAIcon)
+                        rftIcon.Dispose()
                         ' Version badges exist only for the text values "2013" to "2018". Any
                         ' other value gets the plain RFAIcon.
                         If fam.FamilyVer = "2013" Then
@@ -665,7 +685,10 @@ Partial Public Class FBManUC
                             ' badge 18*s further on. With s=1 the status badge sits at 18 for a
                             ' non-live family and at 34 for a live one.
                             posX = 16 * fbImgSize
-                            newFamIcon = New System.Drawing.Bitmap(newFamIcon)
+                            FamIcongraphics.Dispose()
+                            Dim oldFamIcon As System.Drawing.Bitmap = newFamIcon
+                            newFamIcon = New System.Drawing.Bitmap(oldFamIcon)
+                            oldFamIcon.Dispose()
                             FamIcongraphics = Graphics.FromImage(newFamIcon)
                             Dim LiveSymbol As New System.Drawing.Bitmap(My.Resources.power_lightning)
                             LiveSymbol = bitmapScaleByWidth(LiveSymbol, LiveSymbol.Width * fbImgSize)
@@ -676,7 +699,10 @@ Partial Public Class FBManUC
                         ' includes an empty value and a NULL, because DBNull.ToString gives "".
                         If reader2(1).ToString <> "Indexed" Then
                             posX = posX + (18 * fbImgSize)
-                            newFamIcon = New System.Drawing.Bitmap(newFamIcon)
+                            FamIcongraphics.Dispose()
+                            Dim oldFamIcon As System.Drawing.Bitmap = newFamIcon
+                            newFamIcon = New System.Drawing.Bitmap(oldFamIcon)
+                            oldFamIcon.Dispose()
                             FamIcongraphics = Graphics.FromImage(newFamIcon)
                             Dim issueSymbol As New System.Drawing.Bitmap(My.Resources._061_sync)
                             issueSymbol = bitmapScaleByWidth(issueSymbol, issueSymbol.Width * fbImgSize)
@@ -684,8 +710,10 @@ Partial Public Class FBManUC
 
                         End If
 
+                        FamIcongraphics.Dispose()
                         famNode.Image = newFamIcon
                     End While
+                    reader2.Close()
 
                     famNode.FullRowBackground = True
 
@@ -715,6 +743,7 @@ Partial Public Class FBManUC
                             famNode.Nodes.Add(ntype)
                         End While
                     End If
+                    reader.Close()
 
                     ' Type children are shown only when a family has two or more types.
                     If typesCount < 2 Then
@@ -726,13 +755,15 @@ Partial Public Class FBManUC
             Else
                 ' An empty tab clears the stored list and passes Nothing to
                 ' checkFileBrowserCheckedStatus.
+                reader.Close()
                 currentTabfamNodeLst = Nothing
                 checkFileBrowserCheckedStatus(Nothing)
             End If
 
         Catch ex As Exception
-            ' Any exception ends the build without a message, leaving whatever nodes were already
+            ' Any exception ends the build with a log line, leaving whatever nodes were already
             ' added.
+            Logger("tabClick -> " & ex.Message.ToString + vbCrLf + ex.StackTrace.ToString)
             Exit Sub
         End Try
 
