@@ -36,7 +36,8 @@ Partial Public Class FBManUC
         ' Drawing one pixel past the target size makes the scaled image cover the last row and
         ' column.
         g.DrawImage(sBmp, 0, 0, dBmp.Width + 1, dBmp.Height + 1)
-
+        g.Dispose()
+        sBmp.Dispose()
 
         Return dBmp
     End Function
@@ -69,7 +70,7 @@ Partial Public Class FBManUC
 
         For Each elem As String In strArry
             For Each famNode As cl_Family In famNodeLst
-                If famNode.FamilyName = elem Then
+                If famNode.FamilyName = elem AndAlso Not sortedlst.Contains(famNode) Then
                     sortedlst.Add(famNode)
                 End If
             Next
@@ -151,9 +152,7 @@ Partial Public Class FBManUC
 
                             If fnode.HasChildren Then
                                 For Each subfNode As FOVTreeNode In fnode.GetChildNodes(False)
-                                    ' EndsWith is case-sensitive, so ".RFA" children are not
-                                    ' checked here.
-                                    If subfNode.Text.EndsWith(".rfa") Then
+                                    If subfNode.Text.ToLower.EndsWith(".rfa") Then
                                         subfNode.Checked = True
                                     End If
                                 Next
@@ -168,7 +167,7 @@ Partial Public Class FBManUC
                             Dim childFilesCheckedState As Boolean = False
 
                             For Each subfNode As FOVTreeNode In fnode.GetChildNodes(False)
-                                If subfNode.Text.EndsWith(".rfa") Then
+                                If subfNode.Text.ToLower.EndsWith(".rfa") Then
                                     If subfNode.Checked = False Then
                                         childFilesCheckedState = False
                                         Exit For
@@ -392,7 +391,7 @@ Partial Public Class FBManUC
                     ' Rows with no stored date skip the out-of-sync check.
                     If reader2.GetValue(2).ToString <> "" Then
                         If finfoBrowser.LastWriteTime.ToString <> reader2.GetString(2) Then
-                            If reader2.GetString(3) <> "Indexed" Then
+                            If reader2.GetString(3) = "Indexed" Then
                                 markIndexedFamInvalid(guid)
                             End If
                         End If
@@ -401,6 +400,8 @@ Partial Public Class FBManUC
 
             End While
         End If
+        reader2.Close()
+        sqlCommand1.Dispose()
 
         Return sublstFamBrowser
     End Function
@@ -485,6 +486,7 @@ Partial Public Class FBManUC
             End While
 
         End If
+        reader.Close()
     End Sub
 
     Private Function getDVImage(ByVal n As FOVTreeNode) As System.Drawing.Image
@@ -534,7 +536,9 @@ Partial Public Class FBManUC
         ' constructor throws. RevitSysFamChecked catches that and shows it.
         Dim fs As System.IO.FileStream = New System.IO.FileStream(tempimageFileName, IO.FileMode.Open, IO.FileAccess.Read)
         Dim img As System.Drawing.Image
-        img = System.Drawing.Image.FromStream(fs)
+        Dim srcImg As System.Drawing.Image = System.Drawing.Image.FromStream(fs)
+        img = New System.Drawing.Bitmap(srcImg)
+        srcImg.Dispose()
         fs.Close()
         Return img
 
@@ -678,8 +682,10 @@ Partial Public Class FBManUC
 
         ' True when any TabItems row links this family's GUID to the selected tab.
         If reader.HasRows Then
+            reader.Close()
             Return True
         End If
+        reader.Close()
 
 
         Return False
