@@ -188,7 +188,7 @@ Partial Public Class FBManUC
                     deleteCommand1.Connection = sqlConnection1
                     deleteCommand1.ExecuteNonQuery()
                 End If
-                n.Text = n.Text.Replace("- (Live)", "")
+                n.Text = n.Text.Replace(" - (Live)", "")
                 n.Style = e1
 
                 If n.HasChildNodes = True Then
@@ -354,13 +354,14 @@ Partial Public Class FBManUC
             mycommand.CommandType = CommandType.Text
             mycommand.Connection = sqlConnection1
             mycommand.Parameters.AddWithValue("@FamilyPath", path)
-            Dim reader = mycommand.ExecuteReader
-            If reader.Read = True Then
-                famId = reader.GetValue(0)
-                Return True
-            Else
-                Return False
-            End If
+            Using reader = mycommand.ExecuteReader
+                If reader.Read = True Then
+                    famId = reader.GetValue(0)
+                    Return True
+                Else
+                    Return False
+                End If
+            End Using
         Catch ex As Exception
             Return False
         End Try
@@ -424,20 +425,21 @@ Partial Public Class FBManUC
             myCommand.CommandText = msql
             myCommand.CommandType = CommandType.Text
             myCommand.Connection = sqlConnection1
-            Dim r = myCommand.ExecuteReader
-            ' This is the one-based count, so each user's order is one above UserGroupOrder. In
-            ' the example above it is 3 against 2.
-            userCount = Me.AdvTree2.Nodes.Count.ToString
-            ' Every user in Users gets a link row, so a new group appears for all users.
-            While r.Read = True
-                grpID = Guid.NewGuid.ToString
-                msql = "INSERT INTO [UserGroupItems] ([UserGroupItemsID],[UserID],[UserGroupID],[UserGroupOrder]) VALUES('" & grpID & "', '" & r.GetString(0) & "','" & newUserGrpNode.Tag(0) & "','" & userCount & "')"
-                myCommand = New SQLiteCommand
-                myCommand.CommandText = msql
-                myCommand.CommandType = CommandType.Text
-                myCommand.Connection = sqlConnection1
-                myCommand.ExecuteNonQuery()
-            End While
+            Using r = myCommand.ExecuteReader
+                ' This is the one-based count, so each user's order is one above UserGroupOrder. In
+                ' the example above it is 3 against 2.
+                userCount = Me.AdvTree2.Nodes.Count.ToString
+                ' Every user in Users gets a link row, so a new group appears for all users.
+                While r.Read = True
+                    grpID = Guid.NewGuid.ToString
+                    msql = "INSERT INTO [UserGroupItems] ([UserGroupItemsID],[UserID],[UserGroupID],[UserGroupOrder]) VALUES('" & grpID & "', '" & r.GetString(0) & "','" & newUserGrpNode.Tag(0) & "','" & userCount & "')"
+                    myCommand = New SQLiteCommand
+                    myCommand.CommandText = msql
+                    myCommand.CommandType = CommandType.Text
+                    myCommand.Connection = sqlConnection1
+                    myCommand.ExecuteNonQuery()
+                End While
+            End Using
 
             If importFromFB Then
                 ' groupPath lists one group-file path per line. Blank lines and paths that do not
@@ -454,6 +456,10 @@ Partial Public Class FBManUC
                         grpOrder = 0
 
                         While aLine1 IsNot Nothing
+                            If aLine1.Trim = "" Then
+                                aLine1 = myStreamReader1.ReadLine
+                                Continue While
+                            End If
                             ' Each line is "tabsFilePath####groupName". A line without "####"
                             ' throws here, and the outer Catch then ends the whole import.
                             Dim str() As String = Split(aLine1, "####")
@@ -500,14 +506,17 @@ Partial Public Class FBManUC
                                     aLine3 = myStreamReader3.ReadLine
                                     tabOrder += 1
                                 End While
+                                myStreamReader3.Close()
                             End If
                             grpOrder += 1
                             aLine1 = myStreamReader1.ReadLine
                         End While
+                        myStreamReader1.Close()
 
                     End If
                     aLineGroup = myStreamReader.ReadLine
                 End While
+                myStreamReader.Close()
             End If
         Catch ex As Exception
             ' Shows the message and stack trace, then the stack trace again on its own.
