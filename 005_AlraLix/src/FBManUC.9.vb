@@ -150,6 +150,7 @@ Partial Public Class FBManUC
             SelUG_Id = (objUserReader.GetString(0))
             SelUG_Name = (objUserReader.GetString(1))
         Loop
+        objUserReader.Close()
 
         ' The order is the current count of top-level nodes, so the copy sorts after them. With 3
         ' user groups ordered 0 to 2, the copy gets 3.
@@ -189,6 +190,7 @@ Partial Public Class FBManUC
             ' converted to the Integer parameter on the call.
             copyGroupstoNewGroups((objUserReader.GetString(0)), (objUserReader.GetString(1)), newUsergroupId, objUserReader.GetValue(3), newUsergroupId)
         Loop
+        objUserReader.Close()
 
         AdvTree2.Nodes.Clear()
         LoadEXGroups2Tree(AdvTree2, Nothing, sqlConnection1, CMS_CollectionRMC)
@@ -227,7 +229,7 @@ Partial Public Class FBManUC
         objSQLCommand.Parameters.AddWithValue("@GroupPar", EXgroupPar)
         objSQLCommand.Parameters.AddWithValue("@GroupOrder", EXgroupOrder)
         objSQLCommand.Parameters.AddWithValue("@GroupUser", UsergroupID)
-        objUserReader = objSQLCommand.ExecuteReader()
+        objSQLCommand.ExecuteNonQuery()
 
         info = "SELECT TabID, TabName, TabGroupID, TabOrder " &
                "FROM Tabs " &
@@ -335,7 +337,7 @@ Partial Public Class FBManUC
         objSQLCommand.Parameters.AddWithValue("@TabID", tabID)
         objSQLCommand.Parameters.AddWithValue("@FamilyID", FamilyId)
         objSQLCommand.Parameters.AddWithValue("@Live", Live)
-        objUserReader = objSQLCommand.ExecuteReader()
+        objSQLCommand.ExecuteNonQuery()
 
 
     End Sub
@@ -471,6 +473,7 @@ Partial Public Class FBManUC
                 removeTabandContents((objUserReader.GetString(0)))
             Loop
         End If
+        objUserReader.Close()
 
         'Get subGroups
 
@@ -490,6 +493,7 @@ Partial Public Class FBManUC
                 removeSelectedGroup((objUserReader.GetString(0)))
             Loop
         End If
+        objUserReader.Close()
 
 
     End Sub
@@ -681,6 +685,7 @@ Partial Public Class FBManUC
             CT_GroupSelector.Nodes.Add(newnode)
             buildCT_GroupSlectorSubNodes(objUserReader.GetString(0), newnode)
         Loop
+        objUserReader.Close()
     End Sub
 
     ''' <summary>
@@ -789,6 +794,14 @@ Partial Public Class FBManUC
 
         End Try
 
+        If e.OldValue IsNot Nothing Then
+
+            If e.OldValue.Text = "User Manager" Then
+                refreshUserGroups()
+            End If
+
+        End If
+
         If e.NewValue.Text = "User Manager" Then
             Btn_RemoveSel.Visible = True
             Btn_AddSel.Visible = True
@@ -807,12 +820,8 @@ Partial Public Class FBManUC
 
         ElseIf e.NewValue.Text = "DB Manager" Then
             SuperTabControl3.SelectedTabIndex = 0
-            BKWKer_DBManager.RunWorkerAsync()
-
-        ElseIf e.OldValue IsNot Nothing Then
-
-            If e.OldValue.Text = "User Manager" Then
-                refreshUserGroups()
+            If Not BKWKer_DBManager.IsBusy Then
+                BKWKer_DBManager.RunWorkerAsync()
             End If
 
         End If
