@@ -7,13 +7,13 @@ Public Class AlphanumComparator
 
     Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
         Dim s1 As String = CStr(x)
-        ' Nothing or an empty string on either side counts as equal to anything.
+        ' Nothing or an empty string sorts before any non-empty string.
         If s1 = Nothing Then
-            Return 0
+            Return If(CStr(y) = Nothing, 0, -1)
         End If
         Dim s2 As String = CStr(y)
         If s2 = Nothing Then
-            Return 0
+            Return 1
         End If
 
         Dim len1 As Integer = s1.Length
@@ -50,11 +50,14 @@ Public Class AlphanumComparator
             Dim str2 As New String(space2)
             Dim result As Integer
             If Char.IsDigit(space1(0)) And Char.IsDigit(space2(0)) Then
-                ' A digit run outside the Integer range makes Integer.Parse throw
-                ' OverflowException.
-                Dim znum1 As Integer = Integer.Parse(str1)
-                Dim znum2 As Integer = Integer.Parse(str2)
-                result = znum1.CompareTo(znum2)
+                ' Digit runs compare by value: leading zeros are dropped, the longer
+                ' run is larger, and runs of equal length compare digit by digit.
+                Dim znum1 As String = str1.Substring(0, loc1).TrimStart("0"c)
+                Dim znum2 As String = str2.Substring(0, loc2).TrimStart("0"c)
+                result = znum1.Length.CompareTo(znum2.Length)
+                If result = 0 Then
+                    result = String.CompareOrdinal(znum1, znum2)
+                End If
             Else
                 ' Non-digit runs use the culture-sensitive String.CompareTo.
                 result = str1.CompareTo(str2)
