@@ -49,21 +49,23 @@ Public Class Frm_About
 
         Dim sqlQuery = "SELECT " & var & " FROM userSettings WHERE userID = @userID"
 
-        Dim sqlCommand = New SQLite.SQLiteCommand
+        Using sqlCommand As New SQLite.SQLiteCommand
 
-        sqlCommand.CommandText = sqlQuery
-        sqlCommand.CommandType = CommandType.Text
-        sqlCommand.Connection = sqlConnection1
-        sqlCommand.Parameters.AddWithValue("@userID", userID)
+            sqlCommand.CommandText = sqlQuery
+            sqlCommand.CommandType = CommandType.Text
+            sqlCommand.Connection = sqlConnection1
+            sqlCommand.Parameters.AddWithValue("@userID", userID)
 
-        Dim sqlReader As SQLite.SQLiteDataReader = sqlCommand.ExecuteReader()
+            Using sqlReader As SQLite.SQLiteDataReader = sqlCommand.ExecuteReader()
 
 
-        If sqlReader.HasRows Then
-            While sqlReader.Read()
-                Return sqlReader.GetValue(0).ToString()
-            End While
-        End If
+                If sqlReader.HasRows Then
+                    While sqlReader.Read()
+                        Return sqlReader.GetValue(0).ToString()
+                    End While
+                End If
+            End Using
+        End Using
 
 
         Return ""
@@ -77,25 +79,27 @@ Public Class Frm_About
     Public Function doesUserExistInDB(name As String, ByRef userID As String) As Boolean
         Dim sqlQuery = "SELECT UserName, UserID FROM Users WHERE  UserName = @userName"
 
-        Dim sqlCommand = New SQLite.SQLiteCommand
+        Using sqlCommand As New SQLite.SQLiteCommand
 
-        sqlCommand.CommandText = sqlQuery
-        sqlCommand.CommandType = CommandType.Text
-        sqlCommand.Connection = sqlConnection1
-        sqlCommand.Parameters.AddWithValue("@userName", name)
+            sqlCommand.CommandText = sqlQuery
+            sqlCommand.CommandType = CommandType.Text
+            sqlCommand.Connection = sqlConnection1
+            sqlCommand.Parameters.AddWithValue("@userName", name)
 
-        Dim sqlReader As SQLite.SQLiteDataReader = sqlCommand.ExecuteReader()
+            Using sqlReader As SQLite.SQLiteDataReader = sqlCommand.ExecuteReader()
 
 
-        If sqlReader.HasRows Then
-            While sqlReader.Read()
-                userID = sqlReader.GetString(1)
-            End While
+                If sqlReader.HasRows Then
+                    While sqlReader.Read()
+                        userID = sqlReader.GetString(1)
+                    End While
 
-            Return True
-        Else
-            Return False
-        End If
+                    Return True
+                Else
+                    Return False
+                End If
+            End Using
+        End Using
 
     End Function
 
