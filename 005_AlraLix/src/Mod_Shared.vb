@@ -117,21 +117,23 @@ Module Mod_Shared
         ' var is placed into the SQL text as it is, so it must be a column name of Settings. A
         ' column name cannot be passed as a bound parameter.
         Dim mySelectQuery As String = "SELECT " & var & " FROM Settings"
-        Dim sqlComm As New SQLiteCommand
+        Using sqlComm As New SQLiteCommand
 
-        sqlComm.CommandText = mySelectQuery
-        sqlComm.CommandType = CommandType.Text
-        sqlComm.Connection = sqlConnection1
+            sqlComm.CommandText = mySelectQuery
+            sqlComm.CommandType = CommandType.Text
+            sqlComm.Connection = sqlConnection1
 
-        Dim iRes As SQLiteDataReader = sqlComm.ExecuteReader()
+            Using iRes As SQLiteDataReader = sqlComm.ExecuteReader()
 
-        ' Only the first row's value is returned. With no rows the result is an empty string, and
-        ' a NULL column also gives an empty string through DBNull.ToString.
-        If iRes.HasRows Then
-            While iRes.Read()
-                Return iRes.GetValue(0).ToString
-            End While
-        End If
+                ' Only the first row's value is returned. With no rows the result is an empty string, and
+                ' a NULL column also gives an empty string through DBNull.ToString.
+                If iRes.HasRows Then
+                    While iRes.Read()
+                        Return iRes.GetValue(0).ToString
+                    End While
+                End If
+            End Using
+        End Using
         Return ""
 
     End Function
@@ -149,51 +151,55 @@ Module Mod_Shared
         baseTree.Nodes.Clear()
 
         Dim mySelectQuery As String = "SELECT UserGroupID, UserGroupName FROM UserGroups ORDER BY UserGroupOrder"
-        Dim sqlComm As New SQLiteCommand
+        Using sqlComm As New SQLiteCommand
 
-        sqlComm.CommandText = mySelectQuery
-        sqlComm.CommandType = CommandType.Text
-        sqlComm.Connection = sqlConnection1
+            sqlComm.CommandText = mySelectQuery
+            sqlComm.CommandType = CommandType.Text
+            sqlComm.Connection = sqlConnection1
 
-        Dim iRes As SQLiteDataReader = sqlComm.ExecuteReader()
+            Using iRes As SQLiteDataReader = sqlComm.ExecuteReader()
 
-        While iRes.Read()
-            Dim myNode As New DevComponents.AdvTree.Node
-            Dim tagList As New List(Of String)
-            tagList.Add(iRes.GetString(0)) ' ID
-            tagList.Add(iRes.GetString(1)) ' Name
-            tagList.Add("UserGroup")
+                While iRes.Read()
+                    Dim myNode As New DevComponents.AdvTree.Node
+                    Dim tagList As New List(Of String)
+                    tagList.Add(iRes.GetString(0)) ' ID
+                    tagList.Add(iRes.GetString(1)) ' Name
+                    tagList.Add("UserGroup")
 
-            myNode.Tag = tagList
+                    myNode.Tag = tagList
 
-            myNode.Tooltip = myNode.Tag(0)
-            myNode.Text = myNode.Tag(1)
-            myNode.ContextMenu = cms
+                    myNode.Tooltip = myNode.Tag(0)
+                    myNode.Text = myNode.Tag(1)
+                    myNode.ContextMenu = cms
 
-            If comboTree Is Nothing Then
-                baseTree.Nodes.Add(myNode)
-            Else
-                comboTree.Nodes.Add(myNode)
-            End If
+                    If comboTree Is Nothing Then
+                        baseTree.Nodes.Add(myNode)
+                    Else
+                        comboTree.Nodes.Add(myNode)
+                    End If
 
-            Dim mySelectQuery2 As String = "SELECT GroupID,GroupName,GroupPar FROM Groups WHERE " & _
-                                            "GroupUser = @GroupUser"
-            Dim sqlComm2 As New SQLiteCommand
-            sqlComm2.CommandText = mySelectQuery2
-            sqlComm2.CommandType = CommandType.Text
-            sqlComm2.Connection = sqlConnection1
-            sqlComm2.Parameters.AddWithValue("@GroupUser", iRes.GetString(0))
+                    Dim mySelectQuery2 As String = "SELECT GroupID,GroupName,GroupPar FROM Groups WHERE " & _
+                                                    "GroupUser = @GroupUser"
+                    Using sqlComm2 As New SQLiteCommand
+                        sqlComm2.CommandText = mySelectQuery2
+                        sqlComm2.CommandType = CommandType.Text
+                        sqlComm2.Connection = sqlConnection1
+                        sqlComm2.Parameters.AddWithValue("@GroupUser", iRes.GetString(0))
 
-            Dim iRes2 As SQLiteDataReader = sqlComm2.ExecuteReader()
+                        Using iRes2 As SQLiteDataReader = sqlComm2.ExecuteReader()
 
 
-            If iRes2.HasRows Then
-                ' An empty placeholder child gives the node an expand button.
-                ' beforeGroupNodeExpand clears it and loads the real children on demand.
-                myNode.Nodes.Add(New DevComponents.AdvTree.Node)
-            End If
+                            If iRes2.HasRows Then
+                                ' An empty placeholder child gives the node an expand button.
+                                ' beforeGroupNodeExpand clears it and loads the real children on demand.
+                                myNode.Nodes.Add(New DevComponents.AdvTree.Node)
+                            End If
+                        End Using
+                    End Using
 
-        End While
+                End While
+            End Using
+        End Using
         Logger("Finished LoadexGroupstoTree")
     End Sub
 
@@ -207,53 +213,57 @@ Module Mod_Shared
 
         Dim mySelectQuery As String = "SELECT GroupID, GroupName FROM " & _
                                       "Groups WHERE  GroupUser = @GroupUser AND GroupPar = @GroupPar ORDER BY GroupOrder"
-        Dim sqlComm As New SQLiteCommand
+        Using sqlComm As New SQLiteCommand
 
-        sqlComm.CommandText = mySelectQuery
-        sqlComm.CommandType = CommandType.Text
-        sqlComm.Connection = sqlConnection1
-        sqlComm.Parameters.AddWithValue("@GroupUser", lbl.Tag(0).ToString)
-        sqlComm.Parameters.AddWithValue("@GroupPar", lbl.Tag(0).ToString)
+            sqlComm.CommandText = mySelectQuery
+            sqlComm.CommandType = CommandType.Text
+            sqlComm.Connection = sqlConnection1
+            sqlComm.Parameters.AddWithValue("@GroupUser", lbl.Tag(0).ToString)
+            sqlComm.Parameters.AddWithValue("@GroupPar", lbl.Tag(0).ToString)
 
-        Dim iRes As SQLiteDataReader = sqlComm.ExecuteReader()
+            Using iRes As SQLiteDataReader = sqlComm.ExecuteReader()
 
-        While iRes.Read()
-            Dim myNode As New DevComponents.AdvTree.Node
-            Dim tagList As New List(Of String)
+                While iRes.Read()
+                    Dim myNode As New DevComponents.AdvTree.Node
+                    Dim tagList As New List(Of String)
 
-            tagList.Add(iRes.GetString(0)) ' ID
-            tagList.Add(iRes.GetString(1)) ' Name
+                    tagList.Add(iRes.GetString(0)) ' ID
+                    tagList.Add(iRes.GetString(1)) ' Name
 
-            'Setup a third item in the node tag that will tell us what user group it is.
-            tagList.Add(lbl.Tag(0).ToString) 'Which UserGroup
+                    'Setup a third item in the node tag that will tell us what user group it is.
+                    tagList.Add(lbl.Tag(0).ToString) 'Which UserGroup
 
-            myNode.Tag = tagList
+                    myNode.Tag = tagList
 
-            myNode.Tooltip = myNode.Tag(0)
-            myNode.Text = myNode.Tag(1)
+                    myNode.Tooltip = myNode.Tag(0)
+                    myNode.Text = myNode.Tag(1)
 
-            If comboTree Is Nothing Then
-                baseTree.Nodes.Add(myNode)
-            Else
-                comboTree.Nodes.Add(myNode)
-            End If
+                    If comboTree Is Nothing Then
+                        baseTree.Nodes.Add(myNode)
+                    Else
+                        comboTree.Nodes.Add(myNode)
+                    End If
 
-            Dim mySelectQuery2 As String = "SELECT GroupID,GroupName,GroupPar FROM Groups WHERE " & _
-                                            "GroupPar = @GroupPar"
-            Dim sqlComm2 As New SQLiteCommand
-            sqlComm2.CommandText = mySelectQuery2
-            sqlComm2.CommandType = CommandType.Text
-            sqlComm2.Connection = sqlConnection1
-            sqlComm2.Parameters.AddWithValue("@GroupPar", iRes.GetString(0))
+                    Dim mySelectQuery2 As String = "SELECT GroupID,GroupName,GroupPar FROM Groups WHERE " & _
+                                                    "GroupPar = @GroupPar"
+                    Using sqlComm2 As New SQLiteCommand
+                        sqlComm2.CommandText = mySelectQuery2
+                        sqlComm2.CommandType = CommandType.Text
+                        sqlComm2.Connection = sqlConnection1
+                        sqlComm2.Parameters.AddWithValue("@GroupPar", iRes.GetString(0))
 
-            Dim iRes2 As SQLiteDataReader = sqlComm2.ExecuteReader()
+                        Using iRes2 As SQLiteDataReader = sqlComm2.ExecuteReader()
 
-            ' The placeholder is added only when the group has children, so leaf groups show no
-            ' expand button.
-            If iRes2.HasRows Then
-                myNode.Nodes.Add(New DevComponents.AdvTree.Node)
-            End If
-        End While
+                            ' The placeholder is added only when the group has children, so leaf groups show no
+                            ' expand button.
+                            If iRes2.HasRows Then
+                                myNode.Nodes.Add(New DevComponents.AdvTree.Node)
+                            End If
+                        End Using
+                    End Using
+                End While
+            End Using
+        End Using
 
     End Sub
 
@@ -271,89 +281,97 @@ Module Mod_Shared
         If pn.Tag(2) = "UserGroup" Then
             Dim mySelectQuery As String = "SELECT GroupID,GroupName,GroupPar FROM Groups WHERE " & _
                                             "GroupPar = @GroupPar ORDER BY GroupOrder"
-            Dim sqlComm4 As New SQLiteCommand
-            sqlComm4.CommandText = mySelectQuery
-            sqlComm4.CommandType = CommandType.Text
-            sqlComm4.Connection = sqlConnection1
-            sqlComm4.Parameters.AddWithValue("@GroupPar", pn.Tag(0))
+            Using sqlComm4 As New SQLiteCommand
+                sqlComm4.CommandText = mySelectQuery
+                sqlComm4.CommandType = CommandType.Text
+                sqlComm4.Connection = sqlConnection1
+                sqlComm4.Parameters.AddWithValue("@GroupPar", pn.Tag(0))
 
-            Dim iRes4 As SQLiteDataReader = sqlComm4.ExecuteReader()
+                Using iRes4 As SQLiteDataReader = sqlComm4.ExecuteReader()
 
-            While iRes4.Read()
-                Dim myNode As New DevComponents.AdvTree.Node
-                Dim tagList As New List(Of String)
-                tagList.Add(iRes4.GetString(0)) ' ID
-                tagList.Add(iRes4.GetString(1)) ' Name
-                tagList.Add(iRes4.GetString(2)) 'ParentGroupID
+                    While iRes4.Read()
+                        Dim myNode As New DevComponents.AdvTree.Node
+                        Dim tagList As New List(Of String)
+                        tagList.Add(iRes4.GetString(0)) ' ID
+                        tagList.Add(iRes4.GetString(1)) ' Name
+                        tagList.Add(iRes4.GetString(2)) 'ParentGroupID
 
-                myNode.Tag = tagList
-                myNode.Tooltip = myNode.Tag(0)
-                myNode.Text = myNode.Tag(1)
+                        myNode.Tag = tagList
+                        myNode.Tooltip = myNode.Tag(0)
+                        myNode.Text = myNode.Tag(1)
 
-                pn.Nodes.Add(myNode)
+                        pn.Nodes.Add(myNode)
 
-                Dim mySelectQuery3 As String = "SELECT GroupID,GroupName,GroupPar FROM Groups WHERE " & _
-                                                "GroupPar = @GroupPar"
-                Dim sqlComm3 As New SQLiteCommand
-                sqlComm3.CommandText = mySelectQuery3
-                sqlComm3.CommandType = CommandType.Text
-                sqlComm3.Connection = sqlConnection1
-                sqlComm3.Parameters.AddWithValue("@GroupPar", myNode.Tag(0))
+                        Dim mySelectQuery3 As String = "SELECT GroupID,GroupName,GroupPar FROM Groups WHERE " & _
+                                                        "GroupPar = @GroupPar"
+                        Using sqlComm3 As New SQLiteCommand
+                            sqlComm3.CommandText = mySelectQuery3
+                            sqlComm3.CommandType = CommandType.Text
+                            sqlComm3.Connection = sqlConnection1
+                            sqlComm3.Parameters.AddWithValue("@GroupPar", myNode.Tag(0))
 
-                Dim iRes3 As SQLiteDataReader = sqlComm3.ExecuteReader()
+                            Using iRes3 As SQLiteDataReader = sqlComm3.ExecuteReader()
 
 
 
-                ' Each child gets its own placeholder only if it has children, which keeps loading
-                ' lazy one level at a time.
-                If iRes3.HasRows Then
-                    myNode.Nodes.Add(New DevComponents.AdvTree.Node)
-                End If
+                                ' Each child gets its own placeholder only if it has children, which keeps loading
+                                ' lazy one level at a time.
+                                If iRes3.HasRows Then
+                                    myNode.Nodes.Add(New DevComponents.AdvTree.Node)
+                                End If
+                            End Using
+                        End Using
 
-            End While
+                    End While
+                End Using
+            End Using
 
         Else
 
             Dim mySelectQuery As String = "SELECT GroupID,GroupName,GroupPar FROM Groups WHERE " & _
                                           "GroupPar = @GroupPar ORDER BY GroupOrder"
-            Dim sqlComm4 As New SQLiteCommand
-            sqlComm4.CommandText = mySelectQuery
-            sqlComm4.CommandType = CommandType.Text
-            sqlComm4.Connection = sqlConnection1
-            sqlComm4.Parameters.AddWithValue("@GroupPar", pn.Tag(0))
+            Using sqlComm4 As New SQLiteCommand
+                sqlComm4.CommandText = mySelectQuery
+                sqlComm4.CommandType = CommandType.Text
+                sqlComm4.Connection = sqlConnection1
+                sqlComm4.Parameters.AddWithValue("@GroupPar", pn.Tag(0))
 
-            Dim iRes4 As SQLiteDataReader = sqlComm4.ExecuteReader()
+                Using iRes4 As SQLiteDataReader = sqlComm4.ExecuteReader()
 
-            While iRes4.Read()
-                Dim myNode As New DevComponents.AdvTree.Node
-                Dim tagList As New List(Of String)
-                tagList.Add(iRes4.GetString(0)) ' ID
-                tagList.Add(iRes4.GetString(1)) ' Name
-                tagList.Add(iRes4.GetString(2)) 'ParentGroupID
+                    While iRes4.Read()
+                        Dim myNode As New DevComponents.AdvTree.Node
+                        Dim tagList As New List(Of String)
+                        tagList.Add(iRes4.GetString(0)) ' ID
+                        tagList.Add(iRes4.GetString(1)) ' Name
+                        tagList.Add(iRes4.GetString(2)) 'ParentGroupID
 
-                myNode.Tag = tagList
-                myNode.Tooltip = myNode.Tag(0)
-                myNode.Text = myNode.Tag(1)
+                        myNode.Tag = tagList
+                        myNode.Tooltip = myNode.Tag(0)
+                        myNode.Text = myNode.Tag(1)
 
-                pn.Nodes.Add(myNode)
+                        pn.Nodes.Add(myNode)
 
-                Dim mySelectQuery3 As String = "SELECT GroupID,GroupName,GroupPar FROM Groups WHERE " & _
-                                                "GroupPar = @GroupPar"
-                Dim sqlComm3 As New SQLiteCommand
-                sqlComm3.CommandText = mySelectQuery3
-                sqlComm3.CommandType = CommandType.Text
-                sqlComm3.Connection = sqlConnection1
-                sqlComm3.Parameters.AddWithValue("@GroupPar", myNode.Tag(0))
+                        Dim mySelectQuery3 As String = "SELECT GroupID,GroupName,GroupPar FROM Groups WHERE " & _
+                                                        "GroupPar = @GroupPar"
+                        Using sqlComm3 As New SQLiteCommand
+                            sqlComm3.CommandText = mySelectQuery3
+                            sqlComm3.CommandType = CommandType.Text
+                            sqlComm3.Connection = sqlConnection1
+                            sqlComm3.Parameters.AddWithValue("@GroupPar", myNode.Tag(0))
 
-                Dim iRes3 As SQLiteDataReader = sqlComm3.ExecuteReader()
+                            Using iRes3 As SQLiteDataReader = sqlComm3.ExecuteReader()
 
 
 
-                If iRes3.HasRows Then
-                    myNode.Nodes.Add(New DevComponents.AdvTree.Node)
-                End If
+                                If iRes3.HasRows Then
+                                    myNode.Nodes.Add(New DevComponents.AdvTree.Node)
+                                End If
+                            End Using
+                        End Using
 
-            End While
+                    End While
+                End Using
+            End Using
 
         End If
 
@@ -408,109 +426,110 @@ Module Mod_Shared
     ''' "T1,600,900" gives type T1 with Width=600 and Height=900. Blank lines are skipped.
     ''' </summary>
     Private Sub FamTxtFiletoDB(ByVal txtfile As String, ByVal famID As String, ByVal computeParms As Boolean, famname As String)
-        Dim EXfilesr As New System.IO.StreamReader(txtfile)
-        Dim ReadLine As String = EXfilesr.ReadLine
-        Dim ParLine As Boolean = False
+        Using EXfilesr As New System.IO.StreamReader(txtfile)
+            Dim ReadLine As String = EXfilesr.ReadLine
+            Dim ParLine As Boolean = False
 
-        Dim parDelm As String = "##"
-        Dim lstTypeParams As New List(Of cl_txtcatparmds)
+            Dim parDelm As String = "##"
+            Dim lstTypeParams As New List(Of cl_txtcatparmds)
 
-        While Not ReadLine Is Nothing
-            If ReadLine = "" Then
-                ReadLine = EXfilesr.ReadLine
+            While Not ReadLine Is Nothing
+                If ReadLine = "" Then
+                    ReadLine = EXfilesr.ReadLine
 
-                Continue While
-            End If
-            If ParLine = False Then
+                    Continue While
+                End If
+                If ParLine = False Then
 
-                Dim Splitter() As String = Split(ReadLine, ",")
-                For Each s As String In Splitter
-                    ' Empty entries, such as one left by a trailing comma, are skipped.
-                    If Not s = "" Then
-                        ' Each entry needs at least three "##" parts. With fewer, the index throws
-                        ' outside any Try and the import stops partway.
-                        Dim xxma() As String = Split(s, parDelm)
-                        Dim tParams As New cl_txtcatparmds
-                        tParams.PName = xxma(0)
-                        tParams.PType = xxma(1)
-                        tParams.PUnit = xxma(2)
-                        lstTypeParams.Add(tParams)
-                    End If
-
-                Next
-
-                ParLine = True
-            Else
-                ' Values are split on commas, so a value that contains a comma shifts every later
-                ' value by one.
-                Dim Splitter() As String = Split(ReadLine, ",")
-
-                Dim tName As String = Splitter(0)
-                ' Every type row gets a new GUID, so importing the same file twice inserts
-                ' duplicate types.
-                Dim tID As String = Guid.NewGuid.ToString()
-
-                Dim ctypeCom As String = "INSERT INTO [FamilyTypes] ([TypeID],[FamilyID],[TypeName]) VALUES(@TypeID, @FamilyID, @TypeName)"
-
-                Dim SqlQueryType2 As New SQLiteCommand
-                SqlQueryType2.CommandText = ctypeCom
-                SqlQueryType2.CommandType = CommandType.Text
-                SqlQueryType2.Connection = sqlConnection1
-                SqlQueryType2.Parameters.AddWithValue("@TypeID", tID)
-                SqlQueryType2.Parameters.AddWithValue("@FamilyID", famID)
-                SqlQueryType2.Parameters.AddWithValue("@TypeName", tName)
-
-                SqlQueryType2.ExecuteNonQuery()
-                If computeParms = True Then
-                    ' Starts at 1 because field 0 is the type name.
-                    Dim i As Integer = 1
-                    For Each p As cl_txtcatparmds In lstTypeParams
-                        Dim tParName As String = ""
-                        Dim tParUnit As String = ""
-                        Dim tParType As String = ""
-
-                        Dim tParVal As String = ""
-                        Try
-                            tParName = p.PName
-                            tParUnit = p.PUnit
-                            tParType = p.PType
-
-                            ' A row shorter than the header leaves the missing values empty
-                            ' instead of failing, and the parameter is still inserted. Fields
-                            ' beyond the header are ignored.
-                            tParVal = Splitter(i)
-                        Catch ex As Exception
-
-                        End Try
-                        i += 1
-
-
-                        Dim tParGuid As String = Guid.NewGuid.ToString()
-                        Dim parCom As String = "INSERT INTO [Parameters] ([parmID],[typeID],[familyID],[parmName],[parmUnit],[parmType],[parmValue]) VALUES(@parmID, @typeID, @familyID, @parmName, @parmUnit, @parmType, @parmValue)"
-                        Dim SqlQueryParm2 As New SQLiteCommand
-                        SqlQueryParm2.CommandText = parCom
-                        SqlQueryParm2.CommandType = CommandType.Text
-                        SqlQueryParm2.Connection = sqlConnection1
-                        SqlQueryParm2.Parameters.AddWithValue("@parmID", tParGuid)
-                        SqlQueryParm2.Parameters.AddWithValue("@typeID", tID)
-                        SqlQueryParm2.Parameters.AddWithValue("@familyID", famID)
-                        SqlQueryParm2.Parameters.AddWithValue("@parmName", tParName)
-                        SqlQueryParm2.Parameters.AddWithValue("@parmUnit", tParUnit)
-                        SqlQueryParm2.Parameters.AddWithValue("@parmType", tParType)
-                        SqlQueryParm2.Parameters.AddWithValue("@parmValue", tParVal)
-                        SqlQueryParm2.ExecuteNonQuery()
+                    Dim Splitter() As String = Split(ReadLine, ",")
+                    For Each s As String In Splitter
+                        ' Empty entries, such as one left by a trailing comma, are skipped.
+                        If Not s = "" Then
+                            ' Each entry needs at least three "##" parts. With fewer, the index throws
+                            ' outside any Try and the import stops partway.
+                            Dim xxma() As String = Split(s, parDelm)
+                            Dim tParams As New cl_txtcatparmds
+                            tParams.PName = xxma(0)
+                            tParams.PType = xxma(1)
+                            tParams.PUnit = xxma(2)
+                            lstTypeParams.Add(tParams)
+                        End If
 
                     Next
 
+                    ParLine = True
+                Else
+                    ' Values are split on commas, so a value that contains a comma shifts every later
+                    ' value by one.
+                    Dim Splitter() As String = Split(ReadLine, ",")
+
+                    Dim tName As String = Splitter(0)
+                    ' Every type row gets a new GUID, so importing the same file twice inserts
+                    ' duplicate types.
+                    Dim tID As String = Guid.NewGuid.ToString()
+
+                    Dim ctypeCom As String = "INSERT INTO [FamilyTypes] ([TypeID],[FamilyID],[TypeName]) VALUES(@TypeID, @FamilyID, @TypeName)"
+
+                    Dim SqlQueryType2 As New SQLiteCommand
+                    SqlQueryType2.CommandText = ctypeCom
+                    SqlQueryType2.CommandType = CommandType.Text
+                    SqlQueryType2.Connection = sqlConnection1
+                    SqlQueryType2.Parameters.AddWithValue("@TypeID", tID)
+                    SqlQueryType2.Parameters.AddWithValue("@FamilyID", famID)
+                    SqlQueryType2.Parameters.AddWithValue("@TypeName", tName)
+
+                    SqlQueryType2.ExecuteNonQuery()
+                    If computeParms = True Then
+                        ' Starts at 1 because field 0 is the type name.
+                        Dim i As Integer = 1
+                        For Each p As cl_txtcatparmds In lstTypeParams
+                            Dim tParName As String = ""
+                            Dim tParUnit As String = ""
+                            Dim tParType As String = ""
+
+                            Dim tParVal As String = ""
+                            Try
+                                tParName = p.PName
+                                tParUnit = p.PUnit
+                                tParType = p.PType
+
+                                ' A row shorter than the header leaves the missing values empty
+                                ' instead of failing, and the parameter is still inserted. Fields
+                                ' beyond the header are ignored.
+                                tParVal = Splitter(i)
+                            Catch ex As Exception
+
+                            End Try
+                            i += 1
+
+
+                            Dim tParGuid As String = Guid.NewGuid.ToString()
+                            Dim parCom As String = "INSERT INTO [Parameters] ([parmID],[typeID],[familyID],[parmName],[parmUnit],[parmType],[parmValue]) VALUES(@parmID, @typeID, @familyID, @parmName, @parmUnit, @parmType, @parmValue)"
+                            Dim SqlQueryParm2 As New SQLiteCommand
+                            SqlQueryParm2.CommandText = parCom
+                            SqlQueryParm2.CommandType = CommandType.Text
+                            SqlQueryParm2.Connection = sqlConnection1
+                            SqlQueryParm2.Parameters.AddWithValue("@parmID", tParGuid)
+                            SqlQueryParm2.Parameters.AddWithValue("@typeID", tID)
+                            SqlQueryParm2.Parameters.AddWithValue("@familyID", famID)
+                            SqlQueryParm2.Parameters.AddWithValue("@parmName", tParName)
+                            SqlQueryParm2.Parameters.AddWithValue("@parmUnit", tParUnit)
+                            SqlQueryParm2.Parameters.AddWithValue("@parmType", tParType)
+                            SqlQueryParm2.Parameters.AddWithValue("@parmValue", tParVal)
+                            SqlQueryParm2.ExecuteNonQuery()
+
+                        Next
+
+
+                    End If
 
                 End If
 
-            End If
 
+                ReadLine = EXfilesr.ReadLine
 
-            ReadLine = EXfilesr.ReadLine
-
-        End While
+            End While
+        End Using
 
     End Sub
 
