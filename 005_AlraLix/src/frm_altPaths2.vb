@@ -36,6 +36,8 @@ Public Class frm_altPaths2
                 allLibraryPaths.Add(reader.GetValue(0))
             End While
         End If
+        reader.Close()
+        cmd.Dispose()
 
         Try
             ' Tries prefix lengths from longest to shortest and keeps those every path starts
@@ -73,6 +75,8 @@ Public Class frm_altPaths2
 
             End With
         End If
+        reader.Close()
+        cmd.Dispose()
     End Sub
 
     Private Sub SuperGridControl1_CellValidated(sender As Object, e As DevComponents.DotNetBar.SuperGrid.GridCellValidatedEventArgs)
@@ -104,6 +108,7 @@ Public Class frm_altPaths2
             insertCommand.Parameters.AddWithValue("@altPathId", e.GridCell.GridRow.Tag)
             insertCommand.Parameters.AddWithValue("@altPathStr", Convert.ToString(e.NewValue))
             Dim insertReader As SQLite.SQLiteDataReader = insertCommand.ExecuteReader
+            insertReader.Close()
         End If
 
 
@@ -113,6 +118,14 @@ Public Class frm_altPaths2
         Dim sqlDeleteCommandStr As String
 
         ' Each selected row is handled by its Tag. A "Common" row cancels the grid deletion.
+        For Each element In e.GridPanel.GetSelectedRows
+            If CStr(element.Tag) = "Common" Then
+                MessageBox.Show("You can not remove the common Path!", "Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                e.Cancel = True
+                Return
+            End If
+        Next
+
         For Each element In e.GridPanel.GetSelectedRows
             Dim idToDelete As String = CStr(element.Tag)
             If idToDelete = "Common" Then
