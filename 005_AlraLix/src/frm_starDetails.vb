@@ -60,6 +60,8 @@ Public Class frm_starDetails
             OneStarPerc.Text = ((oneStarNumber / totalRaters) * 100).ToString & "%"
             LabelOverAllAverage.Text = (ratingSum / totalRaters).ToString & " out of 5 stars"
         End If
+        cmdReader1.Close()
+        sqlCmd1.Dispose()
         Me.Focus()
     End Sub
 End Class
