@@ -252,7 +252,7 @@ Partial Public Class FBManUC
                 End If
             End If
             'do metadata extract here
-            If fi.FullName.EndsWith(".rfa") = True Then
+            If fi.FullName.ToLower.EndsWith(".rfa") = True Then
                 If autoIndex = True Then
                     dataMineFamily(fi, guid)
                 End If
