@@ -107,11 +107,11 @@ Public Class runFromRevit
 
             End Try
 
-            ' Overwrite is true, so any existing per-version copy is replaced. Only 2015 to 2017
-            ' get a copy, and other versions find no file when run checks for it.
-            File.Copy(DLLrunningPath & "\FBDB.db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2015\FBDB2015.db", True)
-            File.Copy(DLLrunningPath & "\FBDB.db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2016\FBDB2016.db", True)
-            File.Copy(DLLrunningPath & "\FBDB.db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2017\FBDB2017.db", True)
+            ' The template is copied only where no database exists yet, so any existing per-version
+            ' copy is kept. Only 2015 to 2017 get a copy, and other versions find no file when run checks for it.
+            If Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2015\FBDB2015.db") Then File.Copy(DLLrunningPath & "\FBDB.db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2015\FBDB2015.db", True)
+            If Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2016\FBDB2016.db") Then File.Copy(DLLrunningPath & "\FBDB.db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2016\FBDB2016.db", True)
+            If Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2017\FBDB2017.db") Then File.Copy(DLLrunningPath & "\FBDB.db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2017\FBDB2017.db", True)
             Return Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & revitVer
         Else
             If Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt") Then
