@@ -113,4 +113,22 @@ Public Class OpeningTests
         Assert.Contains("folder:/", seen)
         Assert.Equal(1L, UserRows())
     End Sub
+
+    <Fact>
+    Public Sub TheFirstStartOnTheMachineKeepsTheDatabaseAlreadyThere()
+        Using c As New SQLiteConnection("Data Source=" & Path.Combine(tmp, "config", "TORBEFEN R2", "2017", "FBDB2017.db"))
+            c.Open()
+            Call New SQLiteCommand("INSERT INTO UserGroups (UserGroupID, UserGroupName, UserGroupOrder) VALUES ('kept', 'Kept', 0)", c).ExecuteNonQuery()
+        End Using
+        Directory.Delete(PointerFile.Folder, True)
+        Dim seen As New List(Of String)
+        Using WhenShown(Of AlraLix.FBManUC)(Sub(f) ReadManager(f, seen))
+            Assert.Equal(Autodesk.Revit.UI.Result.Succeeded, RevitHost.Host.RunCommand(New AlraLix.extCmd()))
+        End Using
+        Assert.Contains(seen, Function(s) s.StartsWith("db:") AndAlso s.Replace("\", "/").EndsWith("TORBEFEN R2/2017"))
+        Using c As New SQLiteConnection("Data Source=" & Path.Combine(tmp, "config", "TORBEFEN R2", "2017", "FBDB2017.db"))
+            c.Open()
+            Assert.Equal(1L, CLng(New SQLiteCommand("SELECT COUNT(*) FROM UserGroups WHERE UserGroupID = 'kept'", c).ExecuteScalar()))
+        End Using
+    End Sub
 End Class

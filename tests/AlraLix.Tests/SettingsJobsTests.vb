@@ -241,6 +241,8 @@ Public Class SettingsJobsTests
         Family("Window", "Indexed", "01/01/2001 00:00:00")
         Family("Table", "Indexed", "01/01/2001 00:00:00")
         Family("Chair", Nothing, "")
+        ' Not indexed, and changed since: the status check leaves it so.
+        Family("Sofa", "Invalid", "01/01/2001 00:00:00")
         Dim shown As New List(Of String)
         OnManager(Sub(f)
                       Dim lists = Find(Of DevComponents.DotNetBar.SuperTabControl)(f, "SuperTabControl2")
@@ -262,10 +264,10 @@ Public Class SettingsJobsTests
                       Next
                       shown.Add(Find(Of Button)(f, "Button3").Text)
                       Find(Of Button)(f, "Button3").PerformClick()
-                      WaitFor(Function() Count("Family", "Status = 'Indexed'") = 3)
+                      WaitFor(Function() Count("Family", "Status = 'Indexed'") = 4)
                   End Sub)
         Assert.Equal({"Synchronized Families (1): Door.rfa", "Un Synchronized Families (2): Window.rfa,Table.rfa", "Index Selected Families (1)",
-                      "Families Not Indexed (1): Chair.rfa", "Index Selected Families (2)"}, shown)
+                      "Families Not Indexed (2): Chair.rfa,Sofa.rfa", "Index Selected Families (3)"}, shown)
         Assert.Equal("OutSync", Sql("SELECT TRIM(Status) FROM Family WHERE FamilyID = 'Table'"))
         Assert.Equal(New FileInfo(Path.Combine(tmp, "lib", "Window.rfa")).LastWriteTime.ToString(), Sql("SELECT TRIM(FamilyDate) FROM Family WHERE FamilyID = 'Window'"))
     End Sub

@@ -22,8 +22,8 @@ Public Class SharedCodeTests
 
     <Fact>
     Public Sub NamesSortByTheNumbersInThemNotTheirDigits()
-        Dim names = {"Door 10", "Door 9", "Door 1a", "Door 1", "Chair"}
+        Dim names = {"Door 10", "Door 12345678901", "Door 9", "", "Door 1a", "Door 1", "Chair"}
         Array.Sort(names, New FBR2.AlphanumComparator())
-        Assert.Equal({"Chair", "Door 1", "Door 1a", "Door 9", "Door 10"}, names)
+        Assert.Equal({"", "Chair", "Door 1", "Door 1a", "Door 9", "Door 10", "Door 12345678901"}, names)
     End Sub
 End Class
