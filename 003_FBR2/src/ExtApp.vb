@@ -59,7 +59,7 @@ Public Class ExtApp : Implements Autodesk.Revit.UI.IExternalApplication
     Private Sub setupJournal()
 
 
-        Dim wStrSpChar As String
+        Dim journalDay As String
         If Not (IO.Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\Journals")) Then
             IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\Journals")
         End If
@@ -68,11 +68,11 @@ Public Class ExtApp : Implements Autodesk.Revit.UI.IExternalApplication
         Dim lstFiles As New List(Of String)
         For Each fi As FileInfo In di.GetFiles
             If fi.Extension = ".db" Then Continue For
-            wStrSpChar = System.IO.Path.GetFileName(fi.FullName)
-            wStrSpChar = wStrSpChar.Replace(".txt", "")
-            wStrSpChar = wStrSpChar.Replace("Journal_", "")
+            journalDay = System.IO.Path.GetFileName(fi.FullName)
+            journalDay = journalDay.Replace(".txt", "")
+            journalDay = journalDay.Replace("Journal_", "")
             Dim i As Integer
-            If Not Integer.TryParse(wStrSpChar, i) Then Continue For
+            If Not Integer.TryParse(journalDay, i) Then Continue For
             If i < prevYearDay Then lstFiles.Add(fi.FullName)
         Next
         Try
@@ -186,10 +186,10 @@ Public Class ExtApp : Implements Autodesk.Revit.UI.IExternalApplication
                             Using w As XmlWriter = XmlWriter.Create(mStream, settings)
                                 w.WriteStartDocument()
                                 w.WriteStartElement("Favourites")
-                                Dim bob As Integer = 1
+                                Dim favouriteNumber As Integer = 1
                                 While myReader.Read
-                                    w.WriteElementString("favourite" & bob.ToString, myReader.GetString(0))
-                                    bob += 1
+                                    w.WriteElementString("favourite" & favouriteNumber.ToString, myReader.GetString(0))
+                                    favouriteNumber += 1
                                 End While
 
                                 w.WriteEndElement()
@@ -375,9 +375,9 @@ Public Class ExtApp : Implements Autodesk.Revit.UI.IExternalApplication
                 Dim ABC As New cl_Family
                 ABC.FamilyPathName = args.FamilyPath & "\" & args.FamilyName & ".rfa"
                 ABC.FamilyTypeName = ""
-                Dim bob As String = "INSERT INTO [Activity] ([ActivityID], [UserID], [ProjectName], [DateTime], [ActivityType], [FamilyID], [FamilyTypeID], [CompanyActKey], [revitVer], [FBVer], [cGroup], [cTab]) VALUES('" & Guid.NewGuid.ToString & "','" & SharedCode.removeQuotes(Environment.UserName) & "','" & SharedCode.removeQuotes(args.Document.PathName) & "',@Date,'FB Not used','" & SharedCode.removeQuotes(ABC.FamilyPathName) & "','" & SharedCode.removeQuotes(ABC.FamilyTypeName) & "','" & FBLicInfo.ActivationKey & "','" & revitVer & "','" & Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString & "','" & SharedCode.removeQuotes("") & "','" & SharedCode.removeQuotes("") & "')"
+                Dim activitySql As String = "INSERT INTO [Activity] ([ActivityID], [UserID], [ProjectName], [DateTime], [ActivityType], [FamilyID], [FamilyTypeID], [CompanyActKey], [revitVer], [FBVer], [cGroup], [cTab]) VALUES('" & Guid.NewGuid.ToString & "','" & SharedCode.removeQuotes(Environment.UserName) & "','" & SharedCode.removeQuotes(args.Document.PathName) & "',@Date,'FB Not used','" & SharedCode.removeQuotes(ABC.FamilyPathName) & "','" & SharedCode.removeQuotes(ABC.FamilyTypeName) & "','" & FBLicInfo.ActivationKey & "','" & revitVer & "','" & Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString & "','" & SharedCode.removeQuotes("") & "','" & SharedCode.removeQuotes("") & "')"
                 Dim Mess As String = ""
-                Dim Xg = SharedCode.getNewService.addFamilyInfo(bob, Mess)
+                Dim Xg = SharedCode.getNewService.addFamilyInfo(activitySql, Mess)
                 If Not Xg Then
                     SharedCode.Logger("Failed to write Family Insert Data", True, True)
                     SharedCode.Logger(Mess, True, True)

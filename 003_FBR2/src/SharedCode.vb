@@ -1114,97 +1114,97 @@ GoNext:
 
     Function sortFamNodeList(ByVal famNodeLst As List(Of cl_Family)) As List(Of cl_Family)
 
-        Dim KCList As New List(Of String)
+        Dim names As New List(Of String)
 
         For Each itm In famNodeLst
-            KCList.Add(itm.FamilyName)
+            names.Add(itm.FamilyName)
         Next
 
-        KCList = KCList.Distinct.ToList
+        names = names.Distinct.ToList
 
-        Dim strLu() As String = KCList.ToArray
-        System.Array.Sort(strLu, New AlphanumComparator)
-        Dim _tmpFamDicFolders1 As New List(Of cl_Family)
+        Dim sortedNames() As String = names.ToArray
+        System.Array.Sort(sortedNames, New AlphanumComparator)
+        Dim sortedList As New List(Of cl_Family)
 
-        For Each str As String In strLu
-            For Each str1 In famNodeLst
-                If str1.FamilyName = str Then
-                    _tmpFamDicFolders1.Add(str1)
+        For Each name As String In sortedNames
+            For Each item In famNodeLst
+                If item.FamilyName = name Then
+                    sortedList.Add(item)
                 End If
             Next
         Next
 
-        Return _tmpFamDicFolders1
+        Return sortedList
 
     End Function
 
-    Function sortStringList(ByVal famNodeLst As List(Of String)) As List(Of String)
+    Function sortStringList(ByVal nameLst As List(Of String)) As List(Of String)
 
 
-        Dim strLu() As String = famNodeLst.Distinct.ToArray
-        System.Array.Sort(strLu, New AlphanumComparator)
-        Dim _tmpFamDicFolders1 As New List(Of String)
+        Dim sortedNames() As String = nameLst.Distinct.ToArray
+        System.Array.Sort(sortedNames, New AlphanumComparator)
+        Dim sortedList As New List(Of String)
 
-        For Each str As String In strLu
-            For Each str1 In famNodeLst
-                If str1 = str Then
-                    _tmpFamDicFolders1.Add(str1)
+        For Each name As String In sortedNames
+            For Each item In nameLst
+                If item = name Then
+                    sortedList.Add(item)
                 End If
             Next
         Next
 
-        Return _tmpFamDicFolders1
+        Return sortedList
 
     End Function
-    Function sortFamTypeLst(ByVal famNodeLst As List(Of cl_FamTypes)) As List(Of cl_FamTypes)
+    Function sortFamTypeLst(ByVal famTypeLst As List(Of cl_FamTypes)) As List(Of cl_FamTypes)
 
-        Dim KCList As New List(Of String)
+        Dim names As New List(Of String)
 
-        For Each itm In famNodeLst
-            KCList.Add(itm.Name)
+        For Each itm In famTypeLst
+            names.Add(itm.Name)
         Next
 
-        KCList = KCList.Distinct.ToList
+        names = names.Distinct.ToList
 
-        Dim strLu() As String = KCList.ToArray
-        System.Array.Sort(strLu, New AlphanumComparator)
-        Dim _tmpFamDicFolders1 As New List(Of cl_FamTypes)
+        Dim sortedNames() As String = names.ToArray
+        System.Array.Sort(sortedNames, New AlphanumComparator)
+        Dim sortedList As New List(Of cl_FamTypes)
 
-        For Each str As String In strLu
-            For Each str1 In famNodeLst
-                If str1.Name = str Then
-                    _tmpFamDicFolders1.Add(str1)
+        For Each name As String In sortedNames
+            For Each item In famTypeLst
+                If item.Name = name Then
+                    sortedList.Add(item)
                 End If
             Next
         Next
 
-        Return _tmpFamDicFolders1
+        Return sortedList
 
     End Function
 
-    Function sortSubFolderNodeList(ByVal famNodeLst As List(Of cl_SubFolder)) As List(Of cl_SubFolder)
+    Function sortSubFolderNodeList(ByVal subFolderLst As List(Of cl_SubFolder)) As List(Of cl_SubFolder)
 
-        Dim KCList As New List(Of String)
+        Dim names As New List(Of String)
 
-        For Each itm In famNodeLst
-            KCList.Add(itm.Name)
+        For Each itm In subFolderLst
+            names.Add(itm.Name)
         Next
 
-        KCList = KCList.Distinct.ToList
+        names = names.Distinct.ToList
 
-        Dim strLu() As String = KCList.ToArray
-        System.Array.Sort(strLu, New AlphanumComparator)
-        Dim _tmpFamDicFolders1 As New List(Of cl_SubFolder)
+        Dim sortedNames() As String = names.ToArray
+        System.Array.Sort(sortedNames, New AlphanumComparator)
+        Dim sortedList As New List(Of cl_SubFolder)
 
-        For Each str As String In strLu
-            For Each str1 In famNodeLst
-                If str1.Name = str Then
-                    _tmpFamDicFolders1.Add(str1)
+        For Each name As String In sortedNames
+            For Each item In subFolderLst
+                If item.Name = name Then
+                    sortedList.Add(item)
                 End If
             Next
         Next
 
-        Return _tmpFamDicFolders1
+        Return sortedList
 
     End Function
 

@@ -157,12 +157,12 @@ Partial Public Class mainFrm
 
                 'Favorites tab setup
                 Dim Fav_CMS_AddToItem As New MenuItem
-                Fav_CMS_AddToItem.Name = "tesst"
+                Fav_CMS_AddToItem.Name = "AddToFavouritesItem"
                 Fav_CMS_AddToItem.Header = "Add to my Favourites"
                 AddHandler Fav_CMS_AddToItem.Click, AddressOf CMS_AddToMyFav
                 Fav_CMS_AddToItem.IsEnabled = True
 
-                For Each oldItem As MenuItem In CMS_Favorites.Items.OfType(Of MenuItem)().Where(Function(m) m.Name = "tesst").ToList()
+                For Each oldItem As MenuItem In CMS_Favorites.Items.OfType(Of MenuItem)().Where(Function(m) m.Name = "AddToFavouritesItem").ToList()
                     CMS_Favorites.Items.Remove(oldItem)
                 Next
                 CMS_Favorites.Items.Add(Fav_CMS_AddToItem)

@@ -95,7 +95,7 @@ Partial Public Class mainFrm
             ' Search and Favourites tabs are filled even when TabItems has no rows for them. Any
             ' other empty tab is left with a cleared tree.
             If reader.HasRows Or selectedTabID = "Search" Or selectedTabID.StartsWith("Favourites") Then
-                Dim superDuperFamilyNodeList As New List(Of cl_Family)
+                Dim tabFamilyNodeList As New List(Of cl_Family)
                 Dim bypass As String = sharedVars.cloudSettings.ByPassFileCheck
                 SharedCode.Logger("BypassFileCheck = " + bypass.ToString, True, True)
                 ' No search list means a normal tab: family IDs come from TabItems for the
@@ -104,7 +104,7 @@ Partial Public Class mainFrm
                     While reader.Read
                         Dim currentfamNodeLst As List(Of cl_Family) = getFamInfo(reader.GetString(0), bypass)
                         For Each fam As cl_Family In currentfamNodeLst
-                            superDuperFamilyNodeList.Add(fam)
+                            tabFamilyNodeList.Add(fam)
                         Next
                     End While
                 Else
@@ -118,7 +118,7 @@ Partial Public Class mainFrm
                         If searchResultCount < limitsearchResultCount Then
                             Dim currentfamNodeLst As List(Of cl_Family) = getFamInfo(famId, bypass)
                             For Each fam As cl_Family In currentfamNodeLst
-                                superDuperFamilyNodeList.Add(fam)
+                                tabFamilyNodeList.Add(fam)
                                 searchResultCount = searchResultCount + 1
                             Next
                         Else
@@ -126,20 +126,20 @@ Partial Public Class mainFrm
                         End If
                     Next
                 End If
-                superDuperFamilyNodeList = SharedCode.sortFamNodeList(superDuperFamilyNodeList)
+                tabFamilyNodeList = SharedCode.sortFamNodeList(tabFamilyNodeList)
                 ' Duplicates are removed after sorting, so the header count and the node list both
                 ' reflect the distinct entries.
-                superDuperFamilyNodeList = superDuperFamilyNodeList.Distinct.ToList()
-                currentTabfamNodeLst = superDuperFamilyNodeList
+                tabFamilyNodeList = tabFamilyNodeList.Distinct.ToList()
+                currentTabfamNodeLst = tabFamilyNodeList
                 ' The count is appended only when the tab's tree is first built. Re-clicking the
                 ' tab does not stack a second "(n)", but the shown count then stays at its first
                 ' value.
                 If isNewTab = True Then
                     If SharedCode.getDefaultGlobalValue("ShowFamCount", False) = "True" Then
-                        tab.Header += " (" + superDuperFamilyNodeList.Count.ToString + ")"
+                        tab.Header += " (" + tabFamilyNodeList.Count.ToString + ")"
                     End If
                 End If
-                For Each fam As cl_Family In superDuperFamilyNodeList
+                For Each fam As cl_Family In tabFamilyNodeList
                     Dim node As New DevComponents.AdvTree.Node
                     ' Only all-lowercase or all-uppercase extensions are stripped from the
                     ' displayed name.
