@@ -372,13 +372,13 @@ Public Class ExtApp : Implements Autodesk.Revit.UI.IExternalApplication
             Else
 
 
-                Dim ABC As New cl_Family
-                ABC.FamilyPathName = args.FamilyPath & "\" & args.FamilyName & ".rfa"
-                ABC.FamilyTypeName = ""
-                Dim activitySql As String = "INSERT INTO [Activity] ([ActivityID], [UserID], [ProjectName], [DateTime], [ActivityType], [FamilyID], [FamilyTypeID], [CompanyActKey], [revitVer], [FBVer], [cGroup], [cTab]) VALUES('" & Guid.NewGuid.ToString & "','" & SharedCode.removeQuotes(Environment.UserName) & "','" & SharedCode.removeQuotes(args.Document.PathName) & "',@Date,'FB Not used','" & SharedCode.removeQuotes(ABC.FamilyPathName) & "','" & SharedCode.removeQuotes(ABC.FamilyTypeName) & "','" & FBLicInfo.ActivationKey & "','" & revitVer & "','" & Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString & "','" & SharedCode.removeQuotes("") & "','" & SharedCode.removeQuotes("") & "')"
+                Dim loadedFamily As New cl_Family
+                loadedFamily.FamilyPathName = args.FamilyPath & "\" & args.FamilyName & ".rfa"
+                loadedFamily.FamilyTypeName = ""
+                Dim activitySql As String = "INSERT INTO [Activity] ([ActivityID], [UserID], [ProjectName], [DateTime], [ActivityType], [FamilyID], [FamilyTypeID], [CompanyActKey], [revitVer], [FBVer], [cGroup], [cTab]) VALUES('" & Guid.NewGuid.ToString & "','" & SharedCode.removeQuotes(Environment.UserName) & "','" & SharedCode.removeQuotes(args.Document.PathName) & "',@Date,'FB Not used','" & SharedCode.removeQuotes(loadedFamily.FamilyPathName) & "','" & SharedCode.removeQuotes(loadedFamily.FamilyTypeName) & "','" & FBLicInfo.ActivationKey & "','" & revitVer & "','" & Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString & "','" & SharedCode.removeQuotes("") & "','" & SharedCode.removeQuotes("") & "')"
                 Dim Mess As String = ""
-                Dim Xg = SharedCode.getNewService.addFamilyInfo(activitySql, Mess)
-                If Not Xg Then
+                Dim activityWritten = SharedCode.getNewService.addFamilyInfo(activitySql, Mess)
+                If Not activityWritten Then
                     SharedCode.Logger("Failed to write Family Insert Data", True, True)
                     SharedCode.Logger(Mess, True, True)
                     SessionRecordAnalytics = False

@@ -500,13 +500,13 @@ Partial Public Class FBManUC
             System.IO.Directory.CreateDirectory(System.IO.Path.GetTempPath & "\FBTemp")
         End If
 
-        Dim xx As cl_sysFamily = n.UserData
+        Dim sysFam As cl_sysFamily = n.UserData
         Dim iopt As Autodesk.Revit.DB.ImageExportOptions
         Dim ve As Autodesk.Revit.DB.View
 
         ' For drafting views, FamilyID holds the Revit element ID as an integer string, not a
         ' GUID.
-        Dim vid As New ElementId(Convert.ToInt32(xx.FamilyID))
+        Dim vid As New ElementId(Convert.ToInt32(sysFam.FamilyID))
 
         ve = TryCast(templateDOc.GetElement(vid), Autodesk.Revit.DB.View)
         Dim ExportViewIDs As ICollection(Of ElementId) = New List(Of ElementId)
