@@ -117,7 +117,7 @@ Public Class frm_altPaths2
     Private Sub SuperGridControl1_RowDeleting(sender As Object, e As DevComponents.DotNetBar.SuperGrid.GridRowDeletingEventArgs) Handles SuperGridControl1.RowDeleting
         Dim sqlDeleteCommandStr As String
 
-        ' Each selected row is handled by its Tag. A "Common" row cancels the grid deletion.
+        ' Each selected row is handled by its Tag. A "Common" row cancels the grid deletion before any row is deleted.
         For Each element In e.GridPanel.GetSelectedRows
             If CStr(element.Tag) = "Common" Then
                 MessageBox.Show("You can not remove the common Path!", "Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -128,18 +128,13 @@ Public Class frm_altPaths2
 
         For Each element In e.GridPanel.GetSelectedRows
             Dim idToDelete As String = CStr(element.Tag)
-            If idToDelete = "Common" Then
-                MessageBox.Show("You can not remove the common Path!", "Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                e.Cancel = True
-            Else
-                sqlDeleteCommandStr = "DELETE FROM [AltPaths] WHERE AltPathID = @altPathId"
-                Dim myCommand As New SQLite.SQLiteCommand
-                myCommand.CommandText = sqlDeleteCommandStr
-                myCommand.CommandType = CommandType.Text
-                myCommand.Connection = sqlConnection1
-                myCommand.Parameters.AddWithValue("@altPathId", idToDelete)
-                myCommand.ExecuteNonQuery()
-            End If
+            sqlDeleteCommandStr = "DELETE FROM [AltPaths] WHERE AltPathID = @altPathId"
+            Dim myCommand As New SQLite.SQLiteCommand
+            myCommand.CommandText = sqlDeleteCommandStr
+            myCommand.CommandType = CommandType.Text
+            myCommand.Connection = sqlConnection1
+            myCommand.Parameters.AddWithValue("@altPathId", idToDelete)
+            myCommand.ExecuteNonQuery()
 
         Next
 
