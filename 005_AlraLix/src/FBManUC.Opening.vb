@@ -46,7 +46,7 @@ Partial Public Class FBManUC
     Public Function getDBLocation() As String
 
         ' First run on this machine: creates pointer files and seeded databases for 2015–2017
-        ' together, then returns the default folder for the running version when it has a pointer file.
+        ' together, then goes on to read (or, for another version, write) the running version's pointer.
         If System.IO.Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2") = False Then
             System.IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2")
             System.IO.Directory.CreateDirectory(System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2015")
@@ -71,7 +71,6 @@ Partial Public Class FBManUC
             If Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2015" & "\FBDB2015.db") Then System.IO.File.Copy(DLLrunningPath & "\FBDB.db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2015" & "\FBDB2015.db", True)
             If Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2016" & "\FBDB2016.db") Then System.IO.File.Copy(DLLrunningPath & "\FBDB.db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2016" & "\FBDB2016.db", True)
             If Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2017" & "\FBDB2017.db") Then System.IO.File.Copy(DLLrunningPath & "\FBDB.db", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\2017" & "\FBDB2017.db", True)
-            If File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\PriraVia\Family Browser R2\dbloc" & revitVer & ".txt") Then Return Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TORBEFEN R2\" & revitVer
         End If
         ' A version with no pointer file, such as one newer than 2017, gets one written pointing
         ' at the default per-user folder.
