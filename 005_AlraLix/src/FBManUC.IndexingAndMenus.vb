@@ -266,7 +266,7 @@ Partial Public Class FBManUC
 
     Private Sub partAtomRun(fi As System.IO.FileInfo, famGUID As String, typeCatLoc As String, famfullPath As String)
         Dim categoryPath As String
-        Dim version As String = ""
+        Dim version As String = BasicFileInfo.Extract(famfullPath).SavedInVersion
         If version.Contains("2013") = True Then
             version = "2013"
         ElseIf version.Contains("2014") = True Then

@@ -411,7 +411,7 @@ Public Class frm_mmbClick
         Dim xmlDoc As New XmlDocument
         Dim itemNodes As XmlNodeList
         Dim xRamespace As XmlNamespaceManager
-        Dim revitVer As String = ""
+        Dim revitVer As String = Autodesk.Revit.DB.BasicFileInfo.Extract(famfullPath).SavedInVersion
         If revitVer.Contains("2013") Then
             revitVer = "2013"
         ElseIf revitVer.Contains("2014") Then

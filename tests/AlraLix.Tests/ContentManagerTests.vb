@@ -43,8 +43,8 @@ Public Class ContentManagerTests
         End Using
     End Sub
 
-    ''' <summary>A family file as Revit keeps one: a compound file with its preview picture and its part atom
-    ''' (none without a category).</summary>
+    ''' <summary>A family file as Revit keeps one: a compound file with its preview picture, the version it was saved in
+    ''' and its part atom (none without a category).</summary>
     Private Shared Sub MakeFamily(file As String, category As String)
         Dim png As Byte()
         Using bmp As New System.Drawing.Bitmap(32, 32), ms As New MemoryStream()
@@ -58,6 +58,10 @@ Public Class ContentManagerTests
         Using root = OpenMcdf.RootStorage.Create(file)
             Using st = root.CreateStream("RevitPreview4.0")
                 st.Write(png, 0, png.Length)
+            End Using
+            Dim saved = System.Text.Encoding.Unicode.GetBytes("Autodesk Revit 2017 (Build: 20160220_1500(x64))")
+            Using st = root.CreateStream("BasicFileInfo")
+                st.Write(saved, 0, saved.Length)
             End Using
             If category Is Nothing Then Return
             Dim xml = System.Text.Encoding.UTF8.GetBytes(atom)
@@ -388,7 +392,7 @@ Public Class ContentManagerTests
         Assert.Empty(others)
         Assert.True(errorShown)
         Assert.Contains("Bare.xml", logged)
-        Assert.Equal({"Bare.rfa||Indexed", "Chair.rfa|Furniture|Indexed"}, Rows("SELECT FamilyName, FamilyCat, Status FROM Family ORDER BY 1"))
+        Assert.Equal({"Bare.rfa||2017|Indexed", "Chair.rfa|Furniture|2017|Indexed"}, Rows("SELECT FamilyName, FamilyCat, Version, Status FROM Family ORDER BY 1"))
         Assert.Equal({"Chair 600|Width|Length|600 mm"}, Rows("SELECT t.TypeName, p.parmName, p.parmType, p.parmValue FROM FamilyTypes t JOIN Parameters p ON p.typeID = t.TypeID"))
     End Sub
 
