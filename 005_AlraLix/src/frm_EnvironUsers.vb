@@ -42,9 +42,10 @@ Public Class frm_EnvironUsers
     Private Sub ButtonX2_Click(sender As Object, e As EventArgs) Handles ButtonX2.Click
         For Each itm As GridElement In SuperGridControl1.GetSelectedRows
 
-            ' A literal is passed to the ByRef argument, so the generated UserID is dropped here.
-            Call addUsertoDB(itm.Tag, "")
-            itm.Visible = False
+            ' A user that could not be added gets no UserID back and stays listed.
+            Dim userID As String = ""
+            Call addUsertoDB(itm.Tag, userID)
+            If userID <> "" Then itm.Visible = False
         Next
     End Sub
 
@@ -56,9 +57,11 @@ Public Class frm_EnvironUsers
         userIDRet = userID
         Dim userType As String = getDefaultGlobalValue("DefaultNewUserType", True)
 
-        ' Errors are swallowed, and no transaction wraps these statements, so if a group insert
-        ' fails, the Users row and the memberships already written stay in place.
+        ' One transaction wraps these statements, so if any of them fails, nothing of the user stays;
+        ' the error is shown and no UserID is handed back.
+        Dim transaction As SQLiteTransaction = Nothing
         Try
+            transaction = sqlConnection1.BeginTransaction()
             Dim sSql As String = "INSERT INTO [Users] ([UserID],[UserName],[UserType]) VALUES(@UserID, @UserName, @UserType)"
             Dim sqlCommand As New SQLite.SQLiteCommand With {
                     .CommandText = sSql,
@@ -100,8 +103,12 @@ Public Class frm_EnvironUsers
                 sqlCommand.ExecuteNonQuery()
 
             End While
+            dr.Close()
+            transaction.Commit()
         Catch ex As Exception
-
+            If transaction IsNot Nothing Then transaction.Rollback()
+            userIDRet = ""
+            MsgBox(ex.Message)
         End Try
 
 

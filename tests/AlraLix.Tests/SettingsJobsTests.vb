@@ -202,6 +202,17 @@ Public Class SettingsJobsTests
                                                                  Click(g.Rows(1), 1)
                                                                  Click(g.Rows(0), 2)
                                                                  shown.Add("dave ticked:" & DirectCast(g.PrimaryGrid.Rows(1), DevComponents.DotNetBar.SuperGrid.GridRow).Checked)
+                                                                 ' While another program holds the database, the add fails: it says so and carol stays listed.
+                                                                 Dim seen As New List(Of String)
+                                                                 Using locker As New SQLiteConnection("Data Source=" & Path.Combine(dbDir, "FBDB2017.db")), lock As New SQLiteCommand("BEGIN IMMEDIATE", locker)
+                                                                     locker.Open()
+                                                                     lock.ExecuteNonQuery()
+                                                                     Answer(Nothing, "OK", seen)
+                                                                     Find(Of Button)(d, "ButtonX2").PerformClick()
+                                                                     lock.CommandText = "ROLLBACK"
+                                                                     lock.ExecuteNonQuery()
+                                                                 End Using
+                                                                 shown.Add("locked:" & String.Join(",", seen) & " carol listed:" & g.PrimaryGrid.Rows(0).Visible)
                                                                  Find(Of Button)(d, "ButtonX2").PerformClick()
                                                                  d.Close()
                                                              End Sub)
@@ -219,6 +230,7 @@ Public Class SettingsJobsTests
         Assert.Equal(2L, Count("UserGroupItems", "UserID = (SELECT UserID FROM Users WHERE UserName = 'carol')"))
         Assert.Contains("after:carol", shown)
         Assert.Contains("dave ticked:True", shown)
+        Assert.Contains("locked:message carol listed:True", shown)
         Assert.Equal(0L, Count("Users", "UserName = 'dave'"))
     End Sub
     ''' <summary>A family file on disk and its Family row (with a thumbnail) in the given state.</summary>
