@@ -78,16 +78,20 @@ Partial Public Class FBManUC
 
     Private Sub BKWKer_DBManager_DoWork(sender As Object, e As DoWorkEventArgs) Handles BKWKer_DBManager.DoWork
         Try
-            ' Suspends grid repainting while rows are added, until EndUpdate below.
-            superGridControl1.BeginUpdate()
+            ' The grid belongs to the UI thread, so this worker changes it there, through Invoke.
+            Dim p As GridPanel = Nothing
+            Invoke(Sub()
+                       ' Suspends grid repainting while rows are added, until EndUpdate below.
+                       superGridControl1.BeginUpdate()
 
-            Dim p As GridPanel = superGridControl1.PrimaryGrid
+                       p = superGridControl1.PrimaryGrid
 
-            p.ShowTreeButtons = True
-            p.ShowTreeLines = True
-            p.ShowRowGridIndex = True
+                       p.ShowTreeButtons = True
+                       p.ShowTreeLines = True
+                       p.ShowRowGridIndex = True
 
-            DirectCast(p.Caption, GridTextRow).Text = "Families"
+                       DirectCast(p.Caption, GridTextRow).Text = "Families"
+                   End Sub)
 
             Dim SQLQry As String = "SELECT FamilyID, FamilyName, FamilyPath, Image, Version FROM Family"
             Dim SQLCmd As New SQLiteCommand
@@ -139,17 +143,19 @@ Partial Public Class FBManUC
                         Dim gridRowT As New GridRow(values)
 
 
-                        p.Rows.Add(gridRowT)
-                        Dim lrssr As GridRow = p.Rows.Last()
-                        lrssr.Tag = dr2.GetString(0)
-                        ' The empty child row makes the family row expandable before its types are
-                        ' loaded.
-                        lrssr.Rows.Add(New GridRow)
+                        Invoke(Sub()
+                                   p.Rows.Add(gridRowT)
+                                   Dim lrssr As GridRow = p.Rows.Last()
+                                   lrssr.Tag = dr2.GetString(0)
+                                   ' The empty child row makes the family row expandable before its types are
+                                   ' loaded.
+                                   lrssr.Rows.Add(New GridRow)
+                               End Sub)
                     End If
                 End While
             End If
 
-            superGridControl1.EndUpdate()
+            Invoke(Sub() superGridControl1.EndUpdate())
 
         Catch ex As Exception
             MsgBox(ex.Message.ToString & vbNewLine & ex.StackTrace.ToString)
