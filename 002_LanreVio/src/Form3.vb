@@ -27,7 +27,7 @@ Public Class Form3
 
     Private Sub MetroTileItem2_Click(sender As Object, e As EventArgs) Handles MetroTileItem2.Click
         Dim startPath As String = "C:\FB|Indexing\fbdb2018.db"
-        Dim startInfo As System.Diagnostics.ProcessStartInfo = New System.Diagnostics.ProcessStartInfo("C:\PriraVia\FamilyBrowser2017\Dashboard\bin\Debug\Dashboard.exe", startPath)
+        Dim startInfo As System.Diagnostics.ProcessStartInfo = New System.Diagnostics.ProcessStartInfo("C:\Program Files\PriraVia\Family Browser Dashboard\Dashboard.exe", startPath)
         startInfo.UseShellExecute = False
         startInfo.CreateNoWindow = True
         Dim app As Process = New Process()

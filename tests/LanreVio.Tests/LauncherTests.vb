@@ -102,8 +102,8 @@ Public Class LauncherTests
     <Fact>
     Public Sub HomeStartsTheDashboardWithItsDatabase()
         ' Mono finds the program by its name as written, then runs it with the drive and backslashes turned to a path.
-        StandIn("C:\PriraVia\FamilyBrowser2017\Dashboard\bin\Debug\Dashboard.exe")
-        StandIn("C:/PriraVia/FamilyBrowser2017/Dashboard/bin/Debug/Dashboard.exe")
+        StandIn("C:\Program Files\PriraVia\Family Browser Dashboard\Dashboard.exe")
+        StandIn("C:/Program Files/PriraVia/Family Browser Dashboard/Dashboard.exe")
         Tile("Home").PerformClick()
         Assert.EndsWith("fbdb2018.db", Started().Trim())
     End Sub
