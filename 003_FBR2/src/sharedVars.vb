@@ -330,12 +330,14 @@ Module sharedVars
     ''' <summary>
     ''' Saves every custom tab's Name, Filter and User (Tag(0), Tag(1), Tag(2)) to the temp tab
     ''' file. Shared tabs go under root/Tabs/AllUsers and the rest under an element named after the
-    ''' Revit user name. Elements belonging to other users are kept. If the file does not exist, the
+    ''' Revit user name, encoded as an element name. Elements belonging to other users are kept. If the file does not exist, the
     ''' Load below throws and the error report runs, so writeblankTabData must have created the file
     ''' first.
     ''' </summary>
     Public Sub writeTabXML()
         Try
+            ' A user name may hold characters an element name can't (a space, an "@"); they are encoded.
+            Dim userElementName As String = XmlConvert.EncodeLocalName(shareduiApp.Application.Username)
             Dim spr As DevComponents.WpfEditors.SuperTabControl = SharedTabCtrl
             Dim alltabItemsAllUsers As New List(Of DevComponents.WpfEditors.SuperTabItem)
             Dim alltabItemsUserSpec As New List(Of DevComponents.WpfEditors.SuperTabItem)
@@ -373,10 +375,10 @@ Module sharedVars
                     oldTabs3.RemoveAll()
                 End If
 
-                Dim oldTabs As XmlNodeList = xtOld.SelectNodes("root/Tabs/" & shareduiApp.Application.Username)
+                Dim oldTabs As XmlNodeList = xtOld.SelectNodes("root/Tabs/" & userElementName)
                 oldTabs3 = Nothing
                 For Each xNd As XmlNode In oldTabs
-                    If xNd.Name = shareduiApp.Application.Username Then
+                    If xNd.Name = userElementName Then
                         oldTabs3 = xNd
                         Exit For
                     End If
@@ -385,7 +387,7 @@ Module sharedVars
                 If oldTabs3 IsNot Nothing Then
                     oldTabs3.RemoveAll()
                 Else  'Means the user node hasn't been created so we'll create it.
-                    Dim newxmlNodeUserName = xtOld.CreateNode(XmlNodeType.Element, shareduiApp.Application.Username, shareduiApp.Application.Username, "")
+                    Dim newxmlNodeUserName = xtOld.CreateNode(XmlNodeType.Element, userElementName, userElementName, "")
                     Dim tabsNodes As XmlNodeList = xtOld.SelectNodes("root/Tabs")
                     For Each tabsNd As XmlNode In tabsNodes
                         If tabsNd.Name = "Tabs" Then
@@ -431,11 +433,11 @@ Module sharedVars
             Next
 
             '' Now To go and add the user Specific tabs.
-            oldTabsAllUsersNode = xt.SelectNodes("root/Tabs/" & shareduiApp.Application.Username)
+            oldTabsAllUsersNode = xt.SelectNodes("root/Tabs/" & userElementName)
             For Each xNd As XmlNode In oldTabsAllUsersNode
                 ' oldTabsAllUsers is reused as the target element, so the user-specific tabs below
                 ' are appended under the element found here.
-                If xNd.Name = shareduiApp.Application.Username Then oldTabsAllUsers = xNd
+                If xNd.Name = userElementName Then oldTabsAllUsers = xNd
             Next
 
             For Each stb As DevComponents.WpfEditors.SuperTabItem In alltabItemsUserSpec
