@@ -1108,6 +1108,7 @@ GoNext:
     Public Function ByteToImage(ByVal imageBytes As Byte()) As Image
         Dim bytes As New IO.MemoryStream(imageBytes, 0, imageBytes.Length)
         bytes.Write(imageBytes, 0, imageBytes.Length)
+        bytes.Position = 0
         Dim tImage As New Bitmap(bytes)
         Return tImage
     End Function

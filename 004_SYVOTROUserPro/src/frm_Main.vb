@@ -160,6 +160,7 @@ Public Class frm_Main
     Public Function ByteToImage(ByVal imageBytes As Byte()) As Image
         Dim ms As New MemoryStream(imageBytes, 0, imageBytes.Length)
         ms.Write(imageBytes, 0, imageBytes.Length)
+        ms.Position = 0
         ' The stream must stay open for as long as the returned Bitmap is in use, so it is not
         ' disposed here.
         Dim image As Image = New System.Drawing.Bitmap(ms)

@@ -45,6 +45,7 @@ Partial Public Class FBManUC
     Public Function ByteToImage(ByVal imageBytes As Byte()) As System.Drawing.Image
         Dim memStream As New MemoryStream(imageBytes, 0, imageBytes.Length)
         memStream.Write(imageBytes, 0, imageBytes.Length)
+        memStream.Position = 0
 
         ' A Bitmap built from a stream needs that stream open for the Bitmap's lifetime, so the
         ' stream is not closed here.
