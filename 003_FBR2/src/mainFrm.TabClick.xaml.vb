@@ -23,7 +23,7 @@ Partial Public Class mainFrm
                 sharedVars.selectedTabName = tab.Header
             End If
         End Try
-        ' Any exception from here on is swallowed. Building stops at the failing family, and nodes
+        ' Any exception from here on is reported. Building stops at the failing family, and nodes
         ' already added stay in the tree.
         Try
             ' Restarting the timer resets the inactivity countdown on every tab click.
@@ -167,6 +167,8 @@ Partial Public Class mainFrm
                             Exit While
                         End While
                     End If
+                    reader.Close()
+                    comm2.Dispose()
                     Dim img As System.Drawing.Image = Nothing
                     ' Local thumbnails are looked up as Images\<name>.jpg beside the family file.
                     If sharedVars.readLocalImageFile = True Then
@@ -210,9 +212,14 @@ Partial Public Class mainFrm
                         End If
                         isIndexed = reader2.Item(1).ToString
                     End While
+                    reader2.Close()
+                    comm2.Dispose()
                     ' If neither a local file nor a Family row gave an image, img is still Nothing
-                    ' here. The next lines then throw into the outer catch.
+                    ' here. The next lines then throw into the outer catch, which reports it.
+                    Dim unscaledImg As System.Drawing.Image = img
                     img = SharedCode.bitmapScaleByWidth(img, fbIconSize)
+                    ' Releases the picture's file, when it came from one.
+                    unscaledImg.Dispose()
                     XOffSet = 0
                     ' Badges are drawn along a 16-pixel strip at the bottom of the scaled
                     ' thumbnail. For example, a 64-pixel-high image gets its badges at y = 48.
@@ -242,7 +249,9 @@ Partial Public Class mainFrm
                             End If
                             rfaIcon1 = SharedCode.bitmapScaleByWidth(rfaIcon1, rfaIcon1.Width * countOfOffSets)
                             g.DrawImage(rfaIcon1, XOffSet, biconheight)
+                            rfaIcon1.Dispose()
                         End If
+                        g.Dispose()
                         If liveStr = "True" Then
                             If fam.FamilyIsLive = True Then
                                 XOffSet = 16 * countOfOffSets
@@ -253,6 +262,8 @@ Partial Public Class mainFrm
                                 Dim liconbit As New Bitmap(My.Resources.power_lightning)
                                 liconbit = SharedCode.bitmapScaleByWidth(liconbit, liconbit.Width * countOfOffSets)
                                 g1.DrawImage(liconbit, XOffSet, biconheight)
+                                g1.Dispose()
+                                liconbit.Dispose()
                             End If
                         End If
                         If refreshStr = "True" Then
@@ -268,6 +279,8 @@ Partial Public Class mainFrm
                                 Dim refreshIcon1 As New Bitmap(My.Resources._061_sync)
                                 refreshIcon1 = SharedCode.bitmapScaleByWidth(refreshIcon1, refreshIcon1.Width * countOfOffSets)
                                 g1.DrawImage(refreshIcon1, XOffSet, biconheight)
+                                g1.Dispose()
+                                refreshIcon1.Dispose()
                             End If
                         End If
                     End If
@@ -309,6 +322,7 @@ Partial Public Class mainFrm
                                             node.Nodes.Add(typenode)
                                         End If
                                     Loop
+                                    famTypesCsv.Close()
 
                                 End If
                             Catch ex As Exception
@@ -367,12 +381,15 @@ Partial Public Class mainFrm
                                                 node.Nodes.Add(typenode)
                                             End If
                                         Loop
+                                        famTypesCsv.Close()
 
                                     End If
                                 Catch ex As Exception
                                 End Try
                             End If
                         End If
+                        reader.Close()
+                        comm2.Dispose()
                         ' A family with fewer than two types shows no children, so single-type
                         ' families appear as plain leaves.
                         If famTypeCount < 2 Then
@@ -396,6 +413,7 @@ Partial Public Class mainFrm
                 currentTabfamNodeLst = Nothing
             End If
         Catch ex As Exception
+            TD_ErrorReport(ex)
         End Try
     End Sub
 
