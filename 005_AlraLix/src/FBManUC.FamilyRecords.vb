@@ -489,12 +489,20 @@ Partial Public Class FBManUC
         ' Drawn one pixel wider and taller than the target so the scaled image reaches the right
         ' and bottom edges.
         objGraphics.DrawImage(myBitmap, 0, 0, bitmapResized.Width + 1, bitmapResized.Height + 1)
+        objGraphics.Dispose()
+        myBitmap.Dispose()
         Return bitmapResized
     End Function
+    Private Declare Function DeleteObject Lib "gdi32.dll" (ByVal hObject As IntPtr) As Boolean
     ''' <summary>
-    ''' Hands a GDI+ bitmap to the WPF JPEG encoder through an HBITMAP.
+    ''' Hands a GDI+ bitmap to the WPF JPEG encoder through an HBITMAP, which is deleted once copied.
     ''' </summary>
     Public Shared Function ConvertBitmapToBitmapSource(bmp As Bitmap) As System.Windows.Media.Imaging.BitmapSource
-        Return System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(bmp.GetHbitmap(), IntPtr.Zero, System.Windows.Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions)
+        Dim hBmp As IntPtr = bmp.GetHbitmap()
+        Try
+            Return System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hBmp, IntPtr.Zero, System.Windows.Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions)
+        Finally
+            DeleteObject(hBmp)
+        End Try
     End Function
 End Class
