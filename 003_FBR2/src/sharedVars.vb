@@ -330,9 +330,9 @@ Module sharedVars
     ''' <summary>
     ''' Saves every custom tab's Name, Filter and User (Tag(0), Tag(1), Tag(2)) to the temp tab
     ''' file. Shared tabs go under root/Tabs/AllUsers and the rest under an element named after the
-    ''' Revit user name, encoded as an element name. Elements belonging to other users are kept. If the file does not exist, the
-    ''' Load below throws and the error report runs, so writeblankTabData must have created the file
-    ''' first.
+    ''' Revit user name, encoded as an element name. Elements belonging to other users are kept. If
+    ''' the file does not exist, the Load below throws and the error report runs, so
+    ''' writeblankTabData must have created the file first.
     ''' </summary>
     Public Sub writeTabXML()
         Try

@@ -27,7 +27,7 @@ Namespace Autodesk.Revit.ApplicationServices
         ''' stream, with category, types and parameters), else its title (the family name), file and date.</summary>
         Public Sub ExtractPartAtomFromFamilyFile(familyFilePath As String, xmlFilePath As String)
             If Not File.Exists(familyFilePath) Then Throw New FileNotFoundException("The family file does not exist.", familyFilePath)
-            Dim held = PartAtomHeld(familyFilePath)
+            Dim held = StreamText(familyFilePath, "PartAtom", Text.Encoding.UTF8)
             If held IsNot Nothing Then
                 If Path.GetDirectoryName(xmlFilePath) <> "" Then Directory.CreateDirectory(Path.GetDirectoryName(xmlFilePath))
                 XDocument.Parse(held).Save(xmlFilePath)
@@ -43,10 +43,10 @@ Namespace Autodesk.Revit.ApplicationServices
             doc.Save(xmlFilePath)
         End Sub
 
-        ''' <summary>The text of the file's "PartAtom" stream, or Nothing when it is no compound file or has none.</summary>
-        Private Shared Function PartAtomHeld(file As String) As String
+        ''' <summary>The text of the file's stream of that name, or Nothing when it is no compound file or has none.</summary>
+        Friend Shared Function StreamText(file As String, stream As String, encoding As Text.Encoding) As String
             Try
-                Using root = OpenMcdf.RootStorage.OpenRead(file), s = root.OpenStream("PartAtom"), r As New StreamReader(s)
+                Using root = OpenMcdf.RootStorage.OpenRead(file), s = root.OpenStream(stream), r As New StreamReader(s, encoding)
                     Return r.ReadToEnd()
                 End Using
             Catch ex As Exception

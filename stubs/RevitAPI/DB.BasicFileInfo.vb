@@ -13,13 +13,9 @@ Namespace Autodesk.Revit.DB
 
         Public Shared Function Extract(file As String) As BasicFileInfo
             If Not IO.File.Exists(file) Then Throw New FileNotFoundException("The file does not exist.", file)
+            Dim held = ApplicationServices.Application.StreamText(file, "BasicFileInfo", Text.Encoding.Unicode)
             Dim info As New BasicFileInfo()
-            Try
-                Using root = OpenMcdf.RootStorage.OpenRead(file), s = root.OpenStream("BasicFileInfo"), r As New StreamReader(s, Text.Encoding.Unicode)
-                    info._SavedInVersion = Regex.Match(r.ReadToEnd(), "Autodesk Revit \d{4}").Value
-                End Using
-            Catch ex As Exception When TypeOf ex IsNot FileNotFoundException
-            End Try
+            If held IsNot Nothing Then info._SavedInVersion = Regex.Match(held, "Autodesk Revit \d{4}").Value
             Return info
         End Function
     End Class
